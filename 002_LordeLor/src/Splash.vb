@@ -1,0 +1,61 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports System.Threading
+Public Class Splash
+
+    Private thSplash As Thread
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub RunDialog()
+        Me.Show()
+    End Sub
+
+    Private Sub DestroyDialog()
+        If Me.IsDisposed Then
+            Return
+        End If
+
+        Me.Close()
+    End Sub
+
+    Public Sub ShowSplash()
+        ' Runs at most once per instance; thSplash is never reset, so later calls return here.
+        If thSplash IsNot Nothing Then
+            Return
+        End If
+
+        thSplash = New Thread(AddressOf RunDialog)
+        thSplash.Start()
+    End Sub
+
+    Public Sub HideSplash()
+        If thSplash Is Nothing Then
+            Return
+        End If
+
+
+        ' BeginInvoke runs Close on the thread that owns the window handle. Nothing happens if
+        ' ShowSplash never ran.
+        BeginInvoke(New MethodInvoker(AddressOf DestroyDialog))
+    End Sub
+
+    Private Function GetEmbeddedResourceStream(ByVal ResourceName As String) As IO.Stream
+        Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+
+        Return asm.GetManifestResourceStream(ResourceName)
+    End Function
+
+    Private Function GetSplashImage() As Image
+        Return Image.FromStream(GetEmbeddedResourceStream("LordeLor.Splash.png"))
+    End Function
+
+    Protected Overloads Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
+        ' Stretches the embedded image over the whole form in place of the default background
+        ' fill.
+        e.Graphics.DrawImage(GetSplashImage(), New Rectangle(0, 0, Me.Width, Me.Height))
+    End Sub
+End Class

@@ -1,0 +1,26 @@
+Public Class copyright
+
+  Public CopyrightText As String
+
+  Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Me.DialogResult = DialogResult.OK
+  End Sub
+
+  Private Sub copyright_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    RichTextBox1.Rtf = "{" + Chr(&H5C) + "rtf1" + Chr(&H5C) + "ansi" + Chr(&H5C) + " " + CopyrightText + "}"
+
+  End Sub
+
+  Private Sub RichTextBox1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles RichTextBox1.LinkClicked
+
+    If e.LinkText.IndexOf("@"c) >= 0 Then
+      System.Diagnostics.Process.Start("mailto:" + e.LinkText)
+    ElseIf e.LinkText.StartsWith("http://") Then
+      System.Diagnostics.Process.Start(e.LinkText)
+    ElseIf e.LinkText.StartsWith("www.") Then
+      System.Diagnostics.Process.Start("http://" + e.LinkText)
+    End If
+
+  End Sub
+
+End Class

@@ -44,7 +44,7 @@ namespace LordeLor.DataAccess
 		public void Initialize()
 		{
 			m_Cxn = new SQLiteConnection();
-			m_Cxn.ConnectionString = @"Data Source=" + m_path + @"\wxr.db;Version=3;Password=YOUR_DB_PASSWORD;";
+			m_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
 			m_Cxn.Open();
 		}
 
@@ -95,7 +95,7 @@ namespace LordeLor.DataAccess
 		{
 			try
 			{
-				m_Cxn.ConnectionString = @"Data Source=" + m_path + @"\wxr.db;Version=3;Password=YOUR_DB_PASSWORD;";
+				m_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
 				m_Cxn.Open();
 			}
 			catch{}
@@ -134,6 +134,7 @@ namespace LordeLor.DataAccess
 			{
 				retval = System.Convert.ToInt32(reader["refid"]);
 			}
+			reader.Close();
 			return retval;
 		}
 
@@ -158,6 +159,7 @@ namespace LordeLor.DataAccess
 				retval.Add(new ReferenceTitle(System.Convert.ToInt32(reader["refid"]), reader["title"].ToString()));
 				i++;
 			}
+			reader.Close();
 
 			return retval;
 		}
@@ -299,7 +301,7 @@ namespace LordeLor.DataAccess
                 {
                     SQLiteConnection l_Cxn = new SQLiteConnection();
 
-                    l_Cxn.ConnectionString = @"Data Source=" + m_path + @"\wxr.db;Version=3;Password=YOUR_DB_PASSWORD;";
+                    l_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
                     l_Cxn.Open();
 
                     SQLiteCommand cmd = new SQLiteCommand(sql, l_Cxn);

@@ -1,0 +1,2 @@
+create table abReference (refid integer primary key autoincrement, title text, notes text, datestamp datetime);
+create table abFiles (fileid integer primary key autoincrement, itemtype text, itemid integer, location text, filename text, originalname text, datestamp datetime, title text);

@@ -8,9 +8,6 @@ Partial Public Class CopyPassage
 
 #Region " Scroll To Verse "
 
-    Public Declare Function SendMessage Lib "user32.dll" Alias _
-    "SendMessageA" (ByVal hWnd As IntPtr, ByVal msg As Integer, _
-    ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
     Private Sub ScrollToVerse(ByVal VerseList As ArrayList, ByVal special As Boolean)
         Dim CurrentFunction As String = ""

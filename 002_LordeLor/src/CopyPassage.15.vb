@@ -361,7 +361,7 @@ Partial Public Class CopyPassage
 
     Private Sub MenuItem50_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem50.Click
         ' Uses the book of the first displayed verse, so DispText must hold at least one entry.
-        CopyFullBook(DispText(0).BookName)
+        CopyFullBook(DispText.Item(0).BookName)
     End Sub
 
     Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click

@@ -17,7 +17,7 @@ Partial Public Class CopyPassage
 
 #Region "Fields"
     Protected hlrange As New ArrayList
-    Protected PrintScriptures As New Scriptures(DataAccess.Format.PlainText)
+    Friend PrintScriptures As New Scriptures(DataAccess.Format.PlainText)
     Protected treeloading As Boolean = False
     Protected noaction As Boolean = False
     Public BibleList As New ArrayList
@@ -33,13 +33,13 @@ Partial Public Class CopyPassage
     Protected m_SelectedBibles As New ArrayList
     Protected m_LoadingCompare As Boolean = False
     Protected m_morebookstoprint As Boolean = False
-    Dim print_bbl As New Controls.RichTextBoxEx
+    Dim print_bbl As New RichTextBoxEx
     Dim print_override As Boolean = False
     Dim m_lastttidx As Integer = -1 'needed so we don't keep repeating a topic if it already has data
     Dim m_pages As Integer = 1
     Dim m_firstchar As Integer = 0
     Protected _dohighlight As Boolean = False
-    Protected settings As New AppSettings
+    Friend settings As New AppSettings
 #End Region
 
 #Region " Windows Form Designer generated code "

@@ -424,6 +424,7 @@ Partial Public Class CopyPassage
     End Sub
 
     Dim prevPrintPos As Integer
+    Dim prevPrintPosRtf As Integer
     Private Sub PrintSpecial_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintSpecial.PrintPage
         Dim doctitle As String
         Try

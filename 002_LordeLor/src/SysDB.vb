@@ -435,7 +435,7 @@ Public Class SysDB
         ' When no rows match, this returns Nothing rather than an empty collection, so callers
         ' must test for Nothing.
         If rs.Read Then
-            ss = New Scriptures()
+            ss = New Scriptures(DataAccess.Format.PlainText)
 
             ss.Add(New DataAccess.Scripture(CInt(rs("id")), _
                                             CInt(rs("bookid")), _

@@ -1,0 +1,21 @@
+-- Demons.bdb: the book "Even the Demons Believe". Placeholder text only.
+create table books (id integer primary key, book text collate nocase, abbrev text collate nocase, chapters integer);
+create table details (description text collate nocase, comments text collate nocase);
+create table chapters (chapter text collate nocase, chapternum integer, ischapter integer, bookid integer, f_order integer);
+create table commentary (id integer primary key, [book id] integer, chapter integer, paragraph integer, comments text collate nocase);
+create table endnotes (noteid integer primary key, comment text collate nocase);
+insert into books (id, book, abbrev, chapters) values (1, 'Even the Demons Believe', 'Demons', 2);
+insert into details (description, comments) values ('Even the Demons Believe', '\b Even the Demons Believe\b0\par A short sample book for LordeLor. Its text is placeholder material written for this sample and may be freely copied.\par ');
+insert into chapters (chapter, chapternum, ischapter, bookid, f_order) values ('Preface', 0, 0, 1, 1);
+insert into chapters (chapter, chapternum, ischapter, bookid, f_order) values ('Faith That Only Knows', 1, 1, 1, 2);
+insert into chapters (chapter, chapternum, ischapter, bookid, f_order) values ('Faith That Works', 2, 1, 1, 3);
+insert into commentary (id, [book id], chapter, paragraph, comments) values (1, 1, 0, 1, 'Placeholder preface. This little book takes its title from James 2:19, where the apostle observes that the demons believe there is one God, and tremble.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (2, 1, 0, 2, 'Placeholder preface, continued. The chapters that follow ask what separates a faith that merely agrees with the facts from a faith that trusts and obeys.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (3, 1, 1, 1, 'Placeholder text for chapter one. Knowing true things about God is good, but it is not the same as knowing God. A person can hold every right answer and still keep his heart at a distance.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (4, 1, 1, 2, 'Placeholder text, continued. James puts the point sharply: the demons hold a correct creed.[1] Their belief is accurate, yet it brings them fear rather than peace.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (5, 1, 1, 3, 'Placeholder text, continued. So the question is not only what we believe, but whom we trust, and what that trust does to the way we live.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (6, 1, 2, 1, 'Placeholder text for chapter two. Living faith shows itself in deeds. James points to Abraham, who offered Isaac, and to Rahab, who hid the messengers.[2]');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (7, 1, 2, 2, 'Placeholder text, continued. Works do not buy a place with God; they are the fruit that shows the root is alive.');
+insert into commentary (id, [book id], chapter, paragraph, comments) values (8, 1, 2, 3, 'Placeholder text, continued. A faith that never moves the hands or the feet should ask itself whether it is any different from the faith of the demons.');
+insert into endnotes (noteid, comment) values (1, 'James 2:19: You believe that God is one. You do well. The demons also believe, and shudder. (World English Bible)');
+insert into endnotes (noteid, comment) values (2, 'See James 2:21-25, and Genesis 22 and Joshua 2 for the two accounts.');

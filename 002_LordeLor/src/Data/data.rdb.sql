@@ -1,0 +1,2 @@
+-- data.rdb: date reminders (read through SysRDB). Empty.
+create table reminders (id integer primary key autoincrement, reminderdate datetime, description text collate nocase);

@@ -183,7 +183,7 @@ namespace LordeLor.DataAccess
       }
     }
 
-    private void ExecuteWithValues(string sql, params object[] values)
+    public void ExecuteWithValues(string sql, params object[] values)
     {
       //use the db as a new connection, and then close it when done.
       try

@@ -410,7 +410,7 @@ Public Class BRProgress
     End Sub
     Private Sub BRProgress_Activated(ByVal sender As Object, _
                                      ByVal e As System.EventArgs) _
-                                     Handles Me.Activated
+                                     Handles Me.Shown
         ' Start up only the once
         If f_activated Then Exit Sub
         ' Settings must be loaded before newpath is chosen, since the converge folder comes from

@@ -224,7 +224,7 @@ Partial Public Class CopyPassage
     If dlgres = DialogResult.OK Then
       ' Single quotes are doubled so a topic such as Paul's stays inside the quoted SQL literal.
       Dim strTopicSQL As String = atf.NewTopic.Trim.Replace("'", "''")
-      Dim dr As OleDbDataReader = dbh.GetReader("select * from Topics where topic = '" & strTopicSQL & "'")
+      Dim dr = dbh.GetReader("select * from Topics where topic = '" & strTopicSQL & "'")
       ' If the topic already exists, nothing is inserted, but the cross-reference dialog below
       ' still opens for it.
       If dr.Read Then

@@ -126,10 +126,10 @@ Partial Public Class CopyPassage
 
                 Dim SourceFile As String = (System.Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Local\Microsoft\Windows Sidebar\Gadgets\AB VerseView.gadget")
                 Dim SourceFile2 As String = (My.Computer.FileSystem.SpecialDirectories.ProgramFiles & "\Windows Sidebar\Gadgets\AB VerseView.gadget")
-                ' Keeps everything before the last backslash of the executable path;
+                ' Keeps everything before the last path separator of the executable path;
                 ' "C:\App\AB.exe" gives "C:\App".
-                version = exeAssembly.Location.Substring(0, exeAssembly.Location.LastIndexOf("\"))
-                Dim DestFile As String = exeAssembly.Location.Substring(0, exeAssembly.Location.LastIndexOf("\")) & "\AB VerseView.gadget"
+                version = exeAssembly.Location.Substring(0, exeAssembly.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                Dim DestFile As String = exeAssembly.Location.Substring(0, exeAssembly.Location.LastIndexOf(IO.Path.DirectorySeparatorChar)) & "\AB VerseView.gadget"
                 exeAssembly = Nothing
 
                 isregistered = True

@@ -178,7 +178,7 @@ Partial Public Class CopyPassage
         End Try
     End Sub
 
-    Private Function IsVersionNewer() As Boolean
+    Friend Function IsVersionNewer() As Boolean
         Dim VerCheck As System.Net.WebClient = New System.Net.WebClient
         Dim ExtVer, CurVer As System.Array
         Dim ExtVerString As String

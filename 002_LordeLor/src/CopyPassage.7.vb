@@ -35,7 +35,6 @@ Partial Public Class CopyPassage
             ' Entry 0 of the color table is the empty auto color, so ReferenceColor is \cf1 and
             ' FontColor is \cf2.
             rtfhead = "{\rtf1\ansi{\fonttbl{\f0\fnil\fcharset0 " & settings.ScriptureFont & ";}}{\colortbl ;" & color1 & color2 & ";\red0\green128\blue0;\red255\green255\blue255;\red255\green255\blue0;\red204\green255\blue153;\red255\green189\blue227;\red203\green255\blue255;\red0\green0\blue0;}}"
-            control.SelectedRtf = rtfhead
             ' The resource name is the root namespace plus the file name. If it is missing, the
             ' reader constructor throws and the call returns -1 with the connection message.
             Dim readStream As Stream = [Assembly].GetExecutingAssembly().GetManifestResourceStream("LordeLor.sc.txt")
@@ -52,6 +51,7 @@ Partial Public Class CopyPassage
             Loop Until (readString Is Nothing)
             tempstream.Close()
             control.SelectedRtf = temptext
+            control.SelectedRtf = rtfhead
             Dim readerSettings As New XmlReaderSettings
             ' The default Prohibit would throw on a DOCTYPE in the feed; Ignore skips it.
             readerSettings.DtdProcessing = DtdProcessing.Ignore

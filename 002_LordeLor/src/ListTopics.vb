@@ -42,7 +42,7 @@ Public Class ListTopics
                 ' A topic is ticked only when a link matches this exact range, so a link to an
                 ' overlapping range stays unticked.
                 sql = "select * from topicverses where topicid = " & vals(0) & " and bookid = " & sc.BookID & " and chapter = " & sc.Chapter & " and s_verse = " & sc.Verse & " and e_verse = " & sc1.Verse
-                Dim dr As OleDb.OleDbDataReader = appdata.GetReader(sql)
+                Dim dr = appdata.GetReader(sql)
                 If dr.Read Then
                     item.Checked = True
                 Else
@@ -65,7 +65,7 @@ Public Class ListTopics
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         cp = Owner
         Dim SomethingChanged As Boolean = False
-        Dim dr As OleDb.OleDbDataReader
+        Dim dr
         Dim item As ListViewItem
         Dim al As ArrayList = cp.GetSelectedVersesSC
         Dim sc As Scripture = al.Item(0)
@@ -101,7 +101,7 @@ Public Class ListTopics
             topic = topic.Trim
             ' The trimmed name is used for the check, the insert and the read-back, with quotes
             ' doubled, so "Noah's" is sent as 'Noah''s'.
-            Dim dr As OleDb.OleDbDataReader = appdata.GetReader("select * from Topics where topic = '" + topic.Replace("'", "''") + "'")
+            Dim dr = appdata.GetReader("select * from Topics where topic = '" + topic.Replace("'", "''") + "'")
             If dr.Read Then 'Already exists
                 dr.Close()
                 MessageBox.Show("That topic already exists!", "Add Topic", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

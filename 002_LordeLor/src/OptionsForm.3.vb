@@ -67,7 +67,7 @@ Partial Public Class OptionsForm
       Dim aa As [Assembly] = [Assembly].GetExecutingAssembly()
       ' Location up to the last backslash gives the executable's folder without a trailing
       ' backslash, hence the leading "\" when the file name is appended.
-      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf("\"))
+      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
       ' Only whether appsettings.cfg exists is read here; its contents are not.
       Dim cool As [Boolean] = File.Exists(FullPath & "\appsettings.cfg")
       CheckBox1.Checked = cool
@@ -367,7 +367,7 @@ Partial Public Class OptionsForm
       Dim aa As [Assembly] = [Assembly].GetExecutingAssembly()
 
 
-      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf("\"))
+      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
       ' The box maps to the presence of appsettings.cfg. Creating it overwrites any existing file.
       ' File.Delete does not throw when the file is already absent.
       If CheckBox1.Checked = True Then

@@ -46,7 +46,7 @@ Public Class OtherXRef
 
     Private Function RefreshTopics() As Integer
         Dim rectot As Integer = 0
-        Dim dr As OleDbDataReader
+        Dim dr
         CBTopics.Items.Clear()
 
         dr = appdata.GetReader("select topic, [default] from Topics")
@@ -75,7 +75,7 @@ Public Class OtherXRef
         If ret = Windows.Forms.DialogResult.OK Then
 
             Dim newn As String = vform.NewTopic.Trim
-            Dim chkdr As OleDbDataReader
+            Dim chkdr
             ' Doubling quotes keeps an apostrophe inside the SQL literal. Lord's Day becomes
             ' 'Lord''s Day'.
             chkdr = appdata.GetReader("select * from Topics where topic = '" + newn.Replace("'", "''") + "'")

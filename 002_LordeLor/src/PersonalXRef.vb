@@ -40,7 +40,7 @@ Public Class PersonalXRef
         If tmpcount > 0 Then
 
             If starttopic <> "" Then
-                Dim tmprdr As OleDb.OleDbDataReader
+                Dim tmprdr
                 Dim IsDefault As Boolean
                 Dim tmpname As String
 
@@ -97,7 +97,7 @@ Public Class PersonalXRef
 
     Private Function RefreshTopics() As Integer
         Dim tmpcount As Integer = 0
-        Dim tmprdr As OleDb.OleDbDataReader
+        Dim tmprdr
 
         CBTopics.Items.Clear()
 
@@ -150,7 +150,7 @@ Public Class PersonalXRef
 
     End Sub
     Private Sub CBTopics_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBTopics.SelectedIndexChanged
-        Dim tmprdr As OleDb.OleDbDataReader
+        Dim tmprdr
         Dim sysdata As SysDB
         Dim txt As String
         Dim topicname As String
@@ -245,7 +245,7 @@ Public Class PersonalXRef
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim tmprdr As OleDb.OleDbDataReader
+        Dim tmprdr
         Dim topicname As String
         Dim tmptopicid As Integer = -1
         Dim rc As DialogResult
@@ -292,7 +292,7 @@ Public Class PersonalXRef
         rc = tmpaddtopic.ShowDialog(Me)
 
         If rc = DialogResult.OK Then
-            Dim tmpTopic As OleDb.OleDbDataReader
+            Dim tmpTopic
             Dim safename As String = tmpaddtopic.NewTopic.Trim.Replace("'", "''")
 
             tmpTopic = appdata.GetReader("select * from Topics where topic = '" + safename + "'")
@@ -555,7 +555,7 @@ Public Class PersonalXRef
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         Dim msg As String
         Dim rc As DialogResult
-        Dim reader As OleDb.OleDbDataReader
+        Dim reader
 
         Select Case LBVerses.SelectedIndices.Count
             Case 0

@@ -90,7 +90,7 @@ Public Class ReferenceScans
                _rf.FileName.EndsWith(".bmp") Or _
                _rf.FileName.EndsWith(".jpg") Or _
                _rf.FileName.EndsWith(".gif") Then
-                SizeBox(Image.FromFile(_apppath & "\referencestudy\" & _rf.FileName))
+                SizeBox(Image.FromFile(IO.Path.Combine(IO.Path.Combine(_apppath, "referencestudy"), _rf.FileName)))
             Else
                 SizeBox(My.Resources.attach)
             End If
@@ -165,7 +165,7 @@ Public Class ReferenceScans
                         If _cfile = "" Then
                             ' A description with characters not allowed in file names makes the
                             ' save throw, which the error form below reports.
-                            _cfile = IO.Path.GetTempPath & "\" & Me.TextBox1.Text.Trim & ".png"
+                            _cfile = IO.Path.Combine(IO.Path.GetTempPath, Me.TextBox1.Text.Trim & ".png")
                             Me.PictureBox1.Image.Save(_cfile, Imaging.ImageFormat.Png)
 
                         End If

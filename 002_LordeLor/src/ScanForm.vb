@@ -67,7 +67,7 @@ Public Class ScanForm
                             End If
                             ' Image attachments are always stored as PNG, whatever their source
                             ' format; Load relies on this extension to tell images from documents.
-                            PictureBox1.Image.Save(WorkingFolder & "\attachments\" & fn)
+                            PictureBox1.Image.Save(IO.Path.Combine(IO.Path.Combine(WorkingFolder, "attachments"), fn))
 
                             ' Quotes are doubled to keep the text inside the SQL literal; #
                             ' delimits an Access date literal.
@@ -78,7 +78,7 @@ Public Class ScanForm
                             db.ReOpen()
                             ' The new row is read back by its file name to get the counter id.
                             SQL = "select * from abScans where filename = '" & fn & "'"
-                            Dim dr As OleDb.OleDbDataReader = db.GetReader(SQL)
+                            Dim dr = db.GetReader(SQL)
                             dr.Read()
                             ' Callers read si after the dialog returns OK.
                             si = New ScannedImage(Convert.ToInt32(dr("id")), dr("descr").ToString, dr("filename").ToString, Convert.ToDateTime(dr("datestamp")), dr("type").ToString)
@@ -99,7 +99,7 @@ Public Class ScanForm
                             db.Execute(SQL)
                             db.ReOpen()
                             SQL = "select * from abScans where filename = '" & fn & "'"
-                            Dim dr As OleDb.OleDbDataReader = db.GetReader(SQL)
+                            Dim dr = db.GetReader(SQL)
                             dr.Read()
                             si = New ScannedImage(Convert.ToInt32(dr("id")), dr("descr").ToString, dr("filename").ToString, Convert.ToDateTime(dr("datestamp")), dr("type").ToString)
                             dr.Close()
@@ -141,7 +141,7 @@ Public Class ScanForm
             Button1.Text = "OK"
             TextBox1.Text = si.Description
             If si.FileName.EndsWith(".png") Then
-                SizeBox(Image.FromFile(WorkingFolder & "\attachments\" & si.FileName))
+                SizeBox(Image.FromFile(IO.Path.Combine(IO.Path.Combine(WorkingFolder, "attachments"), si.FileName)))
             Else
                 SizeBox(My.Resources.attach)
             End If
@@ -286,7 +286,7 @@ Public Class ScanForm
         ' Counter is the Access autonumber type.
         If TableExists("abScans") = False Then
             db.Execute("create table [abScans] ([id] counter constraint pk_id primary key, [descr] text(255), [filename] text(255), [datestamp] datetime, [type] text(25))")
-            Directory.CreateDirectory(Path.GetDirectoryName(Application.ExecutablePath) & "\attachments")
+            Directory.CreateDirectory(WorkingFolder & "\attachments")
         End If
     End Sub
 

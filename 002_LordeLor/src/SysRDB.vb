@@ -17,7 +17,7 @@ Public Class SysRDB
             'have to find converge path
             m_path = m_settings.ConvergeFolder
         Else
-            m_path = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
+            m_path = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         End If
 
         cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & m_path & "\data.rdb;" & _
@@ -62,7 +62,7 @@ Public Class SysRDB
         End Try
     End Function
 
-    Public Sub Execute(ByVal sql As String)
+    Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
         ' Nothing also compares equal to "" here, so both are skipped silently.
         If sql = "" Then Exit Sub
         Try
@@ -74,6 +74,9 @@ Public Class SysRDB
             cn2.Open()
 
             Dim cmd As New OleDbCommand(sql, cn2)
+            For Each v As Object In values
+                cmd.Parameters.AddWithValue("?", v)
+            Next
             cmd.ExecuteNonQuery()
 
             cn2.Close()

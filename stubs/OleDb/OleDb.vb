@@ -248,7 +248,7 @@ Namespace Global.System.Data.OleDb
     ''' </summary>
     Friend Module JetSql
         Private ReadOnly TopN As New Regex("^\s*select\s+top\s+(\d+)\s+", RegexOptions.IgnoreCase)
-        Private ReadOnly Types As New Regex("\b(counter|text\s*\(\s*\d+\s*\)|text|memo|yesno|oleobject)\b", RegexOptions.IgnoreCase)
+        Private ReadOnly Types As New Regex("\b(counter|text\s*\(\s*\d+\s*\)|text|memo|yesno|oleobject)(?!\w)", RegexOptions.IgnoreCase)
         Private ReadOnly Markers As New Regex("\?|@\w+|#[^#]*#")
 
         Function Translate(ByVal sql As String, ByVal marker As Func(Of String, String)) As String

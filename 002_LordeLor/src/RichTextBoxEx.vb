@@ -1,0 +1,708 @@
+Imports System.Drawing.Printing
+Imports System.Reflection
+
+''' <summary>
+''' A RichTextBox with the calls the program makes beyond the standard ones: update brackets,
+''' padding, links, style switches, highlights and printing. Mono has no rich edit messages, so
+''' each is built from the control's own members, and highlights from Mono's text document
+''' (MonoText below).
+''' </summary>
+Public Class RichTextBoxEx
+    Inherits RichTextBox
+
+    Private m_updates As Integer
+    Private m_links As New List(Of LinkRange)
+    Private m_linkCursor As Boolean
+    Private m_savedCursor As Cursor
+    Private m_runs As List(Of TextRun)
+    Private m_runsText As String
+    Private m_highlighted As Boolean
+
+    ''' <summary>
+    ''' A stretch of text marked as a link, with the text it held when marked.
+    ''' </summary>
+    Private Structure LinkRange
+        Public Start As Integer
+        Public Length As Integer
+        Public Text As String
+    End Structure
+
+    ''' <summary>
+    ''' A stretch of text in one font, colour and highlight.
+    ''' </summary>
+    Private Class TextRun
+        Public Start As Integer
+        Public Length As Integer
+        Public Font As Font
+        Public Color As Color
+        Public BackColor As Color
+    End Class
+
+    ''' <summary>
+    ''' A part of a printed line: one run's share of a word or of the space between words.
+    ''' </summary>
+    Private Class Piece
+        Public Start As Integer
+        Public Length As Integer
+        Public Run As TextRun
+        Public X As Single
+        Public Width As Single
+        Public Blank As Boolean
+    End Class
+
+#Region " Updates and padding "
+
+    ''' <summary>
+    ''' Opens a batch of changes. Mono cannot hold back the drawing of a text box, so this only
+    ''' counts; the EndUpdate that closes the outermost batch repaints.
+    ''' </summary>
+    Public Sub BeginUpdate()
+        m_updates += 1
+    End Sub
+
+    Public Sub EndUpdate()
+        If m_updates > 0 Then m_updates -= 1
+        If m_updates = 0 Then Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a margin of this many pixels around the text. It is kept in Padding, which
+    ''' Mono's text box does not use in its layout, so there the margin does not show.
+    ''' </summary>
+    Public Sub SetPadding(ByVal pixels As Integer)
+        Padding = New Padding(pixels)
+    End Sub
+
+#End Region
+
+#Region " Links "
+
+    ''' <summary>
+    ''' Makes the selected text a link, or no longer one. A click on a link raises LinkClicked
+    ''' with the link's text. A link lasts while its text stays where it was.
+    ''' </summary>
+    Public Sub SetSelectionLink(ByVal link As Boolean)
+        Dim start As Integer = SelectionStart
+        Dim linkText As String = SelectedText
+        m_links.RemoveAll(Function(r) r.Start < start + linkText.Length AndAlso start < r.Start + r.Length)
+        If link AndAlso linkText.Length > 0 Then
+            m_links.Add(New LinkRange With {.Start = start, .Length = linkText.Length, .Text = linkText})
+        End If
+    End Sub
+
+    Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+        ' The base constructor can raise this before the fields are set.
+        If m_links IsNot Nothing AndAlso m_links.Count > 0 Then
+            Dim current As String = Text
+            m_links.RemoveAll(Function(r) Not LinkHolds(r, current))
+        End If
+        MyBase.OnTextChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
+        ' A drag that selected text is not a click on a link.
+        If e.Button = MouseButtons.Left AndAlso SelectionLength = 0 Then
+            Dim link As String = LinkAt(e.Location)
+            If link IsNot Nothing Then OnLinkClicked(New LinkClickedEventArgs(link))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the hand over a link, as Windows does.
+    ''' </summary>
+    Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        If m_links.Count = 0 AndAlso Not m_linkCursor Then Return
+        Dim overLink As Boolean = e.Button = MouseButtons.None AndAlso LinkAt(e.Location) IsNot Nothing
+        If overLink AndAlso Not m_linkCursor Then
+            m_savedCursor = Cursor
+            Cursor = Cursors.Hand
+            m_linkCursor = True
+        ElseIf Not overLink AndAlso m_linkCursor Then
+            Cursor = m_savedCursor
+            m_linkCursor = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The text of the link under the point, or Nothing.
+    ''' </summary>
+    Private Function LinkAt(ByVal pt As Point) As String
+        If m_links.Count = 0 OrElse TextLength = 0 Then Return Nothing
+        Dim i As Integer = GetCharIndexFromPosition(pt)
+        ' The nearest character can lie beside the point, as past the end of a line.
+        Dim left As Point = GetPositionFromCharIndex(i)
+        Dim right As Integer = left.X + Font.Height
+        If i + 1 < TextLength Then
+            Dim nextChar As Point = GetPositionFromCharIndex(i + 1)
+            If nextChar.Y = left.Y Then right = nextChar.X
+        End If
+        If pt.X < left.X - 1 OrElse pt.X > right + 1 Then Return Nothing
+
+        Dim current As String = Text
+        For Each r As LinkRange In m_links
+            If i >= r.Start AndAlso i < r.Start + r.Length AndAlso LinkHolds(r, current) Then Return r.Text
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function LinkHolds(ByVal r As LinkRange, ByVal current As String) As Boolean
+        Return r.Start + r.Length <= current.Length AndAlso String.CompareOrdinal(current, r.Start, r.Text, 0, r.Length) = 0
+    End Function
+
+#End Region
+
+#Region " Styles and highlights "
+
+    Public Sub SetSelectionBold(ByVal bold As Boolean)
+        SetSelectionStyle(FontStyle.Bold, bold)
+    End Sub
+
+    Public Sub SetSelectionItalic(ByVal italic As Boolean)
+        SetSelectionStyle(FontStyle.Italic, italic)
+    End Sub
+
+    Public Sub SetSelectionUnderlined(ByVal underlined As Boolean)
+        SetSelectionStyle(FontStyle.Underline, underlined)
+    End Sub
+
+    ''' <summary>
+    ''' Removes the highlight from the selected text.
+    ''' </summary>
+    Public Sub ClearBackColor()
+        SelectionBackColor = Color.Empty
+    End Sub
+
+    ''' <summary>
+    ''' The highlight of the selected text. Mono's RichTextBox keeps this value in one field and
+    ''' never colours the text, though its document draws a back colour for each run; under Mono
+    ''' this property sets and reads that run colour. Color.Empty means no highlight; reading
+    ''' unhighlighted text gives BackColor, as on Windows.
+    ''' </summary>
+    Public Shadows Property SelectionBackColor() As Color
+        Get
+            If MonoText.Available Then
+                Dim runs As List(Of TextRun) = ReadRuns()
+                If runs.Count = 0 Then Return BackColor
+                Dim c As Color = RunAt(runs, Math.Min(SelectionStart, TextLength - 1)).BackColor
+                If c.IsEmpty Then Return BackColor
+                Return c
+            End If
+            Return MyBase.SelectionBackColor
+        End Get
+        Set(ByVal value As Color)
+            If MonoText.Available Then
+                Dim stretch As New TextRun With {.Start = SelectionStart, .Length = SelectedLength(), .BackColor = value}
+                MonoText.SetHighlights(Me, New List(Of TextRun) From {stretch})
+                If Not value.IsEmpty Then m_highlighted = True
+            Else
+                If value.IsEmpty Then value = BackColor
+                MyBase.SelectionBackColor = value
+            End If
+        End Set
+    End Property
+
+    Public Shadows Property SelectionFont() As Font
+        Get
+            Return MyBase.SelectionFont
+        End Get
+        Set(ByVal value As Font)
+            KeepHighlights(Sub() SetBaseFont(value))
+        End Set
+    End Property
+
+    Public Shadows Property SelectionColor() As Color
+        Get
+            Return MyBase.SelectionColor
+        End Get
+        Set(ByVal value As Color)
+            KeepHighlights(Sub() SetBaseColor(value))
+        End Set
+    End Property
+
+    Public Shadows Property SelectionAlignment() As HorizontalAlignment
+        Get
+            Return MyBase.SelectionAlignment
+        End Get
+        Set(ByVal value As HorizontalAlignment)
+            KeepHighlights(Sub() SetBaseAlignment(value))
+        End Set
+    End Property
+
+    Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
+        KeepHighlights(Sub() BaseSizeChanged(e))
+    End Sub
+
+    ''' <summary>
+    ''' Makes a change after which Mono lays the text out again (a size, font, colour or
+    ''' alignment change), and as it does joins runs that differ only in highlight. The
+    ''' highlights are read before and put back after; a box that never had one skips this.
+    ''' Typing can still join them.
+    ''' </summary>
+    Private Sub KeepHighlights(ByVal change As Action)
+        Dim highlights As List(Of TextRun) = Nothing
+        If m_highlighted AndAlso MonoText.Available Then
+            highlights = MonoText.ReadRuns(Me)
+            If highlights IsNot Nothing Then highlights = highlights.FindAll(Function(r) Not r.BackColor.IsEmpty)
+            m_highlighted = highlights IsNot Nothing AndAlso highlights.Count > 0
+        End If
+        change()
+        If m_highlighted Then
+            highlights.Insert(0, New TextRun With {.Start = 0, .Length = TextLength, .BackColor = Color.Empty})
+            MonoText.SetHighlights(Me, highlights)
+        End If
+    End Sub
+
+    Private Sub SetBaseFont(ByVal value As Font)
+        MyBase.SelectionFont = value
+    End Sub
+
+    Private Sub SetBaseColor(ByVal value As Color)
+        MyBase.SelectionColor = value
+    End Sub
+
+    Private Sub SetBaseAlignment(ByVal value As HorizontalAlignment)
+        MyBase.SelectionAlignment = value
+    End Sub
+
+    Private Sub BaseSizeChanged(ByVal e As EventArgs)
+        MyBase.OnSizeChanged(e)
+    End Sub
+
+    ''' <summary>
+    ''' Turns one font style on or off across the selection, keeping each run's own font.
+    ''' </summary>
+    Private Sub SetSelectionStyle(ByVal style As FontStyle, ByVal turnOn As Boolean)
+        KeepHighlights(Sub() ApplyStyle(style, turnOn))
+    End Sub
+
+    Private Sub ApplyStyle(ByVal style As FontStyle, ByVal turnOn As Boolean)
+        Dim start As Integer = SelectionStart
+        Dim length As Integer = SelectedLength()
+        If length = 0 Then
+            Dim f As Font = If(MyBase.SelectionFont, Font)
+            MyBase.SelectionFont = New Font(f, Restyle(f.Style, style, turnOn))
+            Return
+        End If
+        Dim runs As List(Of TextRun) = ReadRuns()
+        ' Mono's SelectionFont also changes the character after a selection that ends at the end
+        ' of a shown line. Going forward, each run mends the one before it; the character after
+        ' the selection is mended last.
+        For Each run As TextRun In runs
+            Dim a As Integer = Math.Max(run.Start, start)
+            Dim b As Integer = Math.Min(run.Start + run.Length, start + length)
+            If a < b Then
+                Me.Select(a, b - a)
+                MyBase.SelectionFont = New Font(run.Font, Restyle(run.Font.Style, style, turnOn))
+            End If
+        Next
+        If start + length < TextLength Then
+            Me.Select(start + length, 1)
+            MyBase.SelectionFont = RunAt(runs, start + length).Font
+        End If
+        Me.Select(start, length)
+    End Sub
+
+    ''' <summary>
+    ''' The length of the selection. Mono's SelectionLength counts one more when the selection
+    ''' ends at the end of a wrapped line; the selected text has the true length.
+    ''' </summary>
+    Private Function SelectedLength() As Integer
+        If MonoText.Available Then Return SelectedText.Length
+        Return SelectionLength
+    End Function
+
+    Private Shared Function Restyle(ByVal current As FontStyle, ByVal style As FontStyle, ByVal turnOn As Boolean) As FontStyle
+        If turnOn Then Return current Or style
+        Return current And Not style
+    End Function
+
+    ''' <summary>
+    ''' The whole text as runs of one font, colour and highlight: under Mono straight from its
+    ''' document, otherwise character by character through the selection.
+    ''' </summary>
+    Private Function ReadRuns() As List(Of TextRun)
+        If MonoText.Available Then
+            Dim fromDocument As List(Of TextRun) = MonoText.ReadRuns(Me)
+            If fromDocument IsNot Nothing Then Return fromDocument
+        End If
+        Dim runs As New List(Of TextRun)
+        Dim selStart As Integer = SelectionStart
+        Dim selLength As Integer = SelectionLength
+        For i As Integer = 0 To TextLength - 1
+            Me.Select(i, 1)
+            Dim back As Color = MyBase.SelectionBackColor
+            If back.ToArgb() = BackColor.ToArgb() Then back = Color.Empty
+            AddRun(runs, i, 1, If(SelectionFont, Font), SelectionColor, back)
+        Next
+        Me.Select(selStart, selLength)
+        Return runs
+    End Function
+
+    ''' <summary>
+    ''' Adds a stretch of text to the runs, joining it to the last run when it looks the same.
+    ''' </summary>
+    Private Shared Sub AddRun(ByVal runs As List(Of TextRun), ByVal start As Integer, ByVal length As Integer, ByVal f As Font, ByVal c As Color, ByVal back As Color)
+        If runs.Count > 0 Then
+            Dim last As TextRun = runs(runs.Count - 1)
+            If last.Start + last.Length = start AndAlso last.Font.Equals(f) AndAlso SameColor(last.Color, c) AndAlso SameColor(last.BackColor, back) Then
+                last.Length += length
+                Return
+            End If
+        End If
+        runs.Add(New TextRun With {.Start = start, .Length = length, .Font = f, .Color = c, .BackColor = back})
+    End Sub
+
+    Private Shared Function SameColor(ByVal a As Color, ByVal b As Color) As Boolean
+        Return a.IsEmpty = b.IsEmpty AndAlso a.ToArgb() = b.ToArgb()
+    End Function
+
+#End Region
+
+#Region " Printing "
+
+    ''' <summary>
+    ''' Lays the text from charFrom up to charTo onto the page inside e.MarginBounds: each run in
+    ''' its font, size, style and colour over its highlight, each paragraph in its alignment, lines
+    ''' wrapped at spaces. Returns the index of the first character that did not fit on the page,
+    ''' or charTo when all did; a page always takes at least one line. measureOnly works out the
+    ''' same without drawing. The runs are read on the first page (charFrom 0) and kept until
+    ''' FormatRangeDone or until the text changes.
+    ''' </summary>
+    Public Function FormatRange(ByVal measureOnly As Boolean, ByVal e As PrintPageEventArgs, ByVal charFrom As Integer, ByVal charTo As Integer) As Integer
+        charTo = Math.Min(charTo, TextLength)
+        If charFrom < 0 Then charFrom = 0
+        If charFrom >= charTo Then Return charTo
+
+        Dim selStart As Integer = SelectionStart
+        Dim selLength As Integer = SelectedLength()
+        Dim current As String = Text
+        Dim g As Graphics = e.Graphics
+        Dim area As Rectangle = e.MarginBounds
+        Dim fmt As StringFormat = CType(StringFormat.GenericTypographic.Clone(), StringFormat)
+        fmt.FormatFlags = fmt.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
+        Dim brushes As New Dictionary(Of Integer, SolidBrush)
+        Dim pos As Integer = charFrom
+        Try
+            If m_runs Is Nothing OrElse charFrom = 0 OrElse Not String.Equals(m_runsText, current) Then
+                m_runs = ReadRuns()
+                m_runsText = current
+            End If
+
+            Dim y As Single = area.Top
+            Dim firstLine As Boolean = True
+            Dim paraStart As Integer = -1
+            Dim align As HorizontalAlignment = HorizontalAlignment.Left
+            While pos < charTo
+                Dim nextPos As Integer
+                Dim pieces As List(Of Piece) = LayoutLine(g, fmt, current, pos, charTo, area.Width, nextPos)
+
+                Dim ascent As Single = 0
+                Dim descent As Single = 0
+                Dim lineWidth As Single = 0
+                For Each p As Piece In pieces
+                    Dim h As Single = p.Run.Font.GetHeight(g)
+                    Dim a As Single = FontAscent(p.Run.Font, h)
+                    ascent = Math.Max(ascent, a)
+                    descent = Math.Max(descent, h - a)
+                    If Not p.Blank Then lineWidth = p.X + p.Width
+                Next
+                Dim lineHeight As Single = ascent + descent
+                If Not firstLine AndAlso y + lineHeight > area.Bottom Then Exit While
+
+                If Not measureOnly Then
+                    Dim lineParaStart As Integer = current.LastIndexOf(ControlChars.Lf, Math.Max(pos - 1, 0)) + 1
+                    If pos = 0 Then lineParaStart = 0
+                    If lineParaStart <> paraStart Then
+                        paraStart = lineParaStart
+                        Me.Select(paraStart, 0)
+                        align = SelectionAlignment
+                    End If
+                    Dim offset As Single = 0
+                    If align = HorizontalAlignment.Center Then offset = Math.Max(0, (area.Width - lineWidth) / 2)
+                    If align = HorizontalAlignment.Right Then offset = Math.Max(0, area.Width - lineWidth)
+                    For Each p As Piece In pieces
+                        Dim x As Single = area.Left + offset + p.X
+                        Dim back As Color = p.Run.BackColor
+                        If Not back.IsEmpty AndAlso back.A > 0 AndAlso back.ToArgb() <> BackColor.ToArgb() Then
+                            g.FillRectangle(BrushFor(brushes, back), x, y, p.Width, lineHeight)
+                        End If
+                        If Not p.Blank Then
+                            Dim fore As Color = p.Run.Color
+                            If fore.IsEmpty Then fore = ForeColor
+                            Dim h As Single = p.Run.Font.GetHeight(g)
+                            g.DrawString(current.Substring(p.Start, p.Length), p.Run.Font, BrushFor(brushes, fore), x, y + ascent - FontAscent(p.Run.Font, h), fmt)
+                        End If
+                    Next
+                End If
+
+                y += lineHeight
+                pos = nextPos
+                firstLine = False
+            End While
+        Finally
+            For Each b As SolidBrush In brushes.Values
+                b.Dispose()
+            Next
+            fmt.Dispose()
+            Me.Select(selStart, selLength)
+        End Try
+        Return pos
+    End Function
+
+    ''' <summary>
+    ''' Forgets the runs that FormatRange read.
+    ''' </summary>
+    Public Sub FormatRangeDone()
+        m_runs = Nothing
+        m_runsText = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Fills one printed line from start: words and the spaces after them while they fit in
+    ''' width, a line feed ending the line. A word too wide for a line of its own is cut where it
+    ''' stops fitting. nextPos gets the first character of the next line.
+    ''' </summary>
+    Private Function LayoutLine(ByVal g As Graphics, ByVal fmt As StringFormat, ByVal text As String, ByVal start As Integer, ByVal limit As Integer, ByVal width As Single, ByRef nextPos As Integer) As List(Of Piece)
+        Dim pieces As New List(Of Piece)
+        Dim x As Single = 0
+        Dim hasWord As Boolean = False
+        Dim i As Integer = start
+        While i < limit
+            If text(i) = ControlChars.Lf Then
+                ' Kept with no width so that an empty line still has a height.
+                pieces.Add(New Piece With {.Start = i, .Length = 1, .Run = RunAt(m_runs, i), .X = x, .Blank = True})
+                i += 1
+                Exit While
+            End If
+            Dim blank As Boolean = IsBlank(text(i))
+            Dim j As Integer = i
+            While j < limit AndAlso text(j) <> ControlChars.Lf AndAlso IsBlank(text(j)) = blank
+                j += 1
+            End While
+            Dim parts As List(Of Piece) = Measure(g, fmt, text, i, j, x, blank)
+            Dim w As Single = WidthOf(parts, x)
+            If blank OrElse x + w <= width Then
+                pieces.AddRange(parts)
+                x += w
+                If Not blank Then hasWord = True
+                i = j
+            ElseIf Not hasWord Then
+                Dim k As Integer = i + 1
+                While k < j AndAlso x + WidthOf(Measure(g, fmt, text, i, k + 1, x, False), x) <= width
+                    k += 1
+                End While
+                pieces.AddRange(Measure(g, fmt, text, i, k, x, False))
+                i = k
+                Exit While
+            Else
+                Exit While
+            End If
+        End While
+        nextPos = i
+        Return pieces
+    End Function
+
+    ''' <summary>
+    ''' The pieces of text from i up to j, one for each run they touch, placed from x on.
+    ''' </summary>
+    Private Function Measure(ByVal g As Graphics, ByVal fmt As StringFormat, ByVal text As String, ByVal i As Integer, ByVal j As Integer, ByVal x As Single, ByVal blank As Boolean) As List(Of Piece)
+        Dim parts As New List(Of Piece)
+        Dim k As Integer = i
+        While k < j
+            Dim run As TextRun = RunAt(m_runs, k)
+            Dim e As Integer = Math.Min(j, run.Start + run.Length)
+            Dim s As String = text.Substring(k, e - k).Replace(ControlChars.Tab, "    ").Replace(ControlChars.Cr, "")
+            Dim w As Single = 0
+            If s.Length > 0 Then w = g.MeasureString(s, run.Font, PointF.Empty, fmt).Width
+            parts.Add(New Piece With {.Start = k, .Length = e - k, .Run = run, .X = x, .Width = w, .Blank = blank})
+            x += w
+            k = e
+        End While
+        Return parts
+    End Function
+
+    Private Shared Function WidthOf(ByVal parts As List(Of Piece), ByVal x As Single) As Single
+        If parts.Count = 0 Then Return 0
+        Dim last As Piece = parts(parts.Count - 1)
+        Return last.X + last.Width - x
+    End Function
+
+    Private Shared Function IsBlank(ByVal c As Char) As Boolean
+        Return c = " "c OrElse c = ControlChars.Tab OrElse c = ControlChars.Cr
+    End Function
+
+    ''' <summary>
+    ''' The run holding character i.
+    ''' </summary>
+    Private Shared Function RunAt(ByVal runs As List(Of TextRun), ByVal i As Integer) As TextRun
+        Dim lo As Integer = 0
+        Dim hi As Integer = runs.Count - 1
+        While lo < hi
+            Dim m As Integer = (lo + hi + 1) \ 2
+            If runs(m).Start <= i Then lo = m Else hi = m - 1
+        End While
+        Return runs(lo)
+    End Function
+
+    ''' <summary>
+    ''' The part of a line's height above the baseline, for a font whose line height is height.
+    ''' </summary>
+    Private Shared Function FontAscent(ByVal f As Font, ByVal height As Single) As Single
+        Return height * f.FontFamily.GetCellAscent(f.Style) / f.FontFamily.GetLineSpacing(f.Style)
+    End Function
+
+    Private Shared Function BrushFor(ByVal brushes As Dictionary(Of Integer, SolidBrush), ByVal c As Color) As SolidBrush
+        Dim b As SolidBrush = Nothing
+        If Not brushes.TryGetValue(c.ToArgb(), b) Then
+            b = New SolidBrush(c)
+            brushes(c.ToArgb()) = b
+        End If
+        Return b
+    End Function
+
+#End Region
+
+    ''' <summary>
+    ''' Reaches the text document inside Mono's RichTextBox: its lines, and their tags (the runs of
+    ''' one format), whose back colour Mono draws but does not let the RichTextBox set. Available
+    ''' is False on other runtimes, or when Mono's internals differ from those found here.
+    ''' </summary>
+    Private NotInheritable Class MonoText
+
+        Private Shared ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Private Shared ReadOnly DocumentField As FieldInfo
+        Private Shared ReadOnly LineCount As PropertyInfo
+        Private Shared ReadOnly GetLine As MethodInfo
+        Private Shared ReadOnly LineText As FieldInfo
+        Private Shared ReadOnly LineTags As FieldInfo
+        Private Shared ReadOnly TagNext As FieldInfo
+        Private Shared ReadOnly TagStart As PropertyInfo
+        Private Shared ReadOnly TagLength As PropertyInfo
+        Private Shared ReadOnly TagFont As PropertyInfo
+        Private Shared ReadOnly TagColor As PropertyInfo
+        Private Shared ReadOnly TagBackColor As PropertyInfo
+        Private Shared ReadOnly FormatText As MethodInfo
+        Private Shared ReadOnly BackColorSpecified As Object
+        Public Shared ReadOnly Available As Boolean
+
+        Shared Sub New()
+            If Type.GetType("Mono.Runtime") Is Nothing Then Return
+            DocumentField = GetType(TextBoxBase).GetField("document", Flags)
+            If DocumentField Is Nothing Then Return
+            Dim documentType As Type = DocumentField.FieldType
+            LineCount = documentType.GetProperty("Lines", Flags)
+            GetLine = documentType.GetMethod("GetLine", Flags, Nothing, New Type() {GetType(Integer)}, Nothing)
+            If LineCount Is Nothing OrElse GetLine Is Nothing Then Return
+            Dim lineType As Type = GetLine.ReturnType
+            LineText = lineType.GetField("text", Flags)
+            LineTags = lineType.GetField("tags", Flags)
+            If LineText Is Nothing OrElse LineTags Is Nothing Then Return
+            Dim tagType As Type = LineTags.FieldType
+            TagNext = tagType.GetField("next", Flags)
+            TagStart = tagType.GetProperty("Start", Flags)
+            TagLength = tagType.GetProperty("Length", Flags)
+            TagFont = tagType.GetProperty("Font", Flags)
+            TagColor = tagType.GetProperty("Color", Flags)
+            TagBackColor = tagType.GetProperty("BackColor", Flags)
+            Dim specifiedType As Type = GetType(TextBoxBase).Assembly.GetType("System.Windows.Forms.FormatSpecified")
+            If TagNext Is Nothing OrElse TagStart Is Nothing OrElse TagLength Is Nothing OrElse TagFont Is Nothing OrElse
+               TagColor Is Nothing OrElse TagBackColor Is Nothing OrElse specifiedType Is Nothing Then Return
+            FormatText = tagType.GetMethod("FormatText", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, New Type() {lineType, GetType(Integer), GetType(Integer), GetType(Font), GetType(Color), GetType(Color), specifiedType}, Nothing)
+            If FormatText Is Nothing Then Return
+            BackColorSpecified = [Enum].Parse(specifiedType, "BackColor")
+            Available = True
+        End Sub
+
+        ''' <summary>
+        ''' Each line of the document (a shown line, wrapped or not) with the index of its first
+        ''' character; Nothing when the lines do not add up to the text.
+        ''' </summary>
+        Private Shared Function Lines(ByVal box As RichTextBox) As List(Of KeyValuePair(Of Object, Integer))
+            Dim doc As Object = DocumentField.GetValue(box)
+            Dim count As Integer = CInt(LineCount.GetValue(doc, Nothing))
+            Dim list As New List(Of KeyValuePair(Of Object, Integer))
+            Dim offset As Integer = 0
+            For n As Integer = 1 To count
+                Dim line As Object = GetLine.Invoke(doc, New Object() {n})
+                list.Add(New KeyValuePair(Of Object, Integer)(line, offset))
+                offset += CType(LineText.GetValue(line), System.Text.StringBuilder).Length
+            Next
+            If offset <> box.TextLength Then Return Nothing
+            Return list
+        End Function
+
+        ''' <summary>
+        ''' The runs of the whole text, read from the lines' tags; Nothing when the lines cannot be
+        ''' matched to the text.
+        ''' </summary>
+        Public Shared Function ReadRuns(ByVal box As RichTextBox) As List(Of TextRun)
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            If lineList Is Nothing Then Return Nothing
+            Dim runs As New List(Of TextRun)
+            For Each entry As KeyValuePair(Of Object, Integer) In lineList
+                Dim tag As Object = LineTags.GetValue(entry.Key)
+                While tag IsNot Nothing
+                    Dim length As Integer = CInt(TagLength.GetValue(tag, Nothing))
+                    If length > 0 Then
+                        ' Tag positions count from 1.
+                        Dim start As Integer = entry.Value + CInt(TagStart.GetValue(tag, Nothing)) - 1
+                        AddRun(runs, start, length, CType(TagFont.GetValue(tag, Nothing), Font), CType(TagColor.GetValue(tag, Nothing), Color), CType(TagBackColor.GetValue(tag, Nothing), Color))
+                    End If
+                    tag = TagNext.GetValue(tag)
+                End While
+            Next
+            Return runs
+        End Function
+
+        ''' <summary>
+        ''' Colours the background of each stretch with its BackColor (Color.Empty for none), one
+        ''' line at a time, through the tags' FormatText (positions from 1).
+        ''' </summary>
+        Public Shared Sub SetHighlights(ByVal box As RichTextBox, ByVal stretches As List(Of TextRun))
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            If lineList Is Nothing Then Return
+            For Each entry As KeyValuePair(Of Object, Integer) In lineList
+                Dim line As Object = entry.Key
+                Dim offset As Integer = entry.Value
+                Dim lineLength As Integer = CType(LineText.GetValue(line), System.Text.StringBuilder).Length
+                For Each r As TextRun In stretches
+                    Dim a As Integer = Math.Max(r.Start, offset)
+                    Dim b As Integer = Math.Min(r.Start + r.Length, offset + lineLength)
+                    If a < b Then
+                        FormatText.Invoke(Nothing, New Object() {line, a - offset + 1, b - a, Nothing, Color.Empty, r.BackColor, BackColorSpecified})
+                    End If
+                Next
+            Next
+            box.Invalidate()
+        End Sub
+
+    End Class
+
+End Class
+
+''' <summary>
+''' The notes editor's text box, and the text component that the spell checker works on. The
+''' three properties below are the spell checker's settings that Notes' designer gives it; they
+''' are kept here for the spell checker, and the box itself does not act on them.
+''' </summary>
+Public Class KeyotiRichTextBoxEx
+    Inherits RichTextBoxEx
+
+    ''' <summary>
+    ''' Whether the spell checker offers its own cut, copy and paste menu.
+    ''' </summary>
+    Public Property ShowCutCopyPasteContextMenu As Boolean = True
+
+    ''' <summary>
+    ''' How far below the text, in pixels, misspelt words are underlined.
+    ''' </summary>
+    Public Property UnderlineYOffset As Integer = 0
+
+    ''' <summary>
+    ''' Whether the spell checker's changes to the text can be undone.
+    ''' </summary>
+    Public Property UseUndoCompatibleTextAccess As Boolean = False
+
+End Class

@@ -251,7 +251,7 @@ Partial Public Class CopyPassage
                 & ";\red0\green128\blue0;\red255\green255\blue255;" _
                 & "\red255\green255\blue0;\red204\green255\blue153;" _
                 & "\red255\green189\blue227;\red203\green255\blue255;" _
-                & "\red0\green0\blue0;" & sbcolors & ";\red238\green232\blue170" & "}"
+                & "\red0\green0\blue0;" & sbcolors & ";\red238\green232\blue170;" & "}"
 
                 For Each Scripture In ssc
 

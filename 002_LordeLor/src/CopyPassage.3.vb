@@ -87,6 +87,10 @@ Partial Public Class CopyPassage
             Dispose()
         Else
             Try
+                If settings.ShowSplash Then
+                    ssplash = New Splash
+                    ssplash.ShowSplash()
+                End If
                 Dim isregistered As Boolean = False
                 Dim tickDay As Long
                 Dim tickNow As Date = DateTime.Now
@@ -405,6 +409,7 @@ Partial Public Class CopyPassage
                     checkupdates.Start()
                 End If
 
+                If ssplash IsNot Nothing Then ssplash.HideSplash()
             Catch ex As Exception
                 'add error form
                 If Process.GetProcessesByName("ABLaunch").Length > 0 Then

@@ -11,7 +11,9 @@ Public Class Splash
     End Sub
 
     Private Sub RunDialog()
-        Me.Show()
+        ' The splash thread runs its own message loop, which paints the window and carries out
+        ' HideSplash's Close.
+        Application.Run(Me)
     End Sub
 
     Private Sub DestroyDialog()

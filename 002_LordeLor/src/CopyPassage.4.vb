@@ -545,7 +545,7 @@ Partial Public Class CopyPassage
                 Highlighter("Green")
             Case -16925
                 Highlighter("Pink")
-            Case -6684673
+            Case -3407873
                 Highlighter("Blue")
             Case -1120086
                 Highlighter("Tan")

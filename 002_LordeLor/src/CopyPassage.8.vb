@@ -478,6 +478,7 @@ Partial Public Class CopyPassage
                         ' parts are written back from tt.
                         cc = dbh.GetHighlights(cId)
                         dbh.ClearHighlights(cId)
+                        tt.Clear()
 
                         For Each c In cc
                             ' The new span starts inside an existing one. If it also ends inside,

@@ -161,7 +161,7 @@ Partial Public Class OptionsForm
          Case Color.FromArgb(255, 255, 0).ToArgb : DefaultHighlight.SelectedIndex = 0
          Case Color.FromArgb(204, 255, 153).ToArgb : DefaultHighlight.SelectedIndex = 1
          Case Color.FromArgb(255, 189, 227).ToArgb : DefaultHighlight.SelectedIndex = 2
-         Case Color.FromArgb(153, 255, 255).ToArgb : DefaultHighlight.SelectedIndex = 3
+         Case Color.FromArgb(203, 255, 255).ToArgb : DefaultHighlight.SelectedIndex = 3
          Case Color.FromArgb(238, 232, 170).ToArgb : DefaultHighlight.SelectedIndex = 4
          Case Color.FromArgb(0).ToArgb : DefaultHighlight.SelectedIndex = 5
       End Select

@@ -675,11 +675,11 @@ Partial Public Class CopyPassage
 
         For Each SC In strInfo
             'select method using line that has selection
-            Me.BibleText.Select(DispText.GetBeginOfLineP(CInt(SC.Verse)), DispText.Item(CInt(CDbl(SC.Verse) - 1)).GetPlainFullScripture.Length + 1)
+            Me.BibleText.Select(DispText.GetBeginOfLineP(CInt(SC.Verse)), DispText.Item(CInt(CDbl(SC.Verse) - 1)).GetPlainFullScripture.Length)
 
             'get the selected rtf and find the start after the paragraph section
             RtfSpot = Me.BibleText.SelectedRtf
-            Ending = RtfSpot.IndexOf("\uc1\pard") + 9
+            Ending = RtfSpot.IndexOf("\pard") + 5
 
             'insert the rtf between the start of the paragrap spec and retext to the rich text
             RtfSpot = RtfSpot.Insert(Ending, strFormat)

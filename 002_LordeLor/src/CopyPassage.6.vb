@@ -41,11 +41,11 @@ Partial Public Class CopyPassage
 
         BibleText.BeginUpdate()
         For Each sc In sl
-            ' DispText items are zero-based, hence Verse - 1. The extra character takes in the
-            ' line break so the whole paragraph is rewritten.
-            BibleText.Select(DispText.GetBeginOfLineP(sc.Verse), DispText.Item(sc.Verse - 1).GetPlainFullScripture.Length + 1)
+            ' DispText items are zero-based, hence Verse - 1. The line break is left out of the
+            ' selection: Mono puts a paragraph mark set through SelectedRtf in the wrong place.
+            BibleText.Select(DispText.GetBeginOfLineP(sc.Verse), DispText.Item(sc.Verse - 1).GetPlainFullScripture.Length)
             UpdateString = BibleText.SelectedRtf
-            FromParagraph = UpdateString.IndexOf("\uc1\pard") + 9
+            FromParagraph = UpdateString.IndexOf("\pard") + 5
             UpdateString = UpdateString.Insert(FromParagraph, RTFCode)
             BibleText.SelectedRtf = UpdateString
         Next
@@ -79,9 +79,9 @@ Partial Public Class CopyPassage
 
             BibleText.BeginUpdate()
             For Each sc In sl
-                BibleText.Select(DispText.GetBeginOfLineP(sc.Verse), DispText.Item(sc.Verse - 1).GetPlainFullScripture.Length + 1)
+                BibleText.Select(DispText.GetBeginOfLineP(sc.Verse), DispText.Item(sc.Verse - 1).GetPlainFullScripture.Length)
                 UpdateString = BibleText.SelectedRtf
-                FromParagraph = UpdateString.IndexOf("\uc1\pard") + 9
+                FromParagraph = UpdateString.IndexOf("\pard") + 5
                 UpdateString = UpdateString.Insert(FromParagraph, RTFCode)
                 BibleText.SelectedRtf = UpdateString
             Next

@@ -269,9 +269,9 @@ Public Class PersonalXRef
                 appdata.Execute("delete from topicverses where topicid = " & tmptopicid)
                 appdata.Execute("delete from topics where topicid = " & tmptopicid)
                 CBTopics.Items.RemoveAt(itemindex)
-                ' After removal, the entry above is selected. Removing index 0 gives -1, which
-                ' leaves nothing selected.
-                itemindex -= 1
+                ' After removal, the entry above is selected, or the new first entry when the
+                ' first was removed; -1 only when none is left.
+                If itemindex > 0 Or CBTopics.Items.Count = 0 Then itemindex -= 1
                 CBTopics.SelectedIndex = itemindex
             End If
 

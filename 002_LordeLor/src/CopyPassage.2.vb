@@ -22,7 +22,7 @@ Partial Public Class CopyPassage
     Protected noaction As Boolean = False
     Public BibleList As New ArrayList
     Protected hasthefocus As Boolean = True
-    Protected m_vbCrLf As String = vbLf & vbCr
+    Protected m_vbCrLf As String = vbCr & vbLf
     Protected showcopygroup As Boolean = True
     Protected supported As Boolean = False
     Protected copyboxenter As Boolean = False

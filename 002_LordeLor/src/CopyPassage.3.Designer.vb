@@ -544,10 +544,8 @@ Partial Class CopyPassage
         '
         'MenuItem36
         '
-        Me.MenuItem36.Enabled = False
         Me.MenuItem36.Index = 3
         Me.MenuItem36.Text = "Copy &From"
-        Me.MenuItem36.Visible = False
         '
         'MenuItemCopySel
         '

@@ -374,6 +374,7 @@ Partial Public Class CopyPassage
             BibleList.Clear()
             CompareMenu.MenuItems.Clear()
             TopicMenu.MenuItems.Clear()
+            MenuItem36.MenuItems.Clear()
 
             For Each file As FileInfo In files
                 ' The short name is the file name up to its first dot, in upper case. For example,
@@ -385,6 +386,7 @@ Partial Public Class CopyPassage
                 'reads all the available versions for comparison (except the one currently being read)
                 If Not strVer.ToUpper = selDD.ShortName Then
                     CompareMenu.MenuItems.Add(bd.FullName, AddressOf CompareFunction_Click)
+                    MenuItem36.MenuItems.Add(bd.FullName, AddressOf CopyFromFunction_Click)
                 End If
             Next
 

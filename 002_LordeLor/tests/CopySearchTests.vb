@@ -35,6 +35,40 @@ Public Class CopySearchTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub CopySelectedTextFormattedVersesAnotherVersionAndTheWholeBook()
+        Dim cp As CopyPassage = MainWindow()
+        OnUi(Sub()
+                 Using d As New Dialogs()
+                     cp.CopyFormat.Text = "Reference Format"
+                     Copy(cp, "John 3:16-17")
+                     Clipboard.Clear()
+                     cp.MenuItemCopyVerse.PerformClick()
+                     Assert.StartsWith("(John 3:16 KJV) For God so loved the world", Clipboard.GetText())
+
+                     ' The context menu lists the other versions under Copy From as it opens.
+                     GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cp.BibleContext, {EventArgs.Empty})
+                     Dim start As Integer = cp.BibleText.Text.IndexOf("John 3:16 ")
+                     cp.BibleText.Select(start, cp.BibleText.Text.IndexOf("John 3:17 ") + 9 - start)
+                     cp.MenuItemCopySel.PerformClick()
+                     Assert.Equal("John 3:16 For God so loved the world, that he gave his only begotten Son, that whosoever believeth in him should not perish, but have everlasting life." & vbCrLf & "John 3:17", Clipboard.GetText())
+                     Assert.True(cp.MenuItem36.Visible And cp.MenuItem36.Enabled)
+                     Dim web As MenuItem = cp.MenuItem36.MenuItems.Cast(Of MenuItem).Single()
+                     Assert.Equal("World English Bible", web.Text)
+                     web.PerformClick()
+                     Assert.Equal("(John 3:16 WEB) For God so loved the world, that he gave his one and only Son, that whoever believes in him should not perish, but have eternal life." & vbCrLf & vbCrLf &
+                                  "(John 3:17 WEB) For God didn't send his Son into the world to judge the world, but that the world should be saved through him." & vbCrLf, Clipboard.GetText())
+
+                     ' Ctrl+W copies the book shown; the copy ends with one CR LF.
+                     cp.MenuItem50.PerformClick()
+                     Assert.StartsWith("(John 3:1 KJV) There was a man of the Pharisees", Clipboard.GetText())
+                     Assert.EndsWith("(John 3:36 KJV) He that believeth on the Son hath everlasting life: and he that believeth not the Son shall not see life; but the wrath of God abideth on him." & vbCrLf, Clipboard.GetText())
+                     Assert.Empty(d.Seen)
+                     cp.CopyFormat.Text = "Paragraph Format"
+                 End Using
+             End Sub)
+    End Sub
+
     Private Shared Sub Copy(ByVal cp As CopyPassage, ByVal reference As String)
         cp.CopyBox.Text = reference
         cp.CopyButton.PerformClick()

@@ -53,7 +53,7 @@ Public Class ActionAlert
         Dim target As Uri = LinkTarget(e.LinkText)
         If target Is Nothing Then Return
         Try
-            System.Diagnostics.Process.Start(target.AbsoluteUri)
+            System.Diagnostics.Process.Start("xdg-open", target.AbsoluteUri)
         Catch ex As Exception
             MessageBox.Show("Could not open " & target.AbsoluteUri, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try

@@ -29,8 +29,7 @@ Public Class AddressBook
     ''' </summary>
     Private m_hold As Boolean = False
     ''' <summary>
-    ''' Win32 list box message that returns the item nearest a client point. ContextMenu1_Popup uses
-    ''' it to select the row under the cursor on a right-click.
+    ''' Win32 list box message that returns the item nearest a client point.
     ''' </summary>
     Public Const LB_ITEMFROMPOINT = &H1A9
 
@@ -785,6 +784,7 @@ Public Class AddressBook
             End Try
         End If
 
+        myReader.Close()
         ' Reset after loading, because filling each field above raised TextChanged and marked the
         ' record as changed.
         m_changed = False
@@ -802,7 +802,7 @@ Public Class AddressBook
         Call SaveContact()
     End Sub
 
-    Private Sub ContactForm_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFirstName.TextChanged, cbSuffix.TextChanged, txtOtherPhone.TextChanged, txtLastName.TextChanged, txtJobTitle.TextChanged, cbTitle.TextChanged, txtMiddleName.TextChanged, txtHomePhone.TextChanged, txtHomeZip.TextChanged, txtHomeState.TextChanged, txtHomeCountry.TextChanged, txtHomeCity.TextChanged, txtHomeAddress.TextChanged, txtFax.TextChanged, txtEmail3.TextChanged, txtEmail2.TextChanged, txtEmail1.TextChanged, txtCompany.TextChanged, txtCellPhone.TextChanged, txtBizZip.TextChanged, txtBizState.TextChanged, txtBizPhone.TextChanged, txtBizCountry.TextChanged, txtBizCity.TextChanged, txtBizAddress.TextChanged, txtWebpage.TextChanged
+    Private Sub ContactForm_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFirstName.TextChanged, cbSuffix.TextChanged, txtOtherPhone.TextChanged, txtLastName.TextChanged, txtJobTitle.TextChanged, cbTitle.TextChanged, txtMiddleName.TextChanged, txtHomePhone.TextChanged, txtHomeZip.TextChanged, txtHomeState.TextChanged, txtHomeCountry.TextChanged, txtHomeCity.TextChanged, txtHomeAddress.TextChanged, txtFax.TextChanged, txtEmail3.TextChanged, txtEmail2.TextChanged, txtEmail1.TextChanged, txtCompany.TextChanged, txtCellPhone.TextChanged, txtBizZip.TextChanged, txtBizState.TextChanged, txtBizPhone.TextChanged, txtBizCountry.TextChanged, txtBizCity.TextChanged, txtBizAddress.TextChanged, txtWebpage.TextChanged, txtNotes.TextChanged
         Me.Button1.Enabled = True
         Me.Button2.Enabled = True
         m_changed = True
@@ -986,7 +986,11 @@ Public Class AddressBook
                 ci.Suffix = myreader.Item("suffix").ToString
                 ci.Company = myreader.Item("company").ToString
                 ci.JobTitle = myreader.Item("jobtitle").ToString
+                myreader.Close()
 
+                ' A pending edit is offered for saving while m_lastindex still names its contact.
+                ContactItems.SelectedIndex = -1
+                m_changed = False
                 Dim i As Integer = ContactItems.Items.Add(ci)
                 ' Selecting the new entry runs the selection handler, which loads its row into the
                 ' fields.
@@ -1037,22 +1041,14 @@ Public Class AddressBook
             Me.MenuItem9.Visible = True
         End If
 
-        ' The lines below pack the cursor position into one lParam, with X in the low 16 bits and
-        ' Y in the high 16 bits. For example, (10, 120) becomes 10 + 120 * 65536 = 7864330. The
-        ' reply holds the index of the nearest item in its low word. Its high word is 1 when the
-        ' point lies outside the list's client area, so any result of 65535 or more counts as no
-        ' item. Right-clicking empty space below the last row, but still inside the list, selects
-        ' that last row. Setting SelectedIndex runs the selection handler, so the save prompt can
-        ' appear before the menu shows.
+        ' The list gives the index of the item under the cursor, or -1 (no item). Setting
+        ' SelectedIndex runs the selection handler, so the save prompt can appear before the menu
+        ' shows.
         Dim p As Point
-        Dim l As Integer
 
         'Gets the location of the mouse
         p = ContactItems.PointToClient(MousePosition)
-        'Concatenates he x and y values to be passed to the SendMessage function
-        l = p.X + p.Y * 65536
-        'This will send a message to the listbox to determine the listitem by the coordinates passed
-        i = SendMessage(ContactItems.Handle, LB_ITEMFROMPOINT, 0, l)
+        i = ContactItems.IndexFromPoint(p)
         'We need to check for a out of range value
         If i >= 65535 Then i = -1
         'If there is a valid value found then set the index
@@ -1128,7 +1124,7 @@ Public Class AddressBook
             If mailto = "" Then
                 MessageBox.Show("There is no e-mail address on file for this contact.", "E-mail", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             Else
-                Process.Start("mailto:" & mailto)
+                Process.Start("xdg-open", "mailto:" & mailto)
             End If
         End If
     End Sub
@@ -1139,7 +1135,7 @@ Public Class AddressBook
             s = cbSendMail.Items(cbSendMail.SelectedIndex)
             ' An address must contain "@" after its first character. s is declared as Object, so
             ' IndexOf is resolved at run time.
-            If s.IndexOf("@") > 0 Then Process.Start("mailto:" & cbSendMail.Items(cbSendMail.SelectedIndex))
+            If s.IndexOf("@") > 0 Then Process.Start("xdg-open", "mailto:" & cbSendMail.Items(cbSendMail.SelectedIndex))
         End If
     End Sub
 
@@ -1220,6 +1216,9 @@ Public Class AddressBook
                             Dim myreader As System.Data.OleDb.OleDbDataReader = GetReader("select top 1 contactid from [" & m_addressbook & "] where firstname = '" & quoter(ci.FirstName) & "' and lastname = '" & quoter(ci.LastName) & "' order by contactid desc")
                             If myreader.Read Then
                                 ci.ContactID = Convert.ToInt32(myreader.Item("contactid"))
+                                myreader.Close()
+                                ContactItems.SelectedIndex = -1
+                                m_changed = False
                                 i = ContactItems.Items.Add(ci)
                                 ContactItems.SelectedIndex = i
                                 LoadForm()
@@ -1326,7 +1325,7 @@ Public Class AddressBook
     Public Sub GetOutlookContacts(ByVal entryid As String)
         Dim myApp As New Microsoft.Office.Interop.Outlook.Application
         Dim myNameSpace As Microsoft.Office.Interop.Outlook.NameSpace = myApp.GetNamespace("MAPI")
-        Dim TempFolder As String = Environment.GetEnvironmentVariable("TEMP")
+        Dim TempFolder As String = Path.GetTempPath()
         Dim folder As Microsoft.Office.Interop.Outlook.MAPIFolder = myNameSpace.GetFolderFromID(entryid)
         Dim contact As Microsoft.Office.Interop.Outlook.ContactItem
         For Each contact In folder.Items
@@ -1396,6 +1395,9 @@ Public Class AddressBook
                 Dim myreader As System.Data.OleDb.OleDbDataReader = GetReader("select top 1 contactid from [" & m_addressbook & "] where firstname = '" & quoter(ci.FirstName) & "' and lastname = '" & quoter(ci.LastName) & "' order by contactid desc")
                 If myreader.Read Then
                     ci.ContactID = Convert.ToInt32(myreader.Item("contactid"))
+                    myreader.Close()
+                    ContactItems.SelectedIndex = -1
+                    m_changed = False
                     i = ContactItems.Items.Add(ci)
                     ContactItems.SelectedIndex = i
                     LoadForm()

@@ -128,7 +128,7 @@ Public Class Attachments
             Exit Sub
         End If
         Try
-            Process.Start(file)
+            Process.Start("xdg-open", """" & file & """")
         Catch ex As Exception
             Dim ef As New ErrorForm(ex, file)
             ef.ShowDialog()

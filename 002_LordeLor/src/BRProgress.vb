@@ -381,6 +381,7 @@ Public Class BRProgress
                     End If
                 End If
                 'Cover for older versions
+                Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Northwind Works\LordeLor")
                 If File.Exists(pathtext & "\tasks.lst") Then File.Copy(pathtext & "\tasks.lst", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Northwind Works\LordeLor\tasks.lst", True)
 
                 'Added 2.0.0.xxxx

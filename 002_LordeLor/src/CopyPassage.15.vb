@@ -68,8 +68,8 @@ Partial Public Class CopyPassage
         For idx As Integer = names.GetLowerBound(0) To names.GetUpperBound(0)
             files = di.GetFiles(names(idx), SearchOption.AllDirectories)
             If files.Length > 0 Then
-                ' Opens the file with the program the shell associates with it.
-                Process.Start(files(0).FullName)
+                ' Opens the file with the program the desktop associates with it.
+                Process.Start("xdg-open", """" & files(0).FullName & """")
                 found = True
                 Exit For
             End If

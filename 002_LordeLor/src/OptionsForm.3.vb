@@ -387,8 +387,8 @@ Partial Public Class OptionsForm
       settings.WordsOfJesus = ColorWordsChrist.BackColor
       settings.SearchBoxFontSize = cbSearchBoxSize.Text
 
-      ' A disabled default version is saved as no default.
-      If DefaultVersion.Enabled = True Then
+      ' A disabled default version, or "(None)", is saved as no default.
+      If DefaultVersion.Enabled = True And DefaultVersion.SelectedIndex > 0 Then
          settings.DefaultVersion = DefaultVersion.Text
       Else
          settings.DefaultVersion = ""

@@ -117,16 +117,17 @@ Partial Public Class OptionsForm
             Dim txtbox As RichTextBoxEx
             Dim NewFont As Font = Nothing
 
-            ' Index 0, 1 and 2 map to the Notes, Journal and General folders. Each uses its own
-            ' face and size from settings, so it picks up changes made earlier in this window.
+            ' Index 1, 2 and 0 (Scripture Notes, Daily Journal Notes, Documents) map to the Notes,
+            ' Journal and General folders. Each uses its own face and size from settings, so it
+            ' picks up changes made earlier in this window.
             Select Case NotesTypeBox.SelectedIndex
-                Case 0
+                Case 1
                     docfolder = "Notes"
                     NewFont = New Font(settings.NScriptureFontFace, settings.NScriptureFontSize, FontStyle.Regular, GraphicsUnit.Point)
-                Case 1
+                Case 2
                     docfolder = "Journal"
                     NewFont = New Font(settings.NJournalFontFace, settings.NJournalFontSize, FontStyle.Regular, GraphicsUnit.Point)
-                Case 2
+                Case 0
                     docfolder = "General"
                     NewFont = New Font(settings.NGeneralFontFace, settings.NGeneralFontSize, FontStyle.Regular, GraphicsUnit.Point)
             End Select

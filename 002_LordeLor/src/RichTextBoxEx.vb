@@ -17,6 +17,7 @@ Public Class RichTextBoxEx
     Private m_runs As List(Of TextRun)
     Private m_runsText As String
     Private m_highlighted As Boolean
+    Private m_hidden As String = ""
 
     ''' <summary>
     ''' A stretch of text marked as a link, with the text it held when marked.
@@ -25,6 +26,7 @@ Public Class RichTextBoxEx
         Public Start As Integer
         Public Length As Integer
         Public Text As String
+        Public Hidden As String
     End Structure
 
     ''' <summary>
@@ -86,9 +88,24 @@ Public Class RichTextBoxEx
         Dim linkText As String = SelectedText
         m_links.RemoveAll(Function(r) r.Start < start + linkText.Length AndAlso start < r.Start + r.Length)
         If link AndAlso linkText.Length > 0 Then
-            m_links.Add(New LinkRange With {.Start = start, .Length = linkText.Length, .Text = linkText})
+            m_links.Add(New LinkRange With {.Start = start, .Length = linkText.Length, .Text = linkText, .Hidden = m_hidden})
         End If
     End Sub
+
+    ''' <summary>
+    ''' Mono's RTF reader drops hidden text (\v ... \v0). Under Mono the hidden text of the last RTF
+    ''' set here is kept, and the next link's click names it after the link's text, as on Windows.
+    ''' </summary>
+    Public Shadows Property SelectedRtf() As String
+        Get
+            Return MyBase.SelectedRtf
+        End Get
+        Set(ByVal value As String)
+            Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\\v (.*?)\\v0")
+            m_hidden = If(MonoText.Available AndAlso m.Success, m.Groups(1).Value, "")
+            MyBase.SelectedRtf = value
+        End Set
+    End Property
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
         ' The base constructor can raise this before the fields are set.
@@ -142,7 +159,7 @@ Public Class RichTextBoxEx
 
         Dim current As String = Text
         For Each r As LinkRange In m_links
-            If i >= r.Start AndAlso i < r.Start + r.Length AndAlso LinkHolds(r, current) Then Return r.Text
+            If i >= r.Start AndAlso i < r.Start + r.Length AndAlso LinkHolds(r, current) Then Return r.Text & r.Hidden
         Next
         Return Nothing
     End Function

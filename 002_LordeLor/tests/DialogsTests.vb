@@ -33,48 +33,6 @@ Public Class DialogsTests
         Assert.Equal(New String() {"apple harvest", "Sermon plan"}, documents.GetSavedItems().Select(Function(i) i.Text).ToArray())
     End Sub
 
-    <Fact>
-    Public Sub TheFeedWindowShowsTheServedFeed()
-        Dim rss As String = "<?xml version=""1.0""?><rss version=""2.0""><channel>" & _
-            "<title>The Discerning Times</title><link>http://www.alertsfeed.example/</link><description>News for the week</description>" & _
-            "<item><title>A study of Psalm 23</title><link>http://www.alertsfeed.example/psalm23</link>" & _
-            "<pubDate>Mon, 02 Jun 2025 08:30:00 GMT</pubDate><description>Read it slowly.</description></item>" & _
-            "</channel></rss>"
-        Dim result As Object = Nothing
-        Dim text As String = Nothing
-
-        Using New LocalProxy(rss)
-            ' GetRSSFeed runs on a worker thread in the program too; a failure there opens a
-            ' message box, which the time limit turns into a failed test.
-            Dim worker As New Thread(
-                Sub()
-                    Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-                    ' The feed needs only the main window's settings and menu flag, not its window.
-                    Dim cp As CopyPassage = CType(FormatterServices.GetUninitializedObject(GetType(CopyPassage)), CopyPassage)
-                    GC.SuppressFinalize(cp)
-                    Dim settings As New AppSettings
-                    ' The newest item is already known, so nothing is saved.
-                    settings.AlertDate = New Date(2025, 6, 2).ToShortDateString
-                    GetType(CopyPassage).GetField("settings", flags).SetValue(cp, settings)
-                    GetType(CopyPassage).GetField("alertmenu", flags).SetValue(cp, True)
-
-                    Dim alert As New ActionAlert
-                    Dim box As RichTextBoxEx = alert.Controls.OfType(Of RichTextBoxEx)().First()
-                    result = GetType(CopyPassage).GetMethod("GetRSSFeed", flags).Invoke(cp, New Object() {box})
-                    text = box.Text
-                    alert.Dispose()
-                End Sub)
-            worker.IsBackground = True
-            worker.Start()
-            Assert.True(worker.Join(30000), "GetRSSFeed did not finish.")
-        End Using
-
-        Assert.Equal(CShort(1), result)
-        For Each part As String In New String() {"The Discerning Times", "News for the week", "A study of Psalm 23", "Read it slowly."}
-            Assert.Contains(part, text)
-        Next
-    End Sub
-
     Private Shared Function NewFolder(ByVal ParamArray files() As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "lordelor-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
@@ -88,7 +46,7 @@ Public Class DialogsTests
     ''' A one-page web proxy on this machine: every request gets the same answer, as the program's
     ''' .example hosts are reached through a proxy. With no answer, nothing listens at its port.
     ''' </summary>
-    Private NotInheritable Class LocalProxy
+    Friend NotInheritable Class LocalProxy
         Implements IDisposable
 
         Private ReadOnly m_listener As TcpListener

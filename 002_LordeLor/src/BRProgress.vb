@@ -251,7 +251,7 @@ Public Class BRProgress
 
         ' The result is OK even when the path is missing or the run was cancelled. Callers must
         ' read pathexists and cancelled to tell these cases apart.
-        Me.DialogResult = DialogResult.OK
+        Me.Invoke(New MethodInvoker(Sub() Me.DialogResult = DialogResult.OK))
 
     End Sub
 
@@ -407,7 +407,7 @@ Public Class BRProgress
                             MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             pathexists = False
         End If
-        Me.DialogResult = DialogResult.OK
+        Me.Invoke(New MethodInvoker(Sub() Me.DialogResult = DialogResult.OK))
     End Sub
     Private Sub BRProgress_Activated(ByVal sender As Object, _
                                      ByVal e As System.EventArgs) _

@@ -784,7 +784,6 @@ Public Class AddressBook
             End Try
         End If
 
-        myReader.Close()
         ' Reset after loading, because filling each field above raised TextChanged and marked the
         ' record as changed.
         m_changed = False
@@ -986,7 +985,6 @@ Public Class AddressBook
                 ci.Suffix = myreader.Item("suffix").ToString
                 ci.Company = myreader.Item("company").ToString
                 ci.JobTitle = myreader.Item("jobtitle").ToString
-                myreader.Close()
 
                 ' A pending edit is offered for saving while m_lastindex still names its contact.
                 ContactItems.SelectedIndex = -1
@@ -1216,7 +1214,6 @@ Public Class AddressBook
                             Dim myreader As System.Data.OleDb.OleDbDataReader = GetReader("select top 1 contactid from [" & m_addressbook & "] where firstname = '" & quoter(ci.FirstName) & "' and lastname = '" & quoter(ci.LastName) & "' order by contactid desc")
                             If myreader.Read Then
                                 ci.ContactID = Convert.ToInt32(myreader.Item("contactid"))
-                                myreader.Close()
                                 ContactItems.SelectedIndex = -1
                                 m_changed = False
                                 i = ContactItems.Items.Add(ci)
@@ -1395,7 +1392,6 @@ Public Class AddressBook
                 Dim myreader As System.Data.OleDb.OleDbDataReader = GetReader("select top 1 contactid from [" & m_addressbook & "] where firstname = '" & quoter(ci.FirstName) & "' and lastname = '" & quoter(ci.LastName) & "' order by contactid desc")
                 If myreader.Read Then
                     ci.ContactID = Convert.ToInt32(myreader.Item("contactid"))
-                    myreader.Close()
                     ContactItems.SelectedIndex = -1
                     m_changed = False
                     i = ContactItems.Items.Add(ci)

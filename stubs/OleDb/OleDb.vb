@@ -160,7 +160,9 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Function ExecuteReader() As OleDbDataReader
-            Return New OleDbDataReader(Build().ExecuteReader())
+            Using cmd As SQLiteCommand = Build()
+                Return New OleDbDataReader(cmd.ExecuteReader())
+            End Using
         End Function
 
         Public Function ExecuteNonQuery() As Integer
@@ -188,43 +190,58 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
+    ''' <summary>
+    ''' Holds the rows of its query, read at once, so that an open reader keeps no lock on the file
+    ''' and the program's other connections can write while it is open, as with Jet.
+    ''' </summary>
     Public Class OleDbDataReader
         Implements IDisposable
 
-        Private m_r As SQLiteDataReader
+        Private m_names As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+        Private m_rows As New List(Of Object())
+        Private m_pos As Integer = -1
 
         Friend Sub New(ByVal r As SQLiteDataReader)
-            m_r = r
+            Using r
+                For i As Integer = r.FieldCount - 1 To 0 Step -1
+                    m_names(r.GetName(i)) = i
+                Next
+                While r.Read()
+                    Dim values(r.FieldCount - 1) As Object
+                    r.GetValues(values)
+                    m_rows.Add(values)
+                End While
+            End Using
         End Sub
 
         Public Function Read() As Boolean
-            Return m_r.Read()
+            m_pos += 1
+            Return m_pos < m_rows.Count
         End Function
 
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get
-                Return m_r(name)
+                If Not m_names.ContainsKey(name) Then Throw New IndexOutOfRangeException(name)
+                Return m_rows(m_pos)(m_names(name))
             End Get
         End Property
 
         Default Public ReadOnly Property Item(ByVal index As Integer) As Object
             Get
-                Return m_r(index)
+                Return m_rows(m_pos)(index)
             End Get
         End Property
 
         Public ReadOnly Property HasRows() As Boolean
             Get
-                Return m_r.HasRows
+                Return m_rows.Count > 0
             End Get
         End Property
 
         Public Sub Close()
-            m_r.Close()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            m_r.Dispose()
         End Sub
     End Class
 

@@ -203,15 +203,23 @@ Namespace Global.System.Data.OleDb
 
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get
-                Return m_r(name)
+                Return JetValue(m_r(name))
             End Get
         End Property
 
         Default Public ReadOnly Property Item(ByVal index As Integer) As Object
             Get
-                Return m_r(index)
+                Return JetValue(m_r(index))
             End Get
         End Property
+
+        ''' <summary>
+        ''' Jet's whole numbers (Long, counter) are 32-bit, where SQLite gives Int64.
+        ''' </summary>
+        Private Shared Function JetValue(ByVal value As Object) As Object
+            If TypeOf value Is Long AndAlso CLng(value) >= Integer.MinValue AndAlso CLng(value) <= Integer.MaxValue Then Return CInt(value)
+            Return value
+        End Function
 
         Public ReadOnly Property HasRows() As Boolean
             Get

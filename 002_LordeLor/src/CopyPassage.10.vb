@@ -148,9 +148,10 @@ Partial Public Class CopyPassage
             End If
             If settings.ScrollToTop = True Then
                 CurrentFunction = "ScrollToVerse(): 7"
-                ' EM_LINESCROLL scrolls by a line count with no horizontal scroll. Subtracting
-                ' LineScroll leaves that many lines showing above the found passage.
-                SendMessage(BibleText.Handle, EM_LINESCROLL, 0, BibleText.GetLineFromCharIndex(BibleText.Find(startVerse, RichTextBoxFinds.NoHighlight)) - (settings.LineScroll))
+                ' The caret is taken to the end and back, so the found line comes to the top.
+                ' Subtracting LineScroll leaves that many lines showing above the found passage.
+                BibleText.Select(BibleText.TextLength, 0) : BibleText.ScrollToCaret()
+                BibleText.Select(BibleText.GetFirstCharIndexFromLine(Math.Max(0, BibleText.GetLineFromCharIndex(BibleText.Find(startVerse, RichTextBoxFinds.NoHighlight)) - (settings.LineScroll))), 0) : BibleText.ScrollToCaret()
             Else
                 CurrentFunction = "ScrollToVerse(): 8"
                 BibleText.Select(BibleText.Find(startVerse, RichTextBoxFinds.NoHighlight), 0)

@@ -1331,7 +1331,7 @@ Partial Class CopyPassage
         Me.Menu = Me.MainMenu1
         Me.MinimumSize = New System.Drawing.Size(840, 587)
         Me.Name = "CopyPassage"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "LordeLor™ 1.9.1 — 1 Peter 1:13 — by Harbor Light Fellowship"
         Me.CopyGroup.ResumeLayout(False)
         Me.CopyGroup.PerformLayout()

@@ -237,9 +237,8 @@ Partial Public Class CopyPassage
 
                 Dim tmpcontrol As RichTextBoxEx
 
-                ' A list whose TextName equals CompareView in upper case is written to
-                ' CompareText.
-                If ssc.TextName = settings.CompareView.ToUpper Then
+                ' The compare version's list is written to CompareText.
+                If ssc Is tecC Then
                     tmpcontrol = CompareText
                 Else
                     tmpcontrol = control

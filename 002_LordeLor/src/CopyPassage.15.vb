@@ -140,14 +140,14 @@ Partial Public Class CopyPassage
                 ResetDefaultVersion()
             Case "Commentaries"
                 Me.LoadCommentaries()
-                If settings.Version < BibleVersion.Items.Count Then
+                If settings.Commentary < BibleVersion.Items.Count Then
                     BibleVersion.SelectedIndex = settings.Commentary
                 Else
                     BibleVersion.SelectedIndex = 0
                 End If
             Case "Books"
                 Me.LoadBooks()
-                If settings.Version < BibleVersion.Items.Count Then
+                If settings.Book < BibleVersion.Items.Count Then
                     BibleVersion.SelectedIndex = settings.Book
                 Else
                     BibleVersion.SelectedIndex = 0

@@ -209,6 +209,10 @@ Namespace Global.System.Data.OleDb
                 While r.Read()
                     Dim values(r.FieldCount - 1) As Object
                     r.GetValues(values)
+                    For i As Integer = 0 To values.Length - 1
+                        ' Jet's whole numbers (Long, counter) are 32-bit, where SQLite gives Int64.
+                        If TypeOf values(i) Is Long AndAlso CLng(values(i)) >= Integer.MinValue AndAlso CLng(values(i)) <= Integer.MaxValue Then values(i) = CInt(values(i))
+                    Next
                     m_rows.Add(values)
                 End While
             End Using

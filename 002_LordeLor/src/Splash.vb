@@ -11,9 +11,8 @@ Public Class Splash
     End Sub
 
     Private Sub RunDialog()
-        ' The splash thread runs its own message loop, which paints the window and carries out
-        ' HideSplash's Close.
-        Application.Run(Me)
+        Me.Show()
+        Me.Refresh()
     End Sub
 
     Private Sub DestroyDialog()
@@ -30,8 +29,10 @@ Public Class Splash
             Return
         End If
 
-        thSplash = New Thread(AddressOf RunDialog)
-        thSplash.Start()
+        ' Shown on the calling thread, whose message loop paints it and carries out HideSplash's
+        ' Close; under Mono a second loop on its own thread would take the main window's events.
+        thSplash = Thread.CurrentThread
+        RunDialog()
     End Sub
 
     Public Sub HideSplash()

@@ -27,9 +27,9 @@ Partial Public Class CopyPassage
                 num = Convert.ToInt32(numstring)
                 mystring = mystring.Remove(startpos, (endpos - startpos) + 1)
             Catch ex As Exception
-
+                startpos += 1
             End Try
-            startpos = mystring.IndexOf("[")
+            startpos = mystring.IndexOf("[", startpos)
         End While
 
         Return mystring

@@ -170,7 +170,7 @@ Partial Public Class CopyPassage
   End Sub
 
   Private Sub ParaRefAbove_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParaRefAbove.CheckedChanged
-    settings.ParagraphRefAtEnd = ParaRefAbove.Checked
+    settings.ParagraphReferenceAbove = ParaRefAbove.Checked
   End Sub
 
 
@@ -205,8 +205,8 @@ Partial Public Class CopyPassage
       End If
     Next
     s.TextType = settings.LastRead
-    s.ShowDialog()
-    ' The selection is replaced by the checked items however the dialog was closed.
+    If s.ShowDialog() <> DialogResult.OK Then Exit Sub
+    ' The selection is replaced by the checked items when the dialog is closed with OK.
     m_SelectedBibles.Clear()
     For Each dd In s.lbCheckedBibles.CheckedItems
       m_SelectedBibles.Add(dd)

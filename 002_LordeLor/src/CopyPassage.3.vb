@@ -640,7 +640,7 @@ Partial Public Class CopyPassage
             start = BibleText.Find(keyword, 0, RichTextBoxFinds.WholeWord Or RichTextBoxFinds.NoHighlight)
 
             ' Find returns -1 when there are no further matches, which ends the loop.
-            While start > 0
+            While start >= 0
 
                 ' Find was called with NoHighlight, so only this Select changes the selection; the
                 ' caret position saved above is restored after the loop.

@@ -129,7 +129,7 @@ Partial Public Class CopyPassage
                                 ' row only when the phrase appears as whole words. StripText pads
                                 ' the text with spaces, so a phrase at the very start or end still
                                 ' has a space on each side.
-                                If cv.IndexOf(" " & SearchBox.Text.Trim.ToUpper & " ") >= 0 Then
+                                If cv.IndexOf(StripText(SearchBox.Text.Trim)) >= 0 Then
 
                                     ' Wrapping the stored text in an RTF header and reading Text
                                     ' back renders any RTF codes it holds and keeps only the plain
@@ -173,7 +173,7 @@ Partial Public Class CopyPassage
 
                         ' The text is split on single spaces and upper-cased to match StripText
                         ' output.
-                        s = SearchBox.Text.Replace("'", "''").ToUpper.Split(" ")
+                        s = SearchBox.Text.ToUpper.Split(" ")
                         Dim Where3 As String = ""
                         For i = 0 To UBound(s)
                             w = s(i)
@@ -219,7 +219,7 @@ Partial Public Class CopyPassage
                                 cv = StripText(sdr("scripture"))
                                 AddScripture = True
                                 For i = 0 To UBound(s)
-                                    w = Convert.ToString(s(i)).Trim.ToUpper
+                                    w = StripText(s(i)).Trim
 
                                     ' A leading "*" matches a word ending: "*NESS" becomes "NESS "
                                     ' and is found in " GOODNESS ".
@@ -273,7 +273,7 @@ Partial Public Class CopyPassage
                         End Select
                         Dim s As Array, cText As String
 
-                        s = SearchBox.Text.Replace("'", "''").Split(" ")
+                        s = SearchBox.Text.Split(" ")
                         Dim Where3 As String = ""
                         For i = 0 To UBound(s)
                             w = s(i)
@@ -317,7 +317,7 @@ Partial Public Class CopyPassage
                                 For i = 0 To UBound(s)
                                     ' Each word is upper-cased here, because the split above keeps
                                     ' the typed case.
-                                    w = Convert.ToString(s(i)).Trim.ToUpper
+                                    w = StripText(s(i)).Trim
                                     If w.StartsWith("*") Then
                                         If cText.IndexOf(w.Replace("*", "") & " ") >= 0 Then AddScripture = True : Exit For
                                     ElseIf w.EndsWith("*") Then

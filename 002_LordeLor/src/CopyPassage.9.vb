@@ -272,6 +272,7 @@ Partial Public Class CopyPassage
             Dim VerseText As String
             Dim TextTable As String = ""
             Dim TextField As String = ""
+            Dim VerseField As String = "verse"
 
 
             ' Both "Books" and "Commentaries" read the commentary table. Any other value leaves
@@ -282,9 +283,11 @@ Partial Public Class CopyPassage
             ElseIf settings.LastRead = "Commentaries" Then
                 TextTable = "commentary"
                 TextField = "comments"
+                VerseField = "[start verse]"
             ElseIf settings.LastRead = "Books" Then
                 TextTable = "commentary"
                 TextField = "comments"
+                VerseField = "paragraph"
             End If
 
             Dim chapterNum As Integer
@@ -298,7 +301,7 @@ Partial Public Class CopyPassage
             dr = SysDB.GetReader("select * from " & TextTable & _
                                  " where [book id] = " & BookID & _
                                  " and chapter = " & chapterNum & _
-                                 " and verse = " & verseNum)
+                                 " and " & VerseField & " = " & verseNum)
             If dr.Read Then
                 VerseID = dr("id").ToString
                 VerseText = dr(TextField).ToString

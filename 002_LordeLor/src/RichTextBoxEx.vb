@@ -75,6 +75,26 @@ Public Class RichTextBoxEx
 
 #End Region
 
+#Region " Finding "
+
+    ''' <summary>
+    ''' Finds text as RichTextBox.Find does. Mono's whole-word search ends a word only at white
+    ''' space, so a word before a full stop, comma or apostrophe is not found; here any character
+    ''' that is not a letter or digit ends a word.
+    ''' </summary>
+    Public Overloads Function Find(ByVal str As String, ByVal start As Integer, ByVal options As RichTextBoxFinds) As Integer
+        If (options And RichTextBoxFinds.WholeWord) = 0 Then Return MyBase.Find(str, start, options)
+        Dim t As String = Text
+        Dim at As Integer = MyBase.Find(str, start, options And Not RichTextBoxFinds.WholeWord)
+        While at >= 0 AndAlso ((at > 0 AndAlso Char.IsLetterOrDigit(t(at - 1))) OrElse
+                               (at + str.Length < t.Length AndAlso Char.IsLetterOrDigit(t(at + str.Length))))
+            at = MyBase.Find(str, at + 1, options And Not RichTextBoxFinds.WholeWord)
+        End While
+        Return at
+    End Function
+
+#End Region
+
 #Region " Links "
 
     ''' <summary>

@@ -164,6 +164,9 @@ Public Class CopySearchTests
                    Assert.Equal(cp.settings.HighlightColor.ToArgb(), cp.BibleText.SelectionBackColor.ToArgb())
                    cp.BibleText.Select(cp.BibleText.Text.IndexOf("And John also") + 4, 4)
                    Assert.Equal(cp.settings.HighlightColor.ToArgb(), cp.BibleText.SelectionBackColor.ToArgb())
+                   ' Also a word that punctuation follows.
+                   cp.BibleText.Select(cp.BibleText.Text.IndexOf("unto John,") + 5, 4)
+                   Assert.Equal(cp.settings.HighlightColor.ToArgb(), cp.BibleText.SelectionBackColor.ToArgb())
                End Sub)
     End Sub
 
@@ -226,16 +229,18 @@ Public Class CopySearchTests
 
     ''' <summary>
     ''' Runs steps on the main window's thread with its dialogs watched, then puts back the copy
-    ''' format. A dialog that steps leave in Seen fails the test.
+    ''' format and the chapter read. A dialog that steps leave in Seen fails the test.
     ''' </summary>
     Private Shared Sub OnMain(ByVal steps As Action(Of CopyPassage, Dialogs))
         Dim cp As CopyPassage = MainWindow()
         OnUi(Sub()
                  Using d As New Dialogs()
+                     Dim place As String = CStr(If(cp.BibleTree.SelectedNode?.Tag, "1:1"))
                      Try
                          steps(cp, d)
                      Finally
                          cp.CopyFormat.Text = "Paragraph Format"
+                         cp.BibleTree.SelectedNode = cp.BibleTree.Nodes.Cast(Of TreeNode).SelectMany(Function(b) b.Nodes.Cast(Of TreeNode)).FirstOrDefault(Function(n) CStr(n.Tag) = place)
                      End Try
                      Assert.Empty(d.Seen)
                  End Using

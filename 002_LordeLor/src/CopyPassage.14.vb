@@ -543,7 +543,7 @@ Partial Public Class CopyPassage
     End Sub
 
     Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
-        Process.Start("http://www.vendor.example")
+        Process.Start("xdg-open", "http://www.vendor.example")
     End Sub
 
     Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click

@@ -93,7 +93,7 @@ Partial Public Class CopyPassage
 
     Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click, TrayIcon.DoubleClick
         Me.WindowState = FormWindowState.Normal
-        Me.ShowInTaskbar = True
+        Me.Show()
         windowshown = True
         TrayIcon.Visible = False
     End Sub
@@ -103,7 +103,7 @@ Partial Public Class CopyPassage
         ' it back when the window is restored.
         If windowshown And Me.WindowState = FormWindowState.Minimized And settings.MinimizeToTray Then
             windowshown = False
-            Me.ShowInTaskbar = False
+            Me.Hide()
             TrayIcon.Visible = True
         End If
     End Sub

@@ -43,7 +43,7 @@ Partial Public Class CopyPassage
       ' The pn groups draw the bullet. \li720 indents the paragraph by 720 twips (half an inch)
       ' and \fi-720 pulls the first line back by the same amount, so the bullet hangs to the left
       ' of the task text.
-      pintRTF &= "{{\pntext\f1\'B7\tab}{\*\pn\pnlvlblt\pnf1\pnindent0{\pntxtb\'B7}}\fi-720\li720 " & strTask & " \par }"
+      pintRTF &= "{{\pntext\f1\'B7\tab}{\*\pn\pnlvlblt\pnf1\pnindent0{\pntxtb\'B7}}\fi-720\li720 " & strTask.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") & " \par }"
     Next
     pintRTF &= "\par }"
 

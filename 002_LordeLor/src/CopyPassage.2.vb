@@ -64,6 +64,9 @@ Partial Public Class CopyPassage
         End If
 
         CreateTaskListPanel()
+        For Each doc As System.Drawing.Printing.PrintDocument In New System.Drawing.Printing.PrintDocument() {PrintRich, PrintSpecial, PrintTmpText, prnTasks}
+            PagePrintController.Use(doc)
+        Next
         ' Set after InitializeComponent, since SearchBox only exists once the designer code has
         ' run; RapidSpell then checks the text typed into the search box.
         RapidSpell.TextComponent = SearchBox

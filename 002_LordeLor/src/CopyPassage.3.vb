@@ -38,11 +38,11 @@ Partial Public Class CopyPassage
         ' Only the registered restore message is handled here; every other message still goes to
         ' the base handler.
         If m.Msg = MessageId Then
-            ' A minimized window is restored, put back in the taskbar and its tray icon hidden
+            ' A minimized window is restored, shown again and its tray icon hidden
             ' before activation, so the window and the tray icon never both show.
             If Me.WindowState = FormWindowState.Minimized Then
                 Me.WindowState = FormWindowState.Normal
-                Me.ShowInTaskbar = True
+                Me.Show()
                 windowshown = True
                 Me.TrayIcon.Visible = False
 

@@ -220,7 +220,7 @@ Partial Public Class CopyPassage
 
         If isnewer Then
             If MessageBox.Show(Me, "There is a newer version of LordeLor available. Would you like to download it?", "Program Updates", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
-                System.Diagnostics.Process.Start("http://www.updates.example/software/lordelor/")
+                System.Diagnostics.Process.Start("xdg-open", "http://www.updates.example/software/lordelor/")
             End If
         End If
     End Function

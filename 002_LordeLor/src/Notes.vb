@@ -27,6 +27,7 @@ Public Class Notes
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        PagePrintController.Use(NotePrinter)
 
         m_NotesType = NotesType
 

@@ -203,6 +203,33 @@ Public Class RichTextBoxEx
         End Set
     End Property
 
+    ''' <summary>
+    ''' Selects the whole text. Mono's SelectAll selects from where the last selection was
+    ''' anchored, which after new text (as set through Rtf) is its end, and so selects nothing.
+    ''' </summary>
+    Public Shadows Sub SelectAll()
+        Me.Select(0, 0)
+        MyBase.SelectAll()
+    End Sub
+
+    ''' <summary>
+    ''' The selected text as RTF. Mono writes its colour table without the leading automatic
+    ''' colour and counts colours from 0, the first of them in use from the start; read here, the
+    ''' table and numbers are as Windows writes them, so RTF that the program puts around them
+    ''' (with its own colour table) keeps the colours.
+    ''' </summary>
+    Public Shadows Property SelectedRtf() As String
+        Get
+            Dim rtf As String = MyBase.SelectedRtf
+            If Not MonoText.Available OrElse Not rtf.Contains("{\colortbl \red") Then Return rtf
+            rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\cf(\d+)", Function(m) "\cf" & (CInt(m.Groups(1).Value) + 1))
+            Return rtf.Replace("{\colortbl ", "{\colortbl ;").Replace("{\*\generator Mono RichTextBox;}", "{\*\generator Mono RichTextBox;}\cf1")
+        End Get
+        Set(ByVal value As String)
+            MyBase.SelectedRtf = value
+        End Set
+    End Property
+
     Public Shadows Property SelectionFont() As Font
         Get
             Return MyBase.SelectionFont

@@ -134,7 +134,7 @@ Partial Public Class CopyPassage
     End Sub
 
     Private Function HasNote(ByVal FileName As String) As Boolean
-        Dim BasePath As String = ""
+        Dim BasePath As String = ".\"
         If settings.EnableConvergence Then
             BasePath = settings.ConvergeFolder & "\"
         End If

@@ -86,8 +86,10 @@ Public Class Notes
     ''' underline from the reference.
     ''' </summary>
     Private Sub DeleteNote()
-        If File.Exists(m_NotesType & "\" & NotesFile) Then
-            File.Delete(m_NotesType & "\" & NotesFile)
+        Dim dirprefix As String = ".\"
+        If settings.EnableConvergence Then dirprefix = settings.ConvergeFolder & "\"
+        If File.Exists(dirprefix & m_NotesType & "\" & NotesFile) Then
+            File.Delete(dirprefix & m_NotesType & "\" & NotesFile)
         End If
 
         If Me.cScripture IsNot Nothing And m_NotesType = "Notes" Then
@@ -101,7 +103,7 @@ Public Class Notes
                     Dim myselstart = pform.BibleText.SelectionStart
                     Dim myseslen = pform.BibleText.SelectionLength
 
-                    pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount).GetReference.Length)
+                    pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount - 1).GetReference.Length)
                     If NoteExists() Then
                         pform.BibleText.SetSelectionUnderlined(True)
                     Else
@@ -117,7 +119,9 @@ Public Class Notes
 
     Private Function NoteExists() As Boolean
         'checks to see if a note exists
-        If File.Exists(m_NotesType & "\" & NotesFile) Then
+        Dim dirprefix As String = ".\"
+        If settings.EnableConvergence Then dirprefix = settings.ConvergeFolder & "\"
+        If File.Exists(dirprefix & m_NotesType & "\" & NotesFile) Then
             Return True
         End If
         Return False
@@ -131,7 +135,7 @@ Public Class Notes
         'returns true if saved is successful
         'returns false if unsuccessful
 
-        Dim dirprefix As String = ""
+        Dim dirprefix As String = ".\"
 
         ' When convergence is on, files live under ConvergeFolder\<type>\. Otherwise the path is
         ' relative to the current directory.
@@ -192,7 +196,7 @@ Public Class Notes
                     Dim myselstart = pform.BibleText.SelectionStart
                     Dim myseslen = pform.BibleText.SelectionLength
                     Try
-                        pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount).GetReference.Length)
+                        pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount - 1).GetReference.Length)
                         If NoteExists() Then
                             pform.BibleText.SetSelectionUnderlined(True)
                         Else
@@ -609,7 +613,7 @@ Public Class Notes
         End If
     End Sub
     Private Sub LoadForm()
-        Dim dirprefix As String = ""
+        Dim dirprefix As String = ".\"
 
         If settings.EnableConvergence Then
             dirprefix = settings.ConvergeFolder & "\"

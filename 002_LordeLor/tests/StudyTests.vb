@@ -9,76 +9,68 @@ Public Class StudyTests
 
     <Fact>
     Public Sub HighlightsAreStoredPerVersionShownAgainAndCleared()
-        Dim cp As CopyPassage = MainWindow()
-        OnUi(Sub()
-                 cp.LoadBibleText("1:1")
-                 Dim start As Integer = cp.DispText.GetBeginOfLineP(2) + 20
-                 cp.BibleText.Select(start, 10)
-                 cp.HLMenuPink.PerformClick()
-                 cp.LoadBibleText("1:1")
-                 cp.BibleText.Select(start + 2, 1)
-                 Assert.Equal(Color.FromArgb(255, 189, 227).ToArgb, cp.BibleText.SelectionBackColor.ToArgb)
-                 Assert.Equal(1, Highlights("KJV", 1001002).Count)
-                 Assert.Equal(0, Highlights("WEB", 1001002).Count)
+        Run(Sub(cp)
+                Dim start As Integer = cp.DispText.GetBeginOfLineP(2) + 20
+                cp.BibleText.Select(start, 10)
+                cp.HLMenuPink.PerformClick()
+                cp.LoadBibleText("1:1")
+                cp.BibleText.Select(start + 2, 1)
+                Assert.Equal(Color.FromArgb(255, 189, 227).ToArgb, cp.BibleText.SelectionBackColor.ToArgb)
+                Assert.Equal(1, Highlights("KJV", 1001002).Count)
+                Assert.Equal(0, Highlights("WEB", 1001002).Count)
 
-                 cp.BibleText.Select(start, 10)
-                 cp.settings.DefaultHighlight = Color.FromArgb(0)
-                 cp.HLMenuDefault.PerformClick()
-                 Assert.Equal(0, Highlights("KJV", 1001002).Count)
-                 cp.BibleText.Select(start + 2, 1)
-                 Assert.Equal(cp.BibleText.BackColor.ToArgb, cp.BibleText.SelectionBackColor.ToArgb)
-             End Sub)
+                cp.BibleText.Select(start, 10)
+                cp.settings.DefaultHighlight = Color.FromArgb(0)
+                cp.HLMenuDefault.PerformClick()
+                Assert.Equal(0, Highlights("KJV", 1001002).Count)
+                cp.BibleText.Select(start + 2, 1)
+                Assert.Equal(cp.BibleText.BackColor.ToArgb, cp.BibleText.SelectionBackColor.ToArgb)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub HighlightingTwoVersesKeepsEachVersesOwnHighlights()
-        Dim cp As CopyPassage = MainWindow()
-        OnUi(Sub()
-                 cp.LoadBibleText("1:1")
-                 Dim line3 As Integer = cp.DispText.GetBeginOfLineP(3)
-                 cp.BibleText.Select(line3 + 20, 5)
-                 cp.HLMenuYellow.PerformClick()
-                 cp.BibleText.Select(line3 + 30, cp.DispText.GetBeginOfLineP(4) + 20 - line3 - 30)
-                 cp.HLMenuGreen.PerformClick()
-                 Dim later As ArrayList = Highlights("KJV", 1001004)
-                 Assert.Equal(1, later.Count)
-                 Assert.Equal("Green", CType(later(0), Highlight).HighlightColor)
-                 cp.BibleText.Select(line3, cp.DispText.GetBeginOfLineP(5) - line3)
-                 cp.HLMenuNone.PerformClick()
-             End Sub)
+        Run(Sub(cp)
+                Dim line3 As Integer = cp.DispText.GetBeginOfLineP(3)
+                cp.BibleText.Select(line3 + 20, 5)
+                cp.HLMenuYellow.PerformClick()
+                cp.BibleText.Select(line3 + 30, cp.DispText.GetBeginOfLineP(4) + 20 - line3 - 30)
+                cp.HLMenuGreen.PerformClick()
+                Dim later As ArrayList = Highlights("KJV", 1001004)
+                Assert.Equal(1, later.Count)
+                Assert.Equal("Green", CType(later(0), Highlight).HighlightColor)
+                cp.BibleText.Select(line3, cp.DispText.GetBeginOfLineP(5) - line3)
+                cp.HLMenuNone.PerformClick()
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub TheDefaultHighlightBlueChosenInOptionsIsAppliedAndShownInOptions()
-        Dim cp As CopyPassage = MainWindow()
-        OnUi(Sub()
-                 ' Options stores its "Blue" as this colour.
-                 Dim blue As Color = Color.FromArgb(203, 255, 255)
-                 Dim saved As Color = cp.settings.DefaultHighlight
-                 cp.settings.DefaultHighlight = blue
-                 cp.settings.SaveSettings()
-                 Dim options As New OptionsForm
-                 Try
-                     options.Show()
-                     Assert.Equal("Blue", options.DefaultHighlight.Text)
-                     cp.LoadBibleText("1:1")
-                     cp.BibleText.Select(cp.DispText.GetBeginOfLineP(6) + 20, 5)
-                     cp.HLMenuDefault.PerformClick()
-                     Assert.Equal("Blue", CType(Highlights("KJV", 1001006)(0), Highlight).HighlightColor)
-                     cp.HLMenuNone.PerformClick()
-                 Finally
-                     options.Dispose()
-                     cp.settings.DefaultHighlight = saved
-                     cp.settings.SaveSettings()
-                 End Try
-             End Sub)
+        Run(Sub(cp)
+                ' Options stores its "Blue" as this colour.
+                Dim blue As Color = Color.FromArgb(203, 255, 255)
+                Dim saved As Color = cp.settings.DefaultHighlight
+                cp.settings.DefaultHighlight = blue
+                cp.settings.SaveSettings()
+                Dim options As New OptionsForm
+                Try
+                    options.Show()
+                    Assert.Equal("Blue", options.DefaultHighlight.Text)
+                    cp.BibleText.Select(cp.DispText.GetBeginOfLineP(6) + 20, 5)
+                    cp.HLMenuDefault.PerformClick()
+                    Assert.Equal("Blue", CType(Highlights("KJV", 1001006)(0), Highlight).HighlightColor)
+                    cp.HLMenuNone.PerformClick()
+                Finally
+                    options.Dispose()
+                    cp.settings.DefaultHighlight = saved
+                    cp.settings.SaveSettings()
+                End Try
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub BookmarksAreAddedGoneToCopiedAndDeleted()
-        Dim cp As CopyPassage = MainWindow()
-        Run(Sub()
-                cp.LoadBibleText("1:1")
+        Run(Sub(cp)
                 cp.BibleText.Select(cp.DispText.GetBeginOfLineP(3) + 15, 0)
                 cp.MIAddBookmark.PerformClick()
                 cp.BibleText.Select(cp.DispText.GetBeginOfLineP(5) + 15, 0)
@@ -87,11 +79,7 @@ Public Class StudyTests
                 Assert.Equal(New String() {"Genesis 1:3", "Genesis 1:5"}, {menu(4).Text, menu(5).Text})
 
                 cp.LoadBibleText("1:2")
-                ' Scrolling the verse to the top is the reading pane's part (a Windows call).
-                cp.settings.ScrollToTop = False
-                menu(4).MenuItems(0).PerformClick()
-                cp.settings.ScrollToTop = True
-                Assert.Equal("Genesis 1:3", cp.CopyBox.Text)
+                GoesTo(cp, menu(4).MenuItems(0), "Genesis 1:3")
                 Assert.Contains("Genesis 1:3", cp.BibleText.Text)
                 menu(4).MenuItems(2).PerformClick()
                 Assert.Contains("Let there be light", Clipboard.GetText)
@@ -107,9 +95,7 @@ Public Class StudyTests
 
     <Fact>
     Public Sub TopicsAreMadeSetActiveFilledFromTheTextAndBrowsed()
-        Dim cp As CopyPassage = MainWindow()
-        Run(Sub()
-                cp.LoadBibleText("1:1")
+        Run(Sub(cp)
                 Answer(Of AddTopic)(Sub(f)
                                         f.NewTopic = "Light"
                                         f.btnOK.PerformClick()
@@ -139,18 +125,13 @@ Public Class StudyTests
                                             Assert.Contains("Let there be light", Clipboard.GetText)
                                             f.MenuItem1.PerformClick()
                                         End Sub)
-                cp.settings.ScrollToTop = False
-                cp.MIPCR.PerformClick()
-                cp.settings.ScrollToTop = True
-                Assert.Equal("Genesis 1:3", cp.CopyBox.Text)
+                GoesTo(cp, cp.MIPCR, "Genesis 1:3")
             End Sub)
     End Sub
 
     <Fact>
     Public Sub AddingVersesToTopicsLeavesTheReadingTextAsItWas()
-        Dim cp As CopyPassage = MainWindow()
-        Run(Sub()
-                cp.LoadBibleText("1:1")
+        Run(Sub(cp)
                 cp.MenuItem60.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Salvation").PerformClick()
                 Dim text As String = cp.BibleText.Text
                 Dim line7 As Integer = cp.DispText.GetBeginOfLineP(7)
@@ -183,8 +164,7 @@ Public Class StudyTests
 
     <Fact>
     Public Sub DeletingTheFirstTopicSelectsTheNextOne()
-        Dim cp As CopyPassage = MainWindow()
-        Run(Sub()
+        Run(Sub(cp)
                 Answer(Of AddTopic)(Sub(f)
                                         f.NewTopic = "Aaron"
                                         f.btnOK.PerformClick()
@@ -201,6 +181,74 @@ Public Class StudyTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub NotesAreWrittenFormattedSavedMarkedReopenedAndBrowsed()
+        Run(Sub(cp)
+                Dim note As Notes = OpenNote(cp, 9)
+                Assert.StartsWith("Genesis 1:9 And God said", note.NotesText.Text)
+                note.NotesText.AppendText("Dry land.")
+                note.NotesText.Select(note.NotesText.TextLength - 9, 3)
+                For Each b As ToolBarButton In {note.TBBold, note.TBItalic, note.TBBUnderline, note.TBCenter}
+                    Press(note, b)
+                Next
+                Assert.Equal(FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, note.NotesText.SelectionFont.Style)
+                Assert.Equal(HorizontalAlignment.Center, note.NotesText.SelectionAlignment)
+                note.HLYellow.PerformClick()
+                Assert.Equal(Color.Yellow.ToArgb, note.NotesText.SelectionBackColor.ToArgb)
+                AnswerMessage(DialogResult.OK)
+                Press(note, note.TBSpell)
+                Press(note, note.TBSave)
+                Assert.True(File.Exists(Path.Combine(DataFolder, "Notes", "Genesis1_9.rtf")), "saved")
+                Assert.True(Marked(cp, 9), "marked")
+                note.Close()
+
+                note = OpenNote(cp, 9)
+                Assert.Contains("Dry land.", note.NotesText.Text)
+                note.Close()
+                Answer(Of BrowseNotes)(Sub(f)
+                                           f.lbxNotes.SelectedIndex = f.lbxNotes.FindStringExact("Genesis 1:9")
+                                           f.btnOpen.PerformClick()
+                                       End Sub)
+                cp.LoadBibleText("1:2")
+                GoesTo(cp, cp.BrowseNotes, "Genesis 1:9")
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheNoteOfTheLastVerseRemovesItsFileAndMark()
+        Run(Sub(cp)
+                Dim note As Notes = OpenNote(cp, 31)
+                note.NotesText.AppendText("Very good.")
+                Press(note, note.TBSave)
+                Assert.True(Marked(cp, 31), "marked")
+                AnswerMessage(DialogResult.Yes)
+                Press(note, note.TBDelete)
+                Assert.False(File.Exists(Path.Combine(DataFolder, "Notes", "Genesis1_31.rtf")), "deleted")
+                Assert.False(Marked(cp, 31), "unmarked")
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutConvergenceNotesAreKeptInTheWorkingFolderAndReopened()
+        Run(Sub(cp)
+                cp.settings.EnableConvergence = False
+                cp.settings.SaveSettings()
+                Try
+                    cp.LoadBibleText("1:1")
+                    Dim note As Notes = OpenNote(cp, 20)
+                    note.NotesText.AppendText("Living creatures.")
+                    note.Close()
+                    Assert.Contains("Living creatures.", OpenNote(cp, 20).NotesText.Text)
+                    Application.OpenForms.OfType(Of Notes).Single.Close()
+                    cp.LoadBibleText("1:1")
+                    Assert.True(Marked(cp, 20), "marked")
+                Finally
+                    cp.settings.EnableConvergence = True
+                    cp.settings.SaveSettings()
+                End Try
+            End Sub)
+    End Sub
+
     Private Shared Function Highlights(ByVal version As String, ByVal verseid As Integer) As ArrayList
         Dim db As New HighlightDB(DataFolder)
         db.SetVersion = version
@@ -210,10 +258,11 @@ Public Class StudyTests
     Private Shared m_failure As Exception
 
     ''' <summary>
-    ''' Runs the steps on the program's window thread. An error window fails the test instead of
-    ''' waiting for a click.
+    ''' Runs the steps on the program's window thread, with Genesis 1 in the main window. An error
+    ''' window fails the test instead of waiting for a click.
     ''' </summary>
-    Private Shared Sub Run(ByVal steps As Action)
+    Private Shared Sub Run(ByVal steps As Action(Of CopyPassage))
+        Dim cp As CopyPassage = MainWindow()
         m_failure = Nothing
         Try
             OnUi(Sub()
@@ -226,7 +275,8 @@ Public Class StudyTests
                                             End Sub
                      guard.Start()
                      Try
-                         steps()
+                         cp.LoadBibleText("1:1")
+                         steps(cp)
                      Finally
                          guard.Dispose()
                      End Try
@@ -271,6 +321,38 @@ Public Class StudyTests
     Private Shared Sub Popup(ByVal cp As CopyPassage, ByVal at As Integer)
         Cursor.Position = cp.BibleText.PointToScreen(cp.BibleText.GetPositionFromCharIndex(at))
         GetType(ContextMenu).GetMethod("OnPopup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(cp.BibleContext, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Opens the note of a verse of the chapter shown, as context > Note... does.
+    ''' </summary>
+    Private Shared Function OpenNote(ByVal cp As CopyPassage, ByVal verse As Integer) As Notes
+        cp.BibleText.Select(cp.DispText.GetBeginOfLineP(verse) + 15, 0)
+        cp.MenuItemNotes.PerformClick()
+        Return Application.OpenForms.OfType(Of Notes).Single
+    End Function
+
+    ''' <summary>
+    ''' Clicks item, which goes to the verse. Scrolling it to the top of the pane is left out: that
+    ''' is the reading pane's part (a Windows call).
+    ''' </summary>
+    Private Shared Sub GoesTo(ByVal cp As CopyPassage, ByVal item As MenuItem, ByVal reference As String)
+        cp.settings.ScrollToTop = False
+        item.PerformClick()
+        cp.settings.ScrollToTop = True
+        Assert.Equal(reference, cp.CopyBox.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Whether the reference of a verse of the chapter shown is underlined as having a note.
+    ''' </summary>
+    Private Shared Function Marked(ByVal cp As CopyPassage, ByVal verse As Integer) As Boolean
+        cp.BibleText.Select(cp.DispText.GetBeginOfLineP(verse) + 2, 1)
+        Return cp.BibleText.SelectionFont.Underline
+    End Function
+
+    Private Shared Sub Press(ByVal note As Notes, ByVal button As ToolBarButton)
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(note.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(button)})
     End Sub
 
     Private Shared Sub AnswerMessage(ByVal result As DialogResult)

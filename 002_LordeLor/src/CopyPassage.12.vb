@@ -93,7 +93,6 @@ Partial Public Class CopyPassage
                         .parentwin = Me
                         .TopMost = settings.NotesPinSC()
                         .FullVerse = cscripture.GetPlainFullScripture
-                        .cScripture = cscripture
                         ' In Bibles mode a note belongs to one verse reference. In other modes it
                         ' covers the whole chapter.
                         If settings.LastRead = "Bibles" Then
@@ -103,6 +102,8 @@ Partial Public Class CopyPassage
                             .Text = "Notes for " & cscripture.BookName & " - Chapter " & cscripture.Chapter
                             .Reload(StringToFileName(cscripture.BookName & " - Chapter " & cscripture.Chapter, True, notetype))
                         End If
+                        ' Set after Reload, whose save of the note shown before marks that note's verse.
+                        .cScripture = cscripture
 
                         .Show()
                         myfont = New Font(settings.NScriptureFontFace, settings.NScriptureFontSize(), FontStyle.Regular, GraphicsUnit.Point)

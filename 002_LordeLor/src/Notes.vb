@@ -263,7 +263,6 @@ Public Class Notes
                     NotesText.SelectionFont = selfont
                     NotesText.Font = selfont
                     NotesText.SelectionColor = selcolor
-                    NotesText.SelectionColor = Color.Black
                     NotesText.Select(0, 0)
 
                 End If

@@ -249,6 +249,38 @@ Public Class StudyTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub MovingTheOpenNoteToAnotherVerseMarksTheVerseWhoseNoteWasSaved()
+        Run(Sub(cp)
+                OpenNote(cp, 11).NotesText.AppendText("Grass.")
+                Dim note As Notes = OpenNote(cp, 12)
+                Assert.True(Marked(cp, 11), "saved note")
+                Assert.False(Marked(cp, 12), "no note")
+                note.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ResettingTheFontOfANoteGivesItTheColourChosenForNotes()
+        Run(Sub(cp)
+                Dim saved As Color = cp.settings.NScriptureFontColor
+                cp.settings.NScriptureFontColor = Color.DarkBlue
+                cp.settings.SaveSettings()
+                Try
+                    Dim note As Notes = OpenNote(cp, 14)
+                    note.NotesText.Select(3, 1)
+                    AnswerMessage(DialogResult.Yes)
+                    Press(note, note.TBReset)
+                    note.NotesText.Select(3, 1)
+                    Assert.Equal(Color.DarkBlue.ToArgb, note.NotesText.SelectionColor.ToArgb)
+                    note.Close()
+                Finally
+                    cp.settings.NScriptureFontColor = saved
+                    cp.settings.SaveSettings()
+                End Try
+            End Sub)
+    End Sub
+
     Private Shared Function Highlights(ByVal version As String, ByVal verseid As Integer) As ArrayList
         Dim db As New HighlightDB(DataFolder)
         db.SetVersion = version

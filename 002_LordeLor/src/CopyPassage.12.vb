@@ -394,7 +394,21 @@ Partial Public Class CopyPassage
     Private Sub LoadReferenceStudies()
 
         Try
-
+            Dim myStudies As ReferenceDB
+            If settings.EnableConvergence Then
+                myStudies = New ReferenceDB(settings.ConvergeFolder)
+            Else
+                myStudies = New ReferenceDB()
+            End If
+            ' The recent documents follow the Documents menu's three fixed items, each opening its
+            ' document through ReferenceTitle_Click.
+            While MenuItem64.MenuItems.Count > 3
+                MenuItem64.MenuItems.RemoveAt(3)
+            End While
+            For Each tag As ReferenceTitle In myStudies.GetTitles
+                If MenuItem64.MenuItems.Count = 3 Then MenuItem64.MenuItems.Add("-")
+                MenuItem64.MenuItems.Add(New MenuItem(tag.Title, New EventHandler(AddressOf ReferenceTitle_Click)) With {.Tag = tag})
+            Next
         Catch ex As Exception
             'Fine, do nothing
         End Try

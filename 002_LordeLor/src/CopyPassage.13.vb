@@ -591,6 +591,7 @@ Partial Public Class CopyPassage
         rnd.StartPosition = FormStartPosition.CenterParent
         rnd.ShowDialog()
         LoadActiveStudies()
+        LoadReferenceStudies()
     End Sub
 
     Private Sub MenuItem15_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem15.Click

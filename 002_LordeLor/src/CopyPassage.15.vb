@@ -608,16 +608,8 @@ Partial Public Class CopyPassage
     ''' </summary>
     Private Sub lbxTasks_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbxTasks.MouseDown
         Dim pt As Point = lbxTasks.PointToClient(Control.MousePosition())
-        ' Packs the client point as an lParam with X in the low word and Y in the high word; for
-        ' example (5, 30) gives 5 + 30 * 65536 = 1966085.
-        Dim lparam As Integer = pt.X + pt.Y * &H10000
-        Dim Idx As Integer = SendMessage(lbxTasks.Handle, LB_ITEMFROMPOINT, 0, lparam)
-        ' LB_ITEMFROMPOINT puts the item index in the low word and a nonzero high word when the
-        ' point lies outside every item, so any value of &HFFFF or more means "no item" and clears
-        ' the selection.
-        If Idx >= &HFFFF Then
-            Idx = -1
-        End If
+        ' A point outside every item gives -1, which clears the selection.
+        Dim Idx As Integer = lbxTasks.IndexFromPoint(pt)
         lbxTasks.SelectedIndex = Idx
     End Sub
 

@@ -281,6 +281,96 @@ Public Class StudyTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TheDailyJournalIsWrittenAndReopenedFromBrowseJournals()
+        Run(Sub(cp)
+                cp.MenuItem13.PerformClick()
+                Dim journal As Notes = Application.OpenForms.OfType(Of Notes).Single
+                Assert.StartsWith("Added at ", journal.NotesText.Text)
+                journal.NotesText.AppendText("Walked by the river.")
+                journal.Close()
+                Answer(Of BrowseNotes)(Sub(f) f.btnOpen.PerformClick())
+                cp.MenuItem14.PerformClick()
+                Application.DoEvents()
+                journal = Application.OpenForms.OfType(Of Notes).Single
+                Assert.Contains("Walked by the river.", journal.NotesText.Text)
+                journal.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentsAreWrittenWithAScanListedMadeActiveAndGivenVerses()
+        Run(Sub(cp)
+                Dim picture As String = Path.Combine(DataFolder, "scan.png")
+                Call New Bitmap(8, 8).Save(picture)
+                Environment.SetEnvironmentVariable("LORDELOR_SCAN_IMAGE", picture)
+                Answer(Of ReferenceStudy)(Sub(f)
+                                              f.txtTitle.Text = "Sermon"
+                                              f.rtbNotes.Text = "Outline."
+                                              Answer(Of ReferenceScans)(Sub(s)
+                                                                            s.Button1.PerformClick()
+                                                                            s.TextBox1.Text = "Page one"
+                                                                            s.Button1.PerformClick()
+                                                                        End Sub)
+                                              f.btnScan.PerformClick()
+                                              f.btnSave.PerformClick()
+                                              f.btnClose.PerformClick()
+                                          End Sub)
+                cp.MenuItem12.PerformClick()
+                cp.MenuItem23.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Sermon").PerformClick()
+                Popup(cp, cp.DispText.GetBeginOfLineP(5) + 15)
+                Answer(Of ReferenceStudy)(Sub(f)
+                                              Assert.Equal("Page one", f.lvFiles.Items(0).Text)
+                                              f.btnSave.PerformClick()
+                                              f.btnClose.PerformClick()
+                                          End Sub)
+                cp.MIActiveStudy.PerformClick()
+                Answer(Of ReferenceStudy)(Sub(f)
+                                              Assert.Contains("Genesis 1:5 And God called the light Day", f.rtbNotes.Text)
+                                              f.btnClose.PerformClick()
+                                          End Sub)
+                cp.MenuItem64.MenuItems(4).PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TasksAreShownAddedEditedAndDeleted()
+        Run(Sub(cp)
+                cp.MenuItem53.PerformClick()
+                Assert.True(cp.pnlTasks.Visible)
+                Answer(Of NewTask)(Sub(f)
+                                       f.p = "Read Psalm 23"
+                                       f.btnOK.PerformClick()
+                                   End Sub)
+                cp.btnTasks.PerformClick()
+                cp.lbxTasks.SelectedIndex = cp.lbxTasks.Items.Count - 1
+                Answer(Of NewTask)(Sub(f)
+                                       f.p = "Read Psalm 24"
+                                       f.btnOK.PerformClick()
+                                   End Sub)
+                cp.ctxTasks.MenuItems(0).PerformClick()
+                Assert.Equal("Read Psalm 24", cp.settings.TaskList(cp.lbxTasks.SelectedIndex))
+                AnswerMessage(DialogResult.Yes)
+                cp.ctxTasks.MenuItems(1).PerformClick()
+                Assert.DoesNotContain("Read Psalm 24", cp.lbxTasks.Items.Cast(Of String))
+                cp.MenuItem53.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ARightClickOnATaskSelectsIt()
+        Run(Sub(cp)
+                cp.MenuItem53.PerformClick()
+                cp.lbxTasks.Items.AddRange({"One", "Two"})
+                Dim second As Rectangle = cp.lbxTasks.GetItemRectangle(1)
+                Cursor.Position = cp.lbxTasks.PointToScreen(New Point(second.X + 5, second.Y + 5))
+                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(cp.lbxTasks, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+                Assert.Equal(1, cp.lbxTasks.SelectedIndex)
+                cp.lbxTasks.Items.Clear()
+                cp.MenuItem53.PerformClick()
+            End Sub)
+    End Sub
+
     Private Shared Function Highlights(ByVal version As String, ByVal verseid As Integer) As ArrayList
         Dim db As New HighlightDB(DataFolder)
         db.SetVersion = version

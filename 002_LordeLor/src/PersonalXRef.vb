@@ -630,9 +630,10 @@ Public Class PersonalXRef
 
     End Sub
 
-    Private Sub PersonalXRef_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub PersonalXRef_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize, MyBase.Shown
         ' Offsets are taken from the outer form size. At the 400x394 minimum, GroupBox1 is 376x216
-        ' and LBVerses is 344x160, exactly the designer layout.
+        ' and LBVerses is 344x160, exactly the designer layout. It runs on Shown as well, since Mono
+        ' can give the form its last size without a Resize.
         Button3.Left = Me.Width - 96
         Button3.Top = Me.Height - 68
 

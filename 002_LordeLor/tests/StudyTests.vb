@@ -182,6 +182,19 @@ Public Class StudyTests
     End Sub
 
     <Fact>
+    Public Sub TheTopicsWindowShowsItsCloseAndClearActiveButtons()
+        Run(Sub(cp)
+                Answer(Of PersonalXRef)(Sub(f)
+                                            For Each b As Button In {f.Button3, f.Button5}
+                                                Assert.InRange(b.Left + b.Width \ 2, 0, f.ClientSize.Width)
+                                            Next
+                                            f.Button3.PerformClick()
+                                        End Sub)
+                cp.MIPCR.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NotesAreWrittenFormattedSavedMarkedReopenedAndBrowsed()
         Run(Sub(cp)
                 Dim note As Notes = OpenNote(cp, 9)

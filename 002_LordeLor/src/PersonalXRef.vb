@@ -302,7 +302,8 @@ Public Class PersonalXRef
             If tmpTopic.Read() Then
                 tmpTopic.Close()
                 MessageBox.Show("That topic already exists!", "Add Topic", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
-                CBTopics.SelectedIndex = CBTopics.FindStringExact(tmpaddtopic.NewTopic.Trim)
+                ' The active topic is listed with its "* " mark.
+                CBTopics.SelectedIndex = Math.Max(CBTopics.FindStringExact(tmpaddtopic.NewTopic.Trim), CBTopics.FindStringExact("* " & tmpaddtopic.NewTopic.Trim))
             Else
                 tmpTopic.Close()
                 appdata.Execute("insert into topics(topic) values('" & safename & "')")

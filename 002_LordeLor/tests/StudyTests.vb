@@ -96,10 +96,7 @@ Public Class StudyTests
     <Fact>
     Public Sub TopicsAreMadeSetActiveFilledFromTheTextAndBrowsed()
         Run(Sub(cp)
-                Answer(Of AddTopic)(Sub(f)
-                                        f.NewTopic = "Light"
-                                        f.btnOK.PerformClick()
-                                    End Sub)
+                AnswerTopic("Light")
                 Answer(Of PersonalXRef)(Sub(f)
                                             Assert.Equal("Light", f.CBTopics.Text)
                                             f.Button4.PerformClick()
@@ -142,10 +139,7 @@ Public Class StudyTests
                 cp.BibleContext.MenuItems(18).MenuItems(0).PerformClick()
                 Assert.Equal(text, cp.BibleText.Text)
                 Answer(Of ListTopics)(Sub(f)
-                                          Answer(Of AddTopic)(Sub(t)
-                                                                  t.NewTopic = "Creation"
-                                                                  t.btnOK.PerformClick()
-                                                              End Sub)
+                                          AnswerTopic("Creation")
                                           f.Button3.PerformClick()
                                           f.Button2.PerformClick()
                                       End Sub)
@@ -165,10 +159,7 @@ Public Class StudyTests
     <Fact>
     Public Sub DeletingTheFirstTopicSelectsTheNextOne()
         Run(Sub(cp)
-                Answer(Of AddTopic)(Sub(f)
-                                        f.NewTopic = "Aaron"
-                                        f.btnOK.PerformClick()
-                                    End Sub)
+                AnswerTopic("Aaron")
                 Answer(Of PersonalXRef)(Sub(f)
                                             Assert.Equal(0, f.CBTopics.SelectedIndex)
                                             Dim nextTopic As Object = f.CBTopics.Items(1)
@@ -178,6 +169,21 @@ Public Class StudyTests
                                             f.Button3.PerformClick()
                                         End Sub)
                 cp.MenuItem16.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddingTheActiveTopicAgainSelectsIt()
+        Run(Sub(cp)
+                cp.MenuItem60.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Salvation").PerformClick()
+                Answer(Of PersonalXRef)(Sub(f)
+                                            AnswerTopic("Salvation")
+                                            AnswerMessage(DialogResult.OK)
+                                            f.Button1.PerformClick()
+                                            Assert.Equal("* Salvation", f.CBTopics.SelectedItem)
+                                            f.Button3.PerformClick()
+                                        End Sub)
+                cp.MIPCR.PerformClick()
             End Sub)
     End Sub
 
@@ -488,6 +494,13 @@ Public Class StudyTests
 
     Private Shared Sub Press(ByVal note As Notes, ByVal button As ToolBarButton)
         GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(note.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(button)})
+    End Sub
+
+    Private Shared Sub AnswerTopic(ByVal name As String)
+        Answer(Of AddTopic)(Sub(f)
+                                f.NewTopic = name
+                                f.btnOK.PerformClick()
+                            End Sub)
     End Sub
 
     Private Shared Sub AnswerMessage(ByVal result As DialogResult)

@@ -93,7 +93,6 @@ Partial Public Class CopyPassage
                         .parentwin = Me
                         .TopMost = settings.NotesPinSC()
                         .FullVerse = cscripture.GetPlainFullScripture
-                        .cScripture = cscripture
                         ' In Bibles mode a note belongs to one verse reference. In other modes it
                         ' covers the whole chapter.
                         If settings.LastRead = "Bibles" Then
@@ -103,6 +102,8 @@ Partial Public Class CopyPassage
                             .Text = "Notes for " & cscripture.BookName & " - Chapter " & cscripture.Chapter
                             .Reload(StringToFileName(cscripture.BookName & " - Chapter " & cscripture.Chapter, True, notetype))
                         End If
+                        ' Set after Reload, whose save of the note shown before marks that note's verse.
+                        .cScripture = cscripture
 
                         .Show()
                         myfont = New Font(settings.NScriptureFontFace, settings.NScriptureFontSize(), FontStyle.Regular, GraphicsUnit.Point)
@@ -393,7 +394,21 @@ Partial Public Class CopyPassage
     Private Sub LoadReferenceStudies()
 
         Try
-
+            Dim myStudies As ReferenceDB
+            If settings.EnableConvergence Then
+                myStudies = New ReferenceDB(settings.ConvergeFolder)
+            Else
+                myStudies = New ReferenceDB()
+            End If
+            ' The recent documents follow the Documents menu's three fixed items, each opening its
+            ' document through ReferenceTitle_Click.
+            While MenuItem64.MenuItems.Count > 3
+                MenuItem64.MenuItems.RemoveAt(3)
+            End While
+            For Each tag As ReferenceTitle In myStudies.GetTitles
+                If MenuItem64.MenuItems.Count = 3 Then MenuItem64.MenuItems.Add("-")
+                MenuItem64.MenuItems.Add(New MenuItem(tag.Title, New EventHandler(AddressOf ReferenceTitle_Click)) With {.Tag = tag})
+            Next
         Catch ex As Exception
             'Fine, do nothing
         End Try

@@ -112,21 +112,6 @@ Public Class RichTextBoxEx
         End If
     End Sub
 
-    ''' <summary>
-    ''' Mono's RTF reader drops hidden text (\v ... \v0). Under Mono the hidden text of the last RTF
-    ''' set here is kept, and the next link's click names it after the link's text, as on Windows.
-    ''' </summary>
-    Public Shadows Property SelectedRtf() As String
-        Get
-            Return MyBase.SelectedRtf
-        End Get
-        Set(ByVal value As String)
-            Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\\v (.*?)\\v0")
-            m_hidden = If(MonoText.Available AndAlso m.Success, m.Groups(1).Value, "")
-            MyBase.SelectedRtf = value
-        End Set
-    End Property
-
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
         ' The base constructor can raise this before the fields are set.
         If m_links IsNot Nothing AndAlso m_links.Count > 0 Then
@@ -253,7 +238,9 @@ Public Class RichTextBoxEx
     ''' The selected text as RTF. Mono writes its colour table without the leading automatic
     ''' colour and counts colours from 0, the first of them in use from the start; read here, the
     ''' table and numbers are as Windows writes them, so RTF that the program puts around them
-    ''' (with its own colour table) keeps the colours.
+    ''' (with its own colour table) keeps the colours. Mono's RTF reader drops hidden text
+    ''' (\v ... \v0): under Mono the hidden text of the last RTF set here is kept, and the next
+    ''' link's click names it after the link's text, as on Windows.
     ''' </summary>
     Public Shadows Property SelectedRtf() As String
         Get
@@ -263,6 +250,8 @@ Public Class RichTextBoxEx
             Return rtf.Replace("{\colortbl ", "{\colortbl ;").Replace("{\*\generator Mono RichTextBox;}", "{\*\generator Mono RichTextBox;}\cf1")
         End Get
         Set(ByVal value As String)
+            Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\\v (.*?)\\v0")
+            m_hidden = If(MonoText.Available AndAlso m.Success, m.Groups(1).Value, "")
             MyBase.SelectedRtf = value
         End Set
     End Property

@@ -132,7 +132,7 @@ Public Class BRProgress
 
             ' Maximum is the file count plus one for settings.cfg. For example, 3 root matches and
             ' 10 files in Notes give 14, and the last step comes after settings.cfg is written.
-            ProgressBar1.Maximum = filecount
+            Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Maximum = filecount))
             ProgressBar1.Step = 1
 
             For Each filemask In _filelist
@@ -166,7 +166,7 @@ Public Class BRProgress
                     If rewrite = True Then System.IO.File.Copy(tmp1fileinfo.FullName, destinationp, True)
                     ' The bar steps even for skipped files, so the steps match the count taken
                     ' before copying.
-                    ProgressBar1.PerformStep()
+                    Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
                 Next
 
             Next
@@ -199,7 +199,7 @@ Public Class BRProgress
                             rewrite = True
                         End If
                         If rewrite = True Then System.IO.File.Copy(tmp1fileinfo.FullName, destinationp, True)
-                        ProgressBar1.PerformStep()
+                        Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
 
                     Next
 
@@ -219,7 +219,7 @@ Public Class BRProgress
                 ' why settings.cfg was deleted earlier.
                 sw.Write(settings.FormatConfigFile)
                 sw.Close()
-                ProgressBar1.PerformStep()
+                Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
 
                 'Copy data.hlt, tasks.lst, data.rdb and wxr.db because they are global
                 ' The data.hlt file is no longer moved to the Journal dir.  It is copied only
@@ -291,7 +291,7 @@ Public Class BRProgress
             Next
             'Add one for settings.cfg
             filecount = filecount + 1
-            ProgressBar1.Maximum = filecount
+            Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Maximum = filecount))
             ProgressBar1.Step = 1
 
             For Each filemask In _filelist
@@ -317,7 +317,7 @@ Public Class BRProgress
                         rewrite = True
                     End If
                     If rewrite = True Then System.IO.File.Copy(tmp1fileinfo.FullName, destinationp, True)
-                    ProgressBar1.PerformStep()
+                    Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
 
                 Next
             Next
@@ -353,7 +353,7 @@ Public Class BRProgress
                             rewrite = True
                         End If
                         If rewrite = True Then System.IO.File.Copy(tmp1fileinfo.FullName, destinationp, True)
-                        ProgressBar1.PerformStep()
+                        Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
 
                     Next
                 End If
@@ -396,7 +396,7 @@ Public Class BRProgress
 
                 If File.Exists(pathtext & "\appsettings.cfg") Then File.Copy(pathtext & "\appsettings.cfg", newpath & "\appsettings.cfg", True)
                 ' This single step stands for settings.cfg and fills the last slot of the bar.
-                ProgressBar1.PerformStep()
+                Me.Invoke(New MethodInvoker(AddressOf ProgressBar1.PerformStep))
 
             End If
 

@@ -65,6 +65,8 @@ Public Class PrintHelpTests
         Dim cp As CopyPassage = MainWindow()
         OnUi(Sub()
                  Dim tasks As New List(Of String) From {"Read Psalm 23", "Call the {study} group \ Tuesday"}
+                 Dim kept As New ArrayList(cp.settings.TaskList)
+                 cp.settings.TaskList.Clear()
                  cp.settings.TaskList.AddRange(tasks)
                  Try
                      Assert.Equal("Print", Answering(DialogResult.Cancel, Sub() cp.MenuItem55.PerformClick()).Single().Text)
@@ -74,7 +76,8 @@ Public Class PrintHelpTests
                      Assert.Equal(tasks, printed.Split(ControlChars.Lf).Select(Function(l) l.Trim).Where(Function(l) l <> "").ToList())
                      Assert.Single(pages)
                  Finally
-                     tasks.ForEach(Sub(task) cp.settings.TaskList.Remove(task))
+                     cp.settings.TaskList.Clear()
+                     cp.settings.TaskList.AddRange(kept)
                  End Try
              End Sub)
     End Sub
@@ -160,10 +163,9 @@ Public Class PrintHelpTests
     Private Shared Function ShowGenesis1() As CopyPassage
         Dim cp As CopyPassage = MainWindow()
         OnUi(Sub()
-                 If Not cp.BibleText.Text.StartsWith("Genesis 1:1 ") OrElse cp.DispText.Item(0).Chapter <> 1 Then
-                     cp.BibleTree.SelectedNode = Nothing
-                     cp.BibleTree.SelectedNode = cp.BibleTree.Nodes(1).Nodes(0)
-                 End If
+                 cp.BibleTree.SelectedNode = Nothing
+                 cp.BibleTree.SelectedNode = cp.BibleTree.Nodes(1).Nodes(0)
+                 Application.DoEvents()
                  Assert.StartsWith("Genesis 1:1 In the beginning", cp.BibleText.Text)
              End Sub)
         Return cp

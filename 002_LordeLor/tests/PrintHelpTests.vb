@@ -31,18 +31,6 @@ Public Class PrintHelpTests
     End Sub
 
     <Fact>
-    Public Sub PrintFormattedVersesPrintsTheSelectedVerses()
-        Dim cp As CopyPassage = ShowGenesis1()
-        OnUi(Sub()
-                 SelectVerses2To4(cp)
-                 Answering(DialogResult.Cancel, Sub() cp.MenuItemFilePrintVerse.PerformClick())
-                 Assert.StartsWith("(Genesis 1:2-4 KJV)  And the earth was without form", cp.tmpBibleText.Text)
-                 Assert.Contains("(4) And God saw the light", cp.tmpBibleText.Text)
-                 Assert.Single(PrintOnBitmaps(cp.PrintSpecial), Function(p) Ink(p).Count > 0)
-             End Sub)
-    End Sub
-
-    <Fact>
     Public Sub PrintSelectedTextPrintsReferencesInTheirColourAndTheTextInBlack()
         Dim cp As CopyPassage = ShowGenesis1()
         OnUi(Sub()

@@ -20,8 +20,17 @@ Partial Public Class CopyPassage
         ' the running instance recognises the broadcast as its own restore request.
         MessageId = RegisterWindowMessage(m_uniqueIdentifier)
         ' WaitOne with a 1 ms wait returns False when another running instance already owns the
-        ' mutex of the same name, which is how a second launch is detected.
-        If m_Mutex.WaitOne(1, True) = False Then
+        ' mutex of the same name, which is how a second launch is detected. Mono's named mutex is
+        ' seen only inside its own process, so a lock on a file of the same name in the temp folder,
+        ' which every process sees, tells it too.
+        m_InstanceLock = New FileStream(Path.Combine(Path.GetTempPath(), m_uniqueIdentifier), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+        Dim lockTaken As Boolean = False
+        Try
+            m_InstanceLock.Lock(0, 1)
+        Catch ex As IOException
+            lockTaken = True
+        End Try
+        If lockTaken OrElse m_Mutex.WaitOne(1, True) = False Then
 
             Dim lpInfo As Integer = &H8
             Dim res As Integer
@@ -84,7 +93,9 @@ Partial Public Class CopyPassage
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If CheckPrevious() Then
-            Dispose()
+            ' Mono fails when the form is disposed inside its own Load, so it is disposed as soon
+            ' as Load has returned.
+            BeginInvoke(New MethodInvoker(AddressOf Dispose))
         Else
             Try
                 If settings.ShowSplash Then

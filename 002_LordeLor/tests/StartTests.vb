@@ -12,4 +12,59 @@ Public Class StartTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub MinimizingGoesToTheTrayAndASecondStartBringsTheWindowBack()
+        Dim cp As CopyPassage = MainWindow()
+        ' Xvfb has no window manager of its own, and without one no window is minimized.
+        Using manager As Process = Process.Start("openbox")
+            Try
+                OnUi(Sub()
+                         cp.settings.MinimizeToTray = True
+                         MinimizeToTray(cp)
+                         cp.MenuItem26.PerformClick()
+                         Assert.True(cp.Visible)
+                         Assert.False(cp.TrayIcon.Visible)
+                         MinimizeToTray(cp)
+                     End Sub)
+                Dim start As New ProcessStartInfo("mono", """" & GetType(CopyPassage).Assembly.Location & """")
+                start.UseShellExecute = False
+                start.WorkingDirectory = DataFolder
+                start.EnvironmentVariables("MONO_IOMAP") = "all"
+                Using second As Process = Process.Start(start)
+                    Assert.True(second.WaitForExit(60000))
+                    Assert.Equal(0, second.ExitCode)
+                End Using
+                OnUi(Sub()
+                         Dim wait As Stopwatch = Stopwatch.StartNew()
+                         While Not (cp.Visible AndAlso cp.WindowState = FormWindowState.Normal) AndAlso wait.ElapsedMilliseconds < 10000
+                             Application.DoEvents()
+                         End While
+                         Assert.True(cp.Visible)
+                         Assert.Equal(FormWindowState.Normal, cp.WindowState)
+                         Assert.False(cp.TrayIcon.Visible)
+                     End Sub)
+            Finally
+                cp.settings.MinimizeToTray = False
+                manager.Kill()
+                manager.WaitForExit()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Minimizes the window, again until the window manager has started and taken it.
+    ''' </summary>
+    Private Shared Sub MinimizeToTray(ByVal cp As CopyPassage)
+        Dim wait As Stopwatch = Stopwatch.StartNew()
+        While cp.Visible AndAlso wait.ElapsedMilliseconds < 20000
+            cp.WindowState = FormWindowState.Minimized
+            For i As Integer = 1 To 10
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Next
+        End While
+        Assert.False(cp.Visible)
+        Assert.True(cp.TrayIcon.Visible)
+    End Sub
+
 End Class

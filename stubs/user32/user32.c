@@ -1,9 +1,11 @@
 /* Stands in for user32.dll (Windows): the three calls that LordeLor makes and that have no
  * WinForms member to take their place. Mapped from "user32.dll" and "USER32.DLL" by a dllmap
  * in the program's app.config.
- * Build: gcc -shared -fPIC -o libuser32.so user32.c */
+ * Build: gcc -shared -fPIC -o libuser32.so user32.c -lX11 */
 #include <stdint.h>
 #include <stdlib.h>
+#include <string.h>
+#include <X11/Xlib.h>
 
 #define FIRST_MESSAGE 0xC000
 #define MESSAGE_COUNT 0x4000
@@ -70,13 +72,47 @@ unsigned int RegisterWindowMessageA(const char *text)
     return register_name(name);
 }
 
-/* No other window can be reached on this host: the broadcast reaches none, says so with -1,
- * and reports no recipients. */
+/* Mono's WinForms on X11 takes a ClientMessage of type _SWF_PostMessageAtom as a posted
+ * message: the first four longs are the window handle, the message, wParam and lParam. */
+static void post_to_tree(Display *display, Atom post, Window window, unsigned int message,
+                         int wParam, int lParam, int *count)
+{
+    Window root, parent, *children = NULL;
+    unsigned int n, i;
+    XEvent event;
+
+    memset(&event, 0, sizeof event);
+    event.xclient.type = ClientMessage;
+    event.xclient.window = window;
+    event.xclient.message_type = post;
+    event.xclient.format = 32;
+    event.xclient.data.l[0] = (long)window;
+    event.xclient.data.l[1] = (long)message;
+    event.xclient.data.l[2] = wParam;
+    event.xclient.data.l[3] = lParam;
+    if (XSendEvent(display, window, False, NoEventMask, &event)) (*count)++;
+    if (!XQueryTree(display, window, &root, &parent, &children, &n)) return;
+    for (i = 0; i < n; i++) post_to_tree(display, post, children[i], message, wParam, lParam, count);
+    if (children != NULL) XFree(children);
+}
+
+/* Posts the message to every window on the X display, whatever the flags: a form's handle is
+ * a window below the top-level one, and the windows of the calling process can't be told
+ * from others, so they get it too. Returns -1 when there is no display. */
 int BroadcastSystemMessageW(int flags, int *recipients, unsigned int message, int wParam, int lParam)
 {
-    (void)flags; (void)message; (void)wParam; (void)lParam;
-    if (recipients != NULL) *recipients = 0;
-    return -1;
+    Display *display = XOpenDisplay(NULL);
+    int count = 0;
+
+    (void)flags;
+    if (display == NULL) {
+        if (recipients != NULL) *recipients = 0;
+        return -1;
+    }
+    post_to_tree(display, XInternAtom(display, "_SWF_PostMessageAtom", False),
+                 DefaultRootWindow(display), message, wParam, lParam, &count);
+    XCloseDisplay(display);
+    return count > 0 ? 1 : 0;
 }
 
 int BroadcastSystemMessageA(int flags, int *recipients, unsigned int message, int wParam, int lParam)

@@ -611,7 +611,8 @@ Partial Public Class CopyPassage
     End Sub
 
     Private Sub MenuItem24_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
-        Help.ShowHelp(Me, "LordeLor.chm")
+        ' Mono's Help.ShowHelp does nothing; the desktop's opener shows the help file.
+        Process.Start("xdg-open", "LordeLor.chm")
     End Sub
 
     Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click

@@ -31,6 +31,18 @@ Public Class PrintHelpTests
     End Sub
 
     <Fact>
+    Public Sub PrintFormattedVersesPrintsTheSelectedVerses()
+        Dim cp As CopyPassage = ShowGenesis1()
+        OnUi(Sub()
+                 SelectVerses2To4(cp)
+                 Answering(DialogResult.Cancel, Sub() cp.MenuItemFilePrintVerse.PerformClick())
+                 Assert.StartsWith("(Genesis 1:2-4 KJV)  And the earth was without form", cp.tmpBibleText.Text)
+                 Assert.Contains("(4) And God saw the light", cp.tmpBibleText.Text)
+                 Assert.Single(PrintOnBitmaps(cp.PrintSpecial), Function(p) Ink(p).Count > 0)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub PrintSelectedTextPrintsReferencesInTheirColourAndTheTextInBlack()
         Dim cp As CopyPassage = ShowGenesis1()
         OnUi(Sub()
@@ -119,6 +131,17 @@ Public Class PrintHelpTests
             OnUi(Sub() cp.MenuItem19.PerformClick())
             Assert.Equal("http://www.vendor.example", opener.Opened())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContentsOpensTheCompiledHelpFile()
+        Dim cp As CopyPassage = MainWindow()
+        Using opener As New FakeOpener
+            ' Mono's Help.ShowHelp does nothing.
+            OnUi(Sub() cp.MenuItem24.PerformClick())
+            Assert.Equal("LordeLor.chm", opener.Opened())
+        End Using
+        Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(DataFolder, "LordeLor.chm")), 0, 4))
     End Sub
 
     <Fact>

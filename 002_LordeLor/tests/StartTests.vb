@@ -45,7 +45,7 @@ Public Class StartTests
                      End Sub)
             Finally
                 cp.settings.MinimizeToTray = False
-                manager.Kill()
+                Process.Start("openbox", "--exit").WaitForExit()
                 manager.WaitForExit()
             End Try
         End Using

@@ -60,7 +60,7 @@ Public Module TestProgram
             Directory.CreateDirectory(m_folder)
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(m_folder, "config"))
             Dim programFolder As String = Path.GetDirectoryName(GetType(CopyPassage).Assembly.Location)
-            For Each pattern As String In New String() {"*.adb", "*.cdb", "*.bdb", "*.hlt", "*.db", "*.rdb"}
+            For Each pattern As String In New String() {"*.adb", "*.cdb", "*.bdb", "*.hlt", "*.db", "*.rdb", "*.chm"}
                 For Each f As String In Directory.GetFiles(programFolder, pattern)
                     File.Copy(f, Path.Combine(m_folder, Path.GetFileName(f)))
                 Next

@@ -22,14 +22,17 @@ Partial Public Class CopyPassage
         ' WaitOne with a 1 ms wait returns False when another running instance already owns the
         ' mutex of the same name, which is how a second launch is detected. Mono's named mutex is
         ' seen only inside its own process, so a lock on a file of the same name in the temp folder,
-        ' which every process sees, tells it too.
-        m_InstanceLock = New FileStream(Path.Combine(Path.GetTempPath(), m_uniqueIdentifier), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+        ' which every process sees, tells it too. The file is opened once a process: closing any
+        ' other handle to it would give up the lock.
         Dim lockTaken As Boolean = False
-        Try
-            m_InstanceLock.Lock(0, 1)
-        Catch ex As IOException
-            lockTaken = True
-        End Try
+        If m_InstanceLock Is Nothing Then
+            m_InstanceLock = New FileStream(Path.Combine(Path.GetTempPath(), m_uniqueIdentifier), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+            Try
+                m_InstanceLock.Lock(0, 1)
+            Catch ex As IOException
+                lockTaken = True
+            End Try
+        End If
         If lockTaken OrElse m_Mutex.WaitOne(1, True) = False Then
 
             Dim lpInfo As Integer = &H8

@@ -26,7 +26,7 @@ Partial Public Class CopyPassage
     ''' throws.
     ''' </summary>
     Private m_Mutex As Mutex
-    Private m_InstanceLock As IO.FileStream
+    Private Shared m_InstanceLock As IO.FileStream
     Private m_DataFolder As String
     ''' <summary>
     ''' These print fields are class members rather than locals, so they keep their values across

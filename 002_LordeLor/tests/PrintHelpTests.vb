@@ -34,6 +34,8 @@ Public Class PrintHelpTests
     Public Sub PrintFormattedVersesPrintsTheSelectedVerses()
         Dim cp As CopyPassage = ShowGenesis1()
         OnUi(Sub()
+                 ' Copying or printing bookmarks leaves the format at Reference Format.
+                 cp.CopyFormat.Text = "Paragraph Format"
                  SelectVerses2To4(cp)
                  Answering(DialogResult.Cancel, Sub() cp.MenuItemFilePrintVerse.PerformClick())
                  Assert.StartsWith("(Genesis 1:2-4 KJV)  And the earth was without form", cp.tmpBibleText.Text)

@@ -275,11 +275,8 @@ Public Class Notes
                 ci.TopMost = Me.TopMost
                 If ci.ShowDialog = Windows.Forms.DialogResult.OK Then
                     If ci.MyImage IsNot Nothing Then
-                        ' The picture is inserted through the clipboard as a bitmap paste, which
-                        ' replaces whatever the clipboard held before.
-                        Clipboard.SetImage(ci.MyImage)
-                        Dim myformat As DataFormats.Format = DataFormats.GetFormat(DataFormats.Bitmap)
-                        NotesText.Paste(myformat)
+                        ' Put in as RTF: Mono's clipboard does not give back a bitmap.
+                        NotesText.InsertImage(ci.MyImage)
                     End If
                 End If
 

@@ -38,6 +38,7 @@ Public Class RichTextBoxEx
         Public Font As Font
         Public Color As Color
         Public BackColor As Color
+        Public Picture As Object
     End Class
 
     ''' <summary>
@@ -118,6 +119,7 @@ Public Class RichTextBoxEx
             Dim current As String = Text
             m_links.RemoveAll(Function(r) Not LinkHolds(r, current))
         End If
+        MendPictures()
         MyBase.OnTextChanged(e)
     End Sub
 
@@ -252,7 +254,10 @@ Public Class RichTextBoxEx
         Set(ByVal value As String)
             Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\\v (.*?)\\v0")
             m_hidden = If(MonoText.Available AndAlso m.Success, m.Groups(1).Value, "")
+            Dim groups As List(Of String) = TakePictures(value)
+            Dim start As Integer = SelectionStart
             MyBase.SelectedRtf = value
+            PlacePictures(groups, start)
         End Set
     End Property
 
@@ -285,6 +290,7 @@ Public Class RichTextBoxEx
 
     Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
         KeepHighlights(Sub() BaseSizeChanged(e))
+        MendPictures()
     End Sub
 
     ''' <summary>
@@ -399,7 +405,7 @@ Public Class RichTextBoxEx
     Private Shared Sub AddRun(ByVal runs As List(Of TextRun), ByVal start As Integer, ByVal length As Integer, ByVal f As Font, ByVal c As Color, ByVal back As Color)
         If runs.Count > 0 Then
             Dim last As TextRun = runs(runs.Count - 1)
-            If last.Start + last.Length = start AndAlso last.Font.Equals(f) AndAlso SameColor(last.Color, c) AndAlso SameColor(last.BackColor, back) Then
+            If last.Start + last.Length = start AndAlso last.Picture Is Nothing AndAlso last.Font.Equals(f) AndAlso SameColor(last.Color, c) AndAlso SameColor(last.BackColor, back) Then
                 last.Length += length
                 Return
             End If
@@ -410,6 +416,162 @@ Public Class RichTextBoxEx
     Private Shared Function SameColor(ByVal a As Color, ByVal b As Color) As Boolean
         Return a.IsEmpty = b.IsEmpty AndAlso a.ToArgb() = b.ToArgb()
     End Function
+
+#End Region
+
+#Region " Pictures "
+
+    ''' <summary>
+    ''' A picture in the text: the RTF group that it was read from, written back when the text is
+    ''' read as RTF, and its image and size, drawn in the place that Mono keeps for it.
+    ''' </summary>
+    Private Class PictureEntry
+        Public Group As String
+        Public Image As Image
+        Public WidthTwips As Integer
+        Public HeightTwips As Integer
+    End Class
+
+    ' Under Mono, each picture placed here, by the picture object of its place in the document.
+    Private m_pictures As New Dictionary(Of Object, PictureEntry)
+
+    ' The character that stands for a picture in RTF read or written here.
+    Private Const PictureMark As Char = ChrW(&HFFFC)
+
+    ' A picture's character in the text: a tab, so that Mono, which measures a line's other
+    ' characters with the font, takes the picture's own width for it.
+    Private Const PictureChar As Char = ControlChars.Tab
+
+    ' The rest of an RTF group, with the groups inside it, after its opening brace.
+    Private Const GroupRest As String = "(?>[^{}]+|\{(?<d>)|\}(?<-d>))*(?(d)(?!))\}"
+
+    ''' <summary>
+    ''' Puts a picture at the caret, in place of the selection, as a PNG picture in RTF.
+    ''' </summary>
+    Public Sub InsertImage(ByVal image As Image)
+        Using png As New IO.MemoryStream()
+            image.Save(png, Imaging.ImageFormat.Png)
+            SelectedRtf = String.Format("{{\rtf1\ansi {{\pict\pngblip\picw{0}\pich{1}\picwgoal{2}\pichgoal{3} {4}}}}}",
+                                        image.Width, image.Height, image.Width * 15, image.Height * 15, BitConverter.ToString(png.ToArray()).Replace("-", ""))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The whole text as RTF. Mono's RichTextBox puts a picture that it reads at the start of its
+    ''' line, or shows a picture with properties as text, and writes none back; under Mono this
+    ''' property places the pictures where they stand and writes them back.
+    ''' </summary>
+    Public Shadows Property Rtf() As String
+        Get
+            If m_pictures.Count = 0 Then Return MyBase.Rtf
+            MendPictures()
+            Dim places As List(Of KeyValuePair(Of Integer, Object)) = MonoText.Pictures(Me).FindAll(Function(p) m_pictures.ContainsKey(p.Value))
+            Dim groups As New Queue(Of String)(places.Select(Function(p) m_pictures(p.Value).Group))
+            ' Mono writes a picture's character as text; for this, the picture mark stands in it,
+            ' written as \'FFFC, and the group goes in its place.
+            MonoText.SetPictureChars(Me, places, PictureMark)
+            Dim value As String = MyBase.Rtf
+            MonoText.SetPictureChars(Me, places, PictureChar)
+            Return System.Text.RegularExpressions.Regex.Replace(value, "\\'FFFC", Function(m) groups.Dequeue())
+        End Get
+        Set(ByVal value As String)
+            m_pictures.Clear()
+            Dim groups As List(Of String) = TakePictures(value)
+            MyBase.Rtf = value
+            PlacePictures(groups, 0)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Under Mono, takes each picture group out of rtf, leaving the picture mark in its place.
+    ''' </summary>
+    Private Shared Function TakePictures(ByRef rtf As String) As List(Of String)
+        Dim groups As New List(Of String)
+        If MonoText.PicturesAvailable AndAlso rtf.Contains("\pict") Then
+            rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\{\\pict" & GroupRest,
+                                                               Function(m)
+                                                                   groups.Add(m.Value)
+                                                                   Return "\u-4?"
+                                                               End Function)
+        End If
+        Return groups
+    End Function
+
+    ''' <summary>
+    ''' Puts each picture of groups in the place of the next picture mark from start on.
+    ''' </summary>
+    Private Sub PlacePictures(ByVal groups As List(Of String), ByVal start As Integer)
+        If groups.Count = 0 Then Return
+        Dim caret As Integer = SelectionStart
+        Dim at As Integer = start - 1
+        For Each group As String In groups
+            at = Text.IndexOf(PictureMark, at + 1)
+            If at < 0 Then Exit For
+            Dim entry As PictureEntry = ReadPicture(group)
+            ' The mark gives way to the picture.
+            Me.Select(at, 1)
+            SelectedText = ""
+            m_pictures(MonoText.InsertPicture(Me, at, entry.WidthTwips, entry.HeightTwips)) = entry
+        Next
+        Me.Select(caret, 0)
+        Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' The image of an RTF picture group (its data in hex) and its size in twips: its goal size,
+    ''' or its image's pixels, scaled by its percentages.
+    ''' </summary>
+    Private Shared Function ReadPicture(ByVal group As String) As PictureEntry
+        Dim words As String = System.Text.RegularExpressions.Regex.Replace(group.Substring(1, group.Length - 2), "\{" & GroupRest, " ")
+        Dim hex As String = System.Text.RegularExpressions.Regex.Replace(words, "\\[a-z]+-?\d* ?|\s", "")
+        Dim data(hex.Length \ 2 - 1) As Byte
+        For i As Integer = 0 To data.Length - 1
+            data(i) = Convert.ToByte(hex.Substring(2 * i, 2), 16)
+        Next
+        Dim entry As New PictureEntry With {.Group = group, .Image = Image.FromStream(New IO.MemoryStream(data))}
+        entry.WidthTwips = Twips(words, "picwgoal", "picscalex", entry.Image.Width)
+        entry.HeightTwips = Twips(words, "pichgoal", "picscaley", entry.Image.Height)
+        ' libgdiplus draws a metafile onto a bitmap, not onto a window.
+        If TypeOf entry.Image Is Imaging.Metafile Then entry.Image = New Bitmap(entry.Image, Math.Max(1, entry.WidthTwips \ 15), Math.Max(1, entry.HeightTwips \ 15))
+        Return entry
+    End Function
+
+    Private Shared Function Twips(ByVal words As String, ByVal goal As String, ByVal scale As String, ByVal pixels As Integer) As Integer
+        Dim g As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(words, "\\" & goal & "(\d+)")
+        Dim s As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(words, "\\" & scale & "(\d+)")
+        Dim size As Integer = If(g.Success, CInt(g.Groups(1).Value), pixels * 15)
+        If s.Success Then size = size * CInt(s.Groups(1).Value) \ 100
+        Return size
+    End Function
+
+    ''' <summary>
+    ''' Under Mono, readies the pictures for the caret after the lines were laid out anew.
+    ''' </summary>
+    Private Sub MendPictures()
+        ' The base constructor can raise events before the fields are set.
+        If m_pictures IsNot Nothing AndAlso m_pictures.Count > 0 Then MonoText.MendPictureTags(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Draws the pictures after Mono has drawn the text, which leaves their places empty.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        ' Mono lays the lines out again at many points, a change of focus among them, and a
+        ' message can move the caret.
+        MendPictures()
+        MyBase.WndProc(m)
+        If m.Msg = &HF AndAlso m_pictures.Count > 0 Then
+            Using g As Graphics = CreateGraphics()
+                For Each p As KeyValuePair(Of Integer, Object) In MonoText.Pictures(Me)
+                    Dim entry As PictureEntry = Nothing
+                    If m_pictures.TryGetValue(p.Value, entry) Then
+                        Dim at As Point = GetPositionFromCharIndex(p.Key)
+                        g.DrawImage(entry.Image, at.X, at.Y, entry.WidthTwips * g.DpiX / 1440, entry.HeightTwips * g.DpiY / 1440)
+                    End If
+                Next
+            End Using
+        End If
+    End Sub
 
 #End Region
 
@@ -439,6 +601,7 @@ Public Class RichTextBoxEx
         Dim pos As Integer = charFrom
         Try
             If m_runs Is Nothing OrElse charFrom = 0 OrElse Not String.Equals(m_runsText, current) Then
+                MendPictures()
                 m_runs = ReadRuns()
                 m_runsText = current
             End If
@@ -459,6 +622,7 @@ Public Class RichTextBoxEx
                     Dim a As Single = FontAscent(p.Run.Font, h)
                     ascent = Math.Max(ascent, a)
                     descent = Math.Max(descent, h - a)
+                    If PictureOf(p.Run) IsNot Nothing Then ascent = Math.Max(ascent, PictureOf(p.Run).HeightTwips / 14.4F)
                     If Not p.Blank Then lineWidth = p.X + p.Width
                 Next
                 Dim lineHeight As Single = ascent + descent
@@ -481,7 +645,10 @@ Public Class RichTextBoxEx
                         If Not back.IsEmpty AndAlso back.A > 0 AndAlso back.ToArgb() <> BackColor.ToArgb() Then
                             g.FillRectangle(BrushFor(brushes, back), x, y, p.Width, lineHeight)
                         End If
-                        If Not p.Blank Then
+                        If PictureOf(p.Run) IsNot Nothing Then
+                            Dim h As Single = PictureOf(p.Run).HeightTwips / 14.4F
+                            g.DrawImage(PictureOf(p.Run).Image, x, y + ascent - h, p.Width, h)
+                        ElseIf Not p.Blank Then
                             Dim fore As Color = p.Run.Color
                             If fore.IsEmpty Then fore = ForeColor
                             Dim h As Single = p.Run.Font.GetHeight(g)
@@ -529,9 +696,9 @@ Public Class RichTextBoxEx
                 i += 1
                 Exit While
             End If
-            Dim blank As Boolean = IsBlank(text(i))
+            Dim blank As Boolean = IsBlank(text, i)
             Dim j As Integer = i
-            While j < limit AndAlso text(j) <> ControlChars.Lf AndAlso IsBlank(text(j)) = blank
+            While j < limit AndAlso text(j) <> ControlChars.Lf AndAlso IsBlank(text, j) = blank
                 j += 1
             End While
             Dim parts As List(Of Piece) = Measure(g, fmt, text, i, j, x, blank)
@@ -568,12 +735,25 @@ Public Class RichTextBoxEx
             Dim e As Integer = Math.Min(j, run.Start + run.Length)
             Dim s As String = text.Substring(k, e - k).Replace(ControlChars.Tab, "    ").Replace(ControlChars.Cr, "")
             Dim w As Single = 0
-            If s.Length > 0 Then w = g.MeasureString(s, run.Font, PointF.Empty, fmt).Width
+            If PictureOf(run) IsNot Nothing Then
+                w = PictureOf(run).WidthTwips / 14.4F
+            ElseIf s.Length > 0 Then
+                w = g.MeasureString(s, run.Font, PointF.Empty, fmt).Width
+            End If
             parts.Add(New Piece With {.Start = k, .Length = e - k, .Run = run, .X = x, .Width = w, .Blank = blank})
             x += w
             k = e
         End While
         Return parts
+    End Function
+
+    ''' <summary>
+    ''' The picture that a run shows, or Nothing. Printed, its size is in hundredths of an inch.
+    ''' </summary>
+    Private Function PictureOf(ByVal run As TextRun) As PictureEntry
+        Dim entry As PictureEntry = Nothing
+        If run.Picture IsNot Nothing Then m_pictures.TryGetValue(run.Picture, entry)
+        Return entry
     End Function
 
     Private Shared Function WidthOf(ByVal parts As List(Of Piece), ByVal x As Single) As Single
@@ -582,8 +762,12 @@ Public Class RichTextBoxEx
         Return last.X + last.Width - x
     End Function
 
-    Private Shared Function IsBlank(ByVal c As Char) As Boolean
-        Return c = " "c OrElse c = ControlChars.Tab OrElse c = ControlChars.Cr
+    ''' <summary>
+    ''' Whether character i is space between words; a picture is not.
+    ''' </summary>
+    Private Function IsBlank(ByVal text As String, ByVal i As Integer) As Boolean
+        Dim c As Char = text(i)
+        Return (c = " "c OrElse c = ControlChars.Tab OrElse c = ControlChars.Cr) AndAlso PictureOf(RunAt(m_runs, i)) Is Nothing
     End Function
 
     ''' <summary>
@@ -638,7 +822,19 @@ Public Class RichTextBoxEx
         Private Shared ReadOnly TagBackColor As PropertyInfo
         Private Shared ReadOnly FormatText As MethodInfo
         Private Shared ReadOnly BackColorSpecified As Object
+        Private Shared ReadOnly PictureTagType As Type
+        Private Shared ReadOnly TagPicture As FieldInfo
+        Private Shared ReadOnly TagPrevious As PropertyInfo
+        Private Shared ReadOnly CopyFormatting As MethodInfo
+        Private Shared ReadOnly UpdateView As MethodInfo
+        Private Shared ReadOnly DocumentWrap As FieldInfo
+        Private Shared ReadOnly TagLinkText As PropertyInfo
+        Private Shared ReadOnly PictureType As Type
+        Private Shared ReadOnly SetWidthFromTwips As MethodInfo
+        Private Shared ReadOnly SetHeightFromTwips As MethodInfo
+        Private Shared ReadOnly InsertPictureAt As MethodInfo
         Public Shared ReadOnly Available As Boolean
+        Public Shared ReadOnly PicturesAvailable As Boolean
 
         Shared Sub New()
             If Type.GetType("Mono.Runtime") Is Nothing Then Return
@@ -666,6 +862,20 @@ Public Class RichTextBoxEx
             If FormatText Is Nothing Then Return
             BackColorSpecified = [Enum].Parse(specifiedType, "BackColor")
             Available = True
+
+            PictureTagType = GetType(TextBoxBase).Assembly.GetType("System.Windows.Forms.PictureTag")
+            PictureType = GetType(TextBoxBase).Assembly.GetType("System.Windows.Forms.RTF.Picture")
+            InsertPictureAt = documentType.GetMethod("InsertPicture", Flags)
+            DocumentWrap = documentType.GetField("wrap", Flags)
+            UpdateView = documentType.GetMethod("UpdateView", Flags, Nothing, New Type() {lineType, GetType(Integer)}, Nothing)
+            If PictureTagType Is Nothing OrElse PictureType Is Nothing OrElse InsertPictureAt Is Nothing Then Return
+            TagPicture = PictureTagType.GetField("picture", Flags)
+            TagPrevious = tagType.GetProperty("Previous", Flags)
+            CopyFormatting = tagType.GetMethod("CopyFormattingFrom", Flags)
+            TagLinkText = tagType.GetProperty("LinkText", Flags)
+            SetWidthFromTwips = PictureType.GetMethod("SetWidthFromTwips", Flags)
+            SetHeightFromTwips = PictureType.GetMethod("SetHeightFromTwips", Flags)
+            PicturesAvailable = DocumentWrap IsNot Nothing AndAlso UpdateView IsNot Nothing AndAlso TagLinkText IsNot Nothing AndAlso TagPicture IsNot Nothing AndAlso TagPrevious IsNot Nothing AndAlso CopyFormatting IsNot Nothing AndAlso SetWidthFromTwips IsNot Nothing AndAlso SetHeightFromTwips IsNot Nothing
         End Sub
 
         ''' <summary>
@@ -702,11 +912,121 @@ Public Class RichTextBoxEx
                         ' Tag positions count from 1.
                         Dim start As Integer = entry.Value + CInt(TagStart.GetValue(tag, Nothing)) - 1
                         AddRun(runs, start, length, CType(TagFont.GetValue(tag, Nothing), Font), CType(TagColor.GetValue(tag, Nothing), Color), CType(TagBackColor.GetValue(tag, Nothing), Color))
+                        ' A picture keeps a run of its own.
+                        If PicturesAvailable AndAlso PictureTagType.IsInstanceOfType(tag) Then
+                            Dim run As TextRun = runs(runs.Count - 1)
+                            If run.Length > length Then
+                                run.Length -= length
+                                run = New TextRun With {.Start = start, .Length = length, .Font = run.Font, .Color = run.Color, .BackColor = run.BackColor}
+                                runs.Add(run)
+                            End If
+                            run.Picture = TagPicture.GetValue(tag)
+                        End If
                     End If
                     tag = TagNext.GetValue(tag)
                 End While
             Next
             Return runs
+        End Function
+
+        ''' <summary>
+        ''' The place of each picture in the text, with its picture object.
+        ''' </summary>
+        Public Shared Function Pictures(ByVal box As RichTextBox) As List(Of KeyValuePair(Of Integer, Object))
+            Dim list As New List(Of KeyValuePair(Of Integer, Object))
+            Dim runs As List(Of TextRun) = ReadRuns(box)
+            If runs Is Nothing Then Return list
+            For Each r As TextRun In runs
+                If r.Picture IsNot Nothing Then list.Add(New KeyValuePair(Of Integer, Object)(r.Start, r.Picture))
+            Next
+            Return list
+        End Function
+
+        ''' <summary>
+        ''' Puts a picture of the given size before character at, shown by the picture mark, and
+        ''' returns its picture object.
+        ''' </summary>
+        Public Shared Function InsertPicture(ByVal box As RichTextBox, ByVal at As Integer, ByVal widthTwips As Integer, ByVal heightTwips As Integer) As Object
+            Dim picture As Object = Activator.CreateInstance(PictureType, True)
+            SetWidthFromTwips.Invoke(picture, New Object() {widthTwips})
+            SetHeightFromTwips.Invoke(picture, New Object() {heightTwips})
+            Dim doc As Object = DocumentField.GetValue(box)
+            Dim entry As KeyValuePair(Of Object, Integer) = Lines(box).FindLast(Function(l) l.Value <= at)
+            ' Mono's InsertPicture leaves the tag after the picture linked back past it, and a wrap
+            ' then drops the picture from its line: the line is wrapped only once the links are
+            ' mended.
+            Dim wrap As Object = DocumentWrap.GetValue(doc)
+            DocumentWrap.SetValue(doc, False)
+            InsertPictureAt.Invoke(doc, New Object() {entry.Key, at - entry.Value, picture})
+            SetPictureChars(box, New List(Of KeyValuePair(Of Integer, Object)) From {New KeyValuePair(Of Integer, Object)(at, picture)}, PictureChar)
+            MendPictureTags(box)
+            DocumentWrap.SetValue(doc, wrap)
+            UpdateView.Invoke(doc, New Object() {entry.Key, at - entry.Value})
+            MendPictureTags(box)
+            Return picture
+        End Function
+
+        ''' <summary>
+        ''' Sets the character of each picture at its place.
+        ''' </summary>
+        Public Shared Sub SetPictureChars(ByVal box As RichTextBox, ByVal places As List(Of KeyValuePair(Of Integer, Object)), ByVal c As Char)
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            For Each place As KeyValuePair(Of Integer, Object) In places
+                Dim entry As KeyValuePair(Of Object, Integer) = lineList.FindLast(Function(l) l.Value <= place.Key)
+                CType(LineText.GetValue(entry.Key), System.Text.StringBuilder)(place.Key - entry.Value) = c
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Mono's caret steps off a picture onto the tag before or after it, and fails where the
+        ''' picture begins or ends its line; each such picture gets an empty text tag beside it.
+        ''' The back links, which Mono's InsertPicture leaves pointing past the picture, are set
+        ''' again.
+        ''' </summary>
+        Public Shared Sub MendPictureTags(ByVal box As RichTextBox)
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            If lineList Is Nothing Then Return
+            For Each entry As KeyValuePair(Of Object, Integer) In lineList
+                Dim text As System.Text.StringBuilder = CType(LineText.GetValue(entry.Key), System.Text.StringBuilder)
+                Dim layOut As Boolean = False
+                Dim before As Object = Nothing
+                Dim tag As Object = LineTags.GetValue(entry.Key)
+                While tag IsNot Nothing
+                    If PictureTagType.IsInstanceOfType(tag) Then
+                        ' Mono joins neighbouring tags that look the same, and so two pictures
+                        ' side by side; the link text, unused, tells each picture apart.
+                        TagLinkText.SetValue(tag, CStr(Runtime.CompilerServices.RuntimeHelpers.GetHashCode(TagPicture.GetValue(tag))), Nothing)
+                        Dim start As Integer = CInt(TagStart.GetValue(tag, Nothing))
+                        ' A format change from the picture on splits its character off into a text
+                        ' tag; the character is given back.
+                        Dim following As Object = TagNext.GetValue(tag)
+                        If CInt(TagLength.GetValue(tag, Nothing)) = 0 AndAlso start <= text.Length AndAlso text(start - 1) = PictureChar AndAlso
+                           following IsNot Nothing AndAlso Not PictureTagType.IsInstanceOfType(following) Then
+                            While following IsNot Nothing AndAlso CInt(TagStart.GetValue(following, Nothing)) = start
+                                TagStart.SetValue(following, start + 1, Nothing)
+                                following = TagNext.GetValue(following)
+                            End While
+                            layOut = True
+                        End If
+                        If before Is Nothing Then
+                            before = EmptyTag(entry.Key, tag, start)
+                            LineTags.SetValue(entry.Key, before)
+                            TagNext.SetValue(before, tag)
+                        End If
+                        If TagNext.GetValue(tag) Is Nothing Then TagNext.SetValue(tag, EmptyTag(entry.Key, tag, start + 1))
+                    End If
+                    TagPrevious.SetValue(tag, before, Nothing)
+                    before = tag
+                    tag = TagNext.GetValue(tag)
+                End While
+                If layOut Then UpdateView.Invoke(DocumentField.GetValue(box), New Object() {entry.Key, 0})
+            Next
+        End Sub
+
+        Private Shared Function EmptyTag(ByVal line As Object, ByVal model As Object, ByVal start As Integer) As Object
+            Dim tag As Object = Activator.CreateInstance(LineTags.FieldType, Flags, Nothing, New Object() {line, start}, Nothing)
+            CopyFormatting.Invoke(tag, New Object() {model})
+            Return tag
         End Function
 
         ''' <summary>

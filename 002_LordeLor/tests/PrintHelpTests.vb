@@ -202,7 +202,7 @@ Public Class PrintHelpTests
     ''' inch with one-inch margins: BeginPrint, then afterBegin, PrintPage until no more pages (at
     ''' most 20), EndPrint.
     ''' </summary>
-    Private Shared Function PrintOnBitmaps(ByVal doc As PrintDocument, Optional ByVal afterBegin As Action = Nothing) As List(Of Bitmap)
+    Friend Shared Function PrintOnBitmaps(ByVal doc As PrintDocument, Optional ByVal afterBegin As Action = Nothing) As List(Of Bitmap)
         Dim raise = Sub(name As String, args As Object) GetType(PrintDocument).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(doc, New Object() {args})
         Dim pages As New List(Of Bitmap)
         raise("OnBeginPrint", New PrintEventArgs)
@@ -225,7 +225,7 @@ Public Class PrintHelpTests
     ''' <summary>
     ''' The colours of the page's pixels that are not white.
     ''' </summary>
-    Private Shared Function Ink(ByVal page As Bitmap) As List(Of Color)
+    Friend Shared Function Ink(ByVal page As Bitmap) As List(Of Color)
         Dim data As Imaging.BitmapData = page.LockBits(New Rectangle(Point.Empty, page.Size), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
         Dim argb(page.Width * page.Height - 1) As Integer
         Runtime.InteropServices.Marshal.Copy(data.Scan0, argb, 0, argb.Length)

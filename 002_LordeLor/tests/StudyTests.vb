@@ -248,6 +248,45 @@ Public Class StudyTests
     End Sub
 
     <Fact>
+    Public Sub APictureAndARuleGoInAtTheCaretOfANoteAndAreSavedWithIt()
+        Dim scan As String = Path.Combine(DataFolder, "note-picture.png")
+        Using b As New Bitmap(30, 20)
+            Graphics.FromImage(b).Clear(Color.Red)
+            b.Save(scan, Imaging.ImageFormat.Png)
+        End Using
+        Environment.SetEnvironmentVariable("LORDELOR_SCAN_IMAGE", scan)
+        Try
+            Run(Sub(cp)
+                    Dim note As Notes = OpenNote(cp, 16)
+                    Dim caret As Integer = note.NotesText.Text.IndexOf(" lights")
+                    note.NotesText.Select(caret, 0)
+                    Answer(Of ChooseInsert)(Sub(f)
+                                                f.btnScan.PerformClick()
+                                                f.btnOK.PerformClick()
+                                            End Sub)
+                    Press(note, note.TBImage)
+                    Press(note, note.TBRule)
+                    Dim placed As String = "great" & vbTab & vbTab & " lights"
+                    Assert.Equal(placed, note.NotesText.Text.Substring(caret - 5, 14))
+                    Press(note, note.TBSave)
+                    note.Close()
+
+                    note = OpenNote(cp, 16)
+                    Assert.Equal(placed, note.NotesText.Text.Substring(caret - 5, 14))
+                    Dim saved As String = File.ReadAllText(Path.Combine(DataFolder, "Notes", "Genesis1_16.rtf"))
+                    Assert.Contains("\pngblip", saved)
+                    Assert.Contains("fHorizRule", saved)
+                    Dim page As Bitmap = PrintHelpTests.PrintOnBitmaps(note.NotePrinter).Single()
+                    Assert.Contains(PrintHelpTests.Ink(page), Function(c) c.ToArgb() = Color.Red.ToArgb())
+                    Assert.Contains(PrintHelpTests.Ink(page), Function(c) c.ToArgb() = Color.FromArgb(172, 168, 153).ToArgb())
+                    note.Close()
+                End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("LORDELOR_SCAN_IMAGE", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithoutConvergenceNotesAreKeptInTheWorkingFolderAndReopened()
         Run(Sub(cp)
                 cp.settings.EnableConvergence = False

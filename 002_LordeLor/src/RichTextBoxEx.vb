@@ -400,17 +400,18 @@ Public Class RichTextBoxEx
     End Function
 
     ''' <summary>
-    ''' Adds a stretch of text to the runs, joining it to the last run when it looks the same.
+    ''' Adds a stretch of text to the runs, joining it to the last run when it looks the same;
+    ''' a picture keeps a run of its own.
     ''' </summary>
-    Private Shared Sub AddRun(ByVal runs As List(Of TextRun), ByVal start As Integer, ByVal length As Integer, ByVal f As Font, ByVal c As Color, ByVal back As Color)
+    Private Shared Sub AddRun(ByVal runs As List(Of TextRun), ByVal start As Integer, ByVal length As Integer, ByVal f As Font, ByVal c As Color, ByVal back As Color, Optional ByVal picture As Object = Nothing)
         If runs.Count > 0 Then
             Dim last As TextRun = runs(runs.Count - 1)
-            If last.Start + last.Length = start AndAlso last.Picture Is Nothing AndAlso last.Font.Equals(f) AndAlso SameColor(last.Color, c) AndAlso SameColor(last.BackColor, back) Then
+            If last.Start + last.Length = start AndAlso last.Picture Is Nothing AndAlso picture Is Nothing AndAlso last.Font.Equals(f) AndAlso SameColor(last.Color, c) AndAlso SameColor(last.BackColor, back) Then
                 last.Length += length
                 Return
             End If
         End If
-        runs.Add(New TextRun With {.Start = start, .Length = length, .Font = f, .Color = c, .BackColor = back})
+        runs.Add(New TextRun With {.Start = start, .Length = length, .Font = f, .Color = c, .BackColor = back, .Picture = picture})
     End Sub
 
     Private Shared Function SameColor(ByVal a As Color, ByVal b As Color) As Boolean
@@ -622,7 +623,8 @@ Public Class RichTextBoxEx
                     Dim a As Single = FontAscent(p.Run.Font, h)
                     ascent = Math.Max(ascent, a)
                     descent = Math.Max(descent, h - a)
-                    If PictureOf(p.Run) IsNot Nothing Then ascent = Math.Max(ascent, PictureOf(p.Run).HeightTwips / 14.4F)
+                    Dim picture As PictureEntry = PictureOf(p.Run)
+                    If picture IsNot Nothing Then ascent = Math.Max(ascent, picture.HeightTwips / 14.4F)
                     If Not p.Blank Then lineWidth = p.X + p.Width
                 Next
                 Dim lineHeight As Single = ascent + descent
@@ -645,9 +647,10 @@ Public Class RichTextBoxEx
                         If Not back.IsEmpty AndAlso back.A > 0 AndAlso back.ToArgb() <> BackColor.ToArgb() Then
                             g.FillRectangle(BrushFor(brushes, back), x, y, p.Width, lineHeight)
                         End If
-                        If PictureOf(p.Run) IsNot Nothing Then
-                            Dim h As Single = PictureOf(p.Run).HeightTwips / 14.4F
-                            g.DrawImage(PictureOf(p.Run).Image, x, y + ascent - h, p.Width, h)
+                        Dim picture As PictureEntry = PictureOf(p.Run)
+                        If picture IsNot Nothing Then
+                            Dim h As Single = picture.HeightTwips / 14.4F
+                            g.DrawImage(picture.Image, x, y + ascent - h, p.Width, h)
                         ElseIf Not p.Blank Then
                             Dim fore As Color = p.Run.Color
                             If fore.IsEmpty Then fore = ForeColor
@@ -735,8 +738,9 @@ Public Class RichTextBoxEx
             Dim e As Integer = Math.Min(j, run.Start + run.Length)
             Dim s As String = text.Substring(k, e - k).Replace(ControlChars.Tab, "    ").Replace(ControlChars.Cr, "")
             Dim w As Single = 0
-            If PictureOf(run) IsNot Nothing Then
-                w = PictureOf(run).WidthTwips / 14.4F
+            Dim picture As PictureEntry = PictureOf(run)
+            If picture IsNot Nothing Then
+                w = picture.WidthTwips / 14.4F
             ElseIf s.Length > 0 Then
                 w = g.MeasureString(s, run.Font, PointF.Empty, fmt).Width
             End If
@@ -911,17 +915,9 @@ Public Class RichTextBoxEx
                     If length > 0 Then
                         ' Tag positions count from 1.
                         Dim start As Integer = entry.Value + CInt(TagStart.GetValue(tag, Nothing)) - 1
-                        AddRun(runs, start, length, CType(TagFont.GetValue(tag, Nothing), Font), CType(TagColor.GetValue(tag, Nothing), Color), CType(TagBackColor.GetValue(tag, Nothing), Color))
-                        ' A picture keeps a run of its own.
-                        If PicturesAvailable AndAlso PictureTagType.IsInstanceOfType(tag) Then
-                            Dim run As TextRun = runs(runs.Count - 1)
-                            If run.Length > length Then
-                                run.Length -= length
-                                run = New TextRun With {.Start = start, .Length = length, .Font = run.Font, .Color = run.Color, .BackColor = run.BackColor}
-                                runs.Add(run)
-                            End If
-                            run.Picture = TagPicture.GetValue(tag)
-                        End If
+                        Dim picture As Object = Nothing
+                        If PicturesAvailable AndAlso PictureTagType.IsInstanceOfType(tag) Then picture = TagPicture.GetValue(tag)
+                        AddRun(runs, start, length, CType(TagFont.GetValue(tag, Nothing), Font), CType(TagColor.GetValue(tag, Nothing), Color), CType(TagBackColor.GetValue(tag, Nothing), Color), picture)
                     End If
                     tag = TagNext.GetValue(tag)
                 End While

@@ -506,7 +506,7 @@ Partial Public Class CopyPassage
 
     End Sub
 
-    Private Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click
+    Friend Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click
 
         Try
             Dim passageText As String = GetCopyPassage(CopyBox.Text)

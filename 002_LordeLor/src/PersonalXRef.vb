@@ -328,10 +328,10 @@ Public Class PersonalXRef
         vername = fullverse.Substring(0, sep).Trim
         cp = CType(Owner, CopyPassage)
 
-        ' The reference goes into the owner's CopyBox, and its CopyButton is clicked to show that
+        ' The reference goes into the owner's CopyBox, and its Copy button's work is run to show that
         ' passage before this window closes.
         cp.CopyBox.Text = vername
-        cp.CopyButton.PerformClick()
+        cp.CopyButton_Click(cp.CopyButton, EventArgs.Empty)
         Me.Close()
 
     End Sub
@@ -672,7 +672,7 @@ Public Class PersonalXRef
             cp = CType(Owner, CopyPassage)
 
             cp.CopyBox.Text = vername
-            cp.CopyButton.PerformClick()
+            cp.CopyButton_Click(cp.CopyButton, EventArgs.Empty)
             Me.Close()
         End If
     End Sub

@@ -122,7 +122,17 @@ Public Class StudyTests
                                             Assert.Contains("Let there be light", Clipboard.GetText)
                                             f.MenuItem1.PerformClick()
                                         End Sub)
+                cp.LoadBibleText("1:2")
                 GoesTo(cp, cp.MIPCR, "Genesis 1:3")
+                Assert.Contains("Let there be light", cp.BibleText.Text)
+                cp.LoadBibleText("1:2")
+                Answer(Of PersonalXRef)(Sub(f)
+                                            f.CBTopics.SelectedIndex = 1
+                                            f.LBVerses.SelectedIndex = 0
+                                            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.LBVerses, {EventArgs.Empty})
+                                        End Sub)
+                GoesTo(cp, cp.MIPCR, "Genesis 1:3")
+                Assert.Contains("Let there be light", cp.BibleText.Text)
             End Sub)
     End Sub
 

@@ -16,8 +16,8 @@ Public Class BRProgress
         _dirlist.Add("Notes")
         _dirlist.Add("Journal")
         _dirlist.Add("General")
-        _dirlist.Add("Attachments")
-        _dirlist.Add("ReferenceStudy")
+        _dirlist.Add("attachments")
+        _dirlist.Add("referencestudy")
         _dirlist.Add("storage_box")
         'Files
         _datalist.Add("settings.cfg")

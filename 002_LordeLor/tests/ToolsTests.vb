@@ -232,27 +232,33 @@ Public Class ToolsTests
     Public Sub DataFilesAreBackedUpAndRestored()
         Dim cp As CopyPassage = MainWindow()
         Dim backup As String = Path.Combine(DataFolder, "backup-" & Guid.NewGuid.ToString("N"))
-        Dim note As String = Path.Combine(DataFolder, "Notes", "Jude1_1.rtf")
-        Directory.CreateDirectory(Path.GetDirectoryName(note))
-        File.WriteAllText(note, "{\rtf1\ansi kept}")
+        Dim kept As String() = {Path.Combine("Notes", "Jude1_1.rtf"), Path.Combine("attachments", "scan1.png"), Path.Combine("referencestudy", "page1.png")}
+        For Each name As String In kept
+            Directory.CreateDirectory(Path.Combine(DataFolder, Path.GetDirectoryName(name)))
+            File.WriteAllText(Path.Combine(DataFolder, name), "{\rtf1\ansi kept}")
+        Next
         OnUi(Sub() Modal(Sub() cp.MMBackup.PerformClick(),
                          Sub(f)
                              CType(f, BackupRestore).txtFolder.Text = backup
                              CType(f, BackupRestore).btnOK.PerformClick()
                          End Sub,
                          Answer("Yes")))
-        For Each name As String In {"settings.cfg", "KJV.adb", "data.hlt", "contacts.db", "data.rdb", Path.Combine("Notes", "Jude1_1.rtf")}
+        For Each name As String In kept.Concat({"settings.cfg", "KJV.adb", "data.hlt", "contacts.db", "data.rdb"})
             Assert.True(File.Exists(Path.Combine(backup, name)), name)
         Next
 
-        File.Delete(note)
+        For Each name As String In kept
+            File.Delete(Path.Combine(DataFolder, name))
+        Next
         OnUi(Sub() Modal(Sub() cp.MMRestore.PerformClick(),
                          Sub(f)
                              CType(f, BackupRestore).txtFolder.Text = backup
                              CType(f, BackupRestore).btnOK.PerformClick()
                          End Sub,
                          Answer("Yes")))
-        Assert.Equal("{\rtf1\ansi kept}", File.ReadAllText(note))
+        For Each name As String In kept
+            Assert.Equal("{\rtf1\ansi kept}", File.ReadAllText(Path.Combine(DataFolder, name)))
+        Next
         OnUi(Sub() Assert.StartsWith("* King James Version *", cp.BibleVersion.Text))
     End Sub
 

@@ -58,7 +58,7 @@ Partial Public Class CopyPassage
 
     Private Sub RunAudio(ByVal filename As String)
         Dim files() As IO.FileInfo
-        Dim names() = filename.Split("|"c)
+        Dim names() = filename.Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
         Dim txt As String = ""
         ' Audio1Folder must name an existing folder, since GetFiles throws when it does not.
         Dim di As New IO.DirectoryInfo(settings.Audio1Folder)

@@ -389,6 +389,11 @@ Public Class ToolsTests
                  listen(2).PerformClick()
                  Assert.Equal("Genesis 1:1", settings.AudioMark)
                  cp.MenuItem38.PerformClick()
+                 File.Delete(mp3)
+                 Modal(Sub() listen(0).PerformClick(), Sub(f)
+                                                           Assert.Contains("Could not find the audio file", Shown(f))
+                                                           Answer("OK")(f)
+                                                       End Sub)
              End Sub)
         Assert.Equal({mp3, mp3, mp3}, Opened(record, 3))
     End Sub

@@ -671,6 +671,7 @@ Public Class Notes
         NotesText.Select(NotesText.TextLength, 0)
 
         Dim mysettings As New LordeLor.AppSettings
+        mysettings.LoadSettings()
 
         Select Case m_NotesType
             Case "Notes"

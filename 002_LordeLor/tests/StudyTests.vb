@@ -329,13 +329,18 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub ResettingTheFontOfANoteGivesItTheColourChosenForNotes()
+    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotes_AndResettingItsFontGivesTheirColour()
         Run(Sub(cp)
                 Dim saved As Color = cp.settings.NScriptureFontColor
+                Dim savedBack As Color = cp.settings.NScriptureBGColor
                 cp.settings.NScriptureFontColor = Color.DarkBlue
+                cp.settings.NScriptureBGColor = Color.Honeydew
+                cp.settings.NotesPinSC = True
                 cp.settings.SaveSettings()
                 Try
                     Dim note As Notes = OpenNote(cp, 14)
+                    Assert.Equal(Color.Honeydew.ToArgb, note.NotesText.BackColor.ToArgb)
+                    Assert.True(note.TBTop.Pushed)
                     note.NotesText.Select(3, 1)
                     AnswerMessage(DialogResult.Yes)
                     Press(note, note.TBReset)
@@ -344,6 +349,8 @@ Public Class StudyTests
                     note.Close()
                 Finally
                     cp.settings.NScriptureFontColor = saved
+                    cp.settings.NScriptureBGColor = savedBack
+                    cp.settings.NotesPinSC = False
                     cp.settings.SaveSettings()
                 End Try
             End Sub)

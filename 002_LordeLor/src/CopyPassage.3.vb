@@ -328,6 +328,7 @@ Partial Public Class CopyPassage
 
                 Dim SearchBoxFont = New Font(SearchBox.Font.Name, settings.SearchBoxFontSize, FontStyle.Regular, GraphicsUnit.Point)
                 SearchBox.Font = SearchBoxFont
+                CopyBox.Font = New Font(CopyBox.Font.Name, settings.SearchBoxFontSize, GraphicsUnit.Point)
 
                 Dim BibleListFont = New Font(settings.BibleListFontFace, settings.BibleListFontSize, FontStyle.Regular, GraphicsUnit.Point)
                 BibleTree.Font = BibleListFont

@@ -20,7 +20,7 @@ Public Class ReadingTests
                 Dim s As New AppSettings
                 s.LoadSettings()
                 s.WindowLeft = 70 : s.WindowTop = 50 : s.WindowWidth = 950 : s.WindowHeight = 640
-                s.LastUsed = "19:23"
+                s.LastUsed = "19:23" : s.SearchBoxFontSize = 14
                 s.SaveSettings()
                 Dim fresh As New CopyPassage()
                 Try
@@ -28,6 +28,7 @@ Public Class ReadingTests
                     Application.DoEvents()
                     Assert.Equal(New Rectangle(70, 50, 950, 640), fresh.Bounds)
                     Assert.StartsWith("Psalm 23:1 The LORD is my shepherd", fresh.BibleText.Text)
+                    Assert.Equal({14.0F, 14.0F}, {fresh.SearchBox.Font.Size, fresh.CopyBox.Font.Size})
                     fresh.Left = 90
                     fresh.BibleTree.SelectedNode = fresh.BibleTree.Nodes(1).Nodes(1)
                     fresh.Close()

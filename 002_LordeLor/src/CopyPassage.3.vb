@@ -328,6 +328,7 @@ Partial Public Class CopyPassage
 
                 Dim SearchBoxFont = New Font(SearchBox.Font.Name, settings.SearchBoxFontSize, FontStyle.Regular, GraphicsUnit.Point)
                 SearchBox.Font = SearchBoxFont
+                CopyBox.Font = New Font(CopyBox.Font.Name, settings.SearchBoxFontSize, GraphicsUnit.Point)
 
                 Dim BibleListFont = New Font(settings.BibleListFontFace, settings.BibleListFontSize, FontStyle.Regular, GraphicsUnit.Point)
                 BibleTree.Font = BibleListFont
@@ -506,7 +507,7 @@ Partial Public Class CopyPassage
 
     End Sub
 
-    Private Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click
+    Friend Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click
 
         Try
             Dim passageText As String = GetCopyPassage(CopyBox.Text)

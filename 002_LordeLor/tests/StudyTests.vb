@@ -122,7 +122,17 @@ Public Class StudyTests
                                             Assert.Contains("Let there be light", Clipboard.GetText)
                                             f.MenuItem1.PerformClick()
                                         End Sub)
+                cp.LoadBibleText("1:2")
                 GoesTo(cp, cp.MIPCR, "Genesis 1:3")
+                Assert.Contains("Let there be light", cp.BibleText.Text)
+                cp.LoadBibleText("1:2")
+                Answer(Of PersonalXRef)(Sub(f)
+                                            f.CBTopics.SelectedIndex = 1
+                                            f.LBVerses.SelectedIndex = 0
+                                            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.LBVerses, {EventArgs.Empty})
+                                        End Sub)
+                GoesTo(cp, cp.MIPCR, "Genesis 1:3")
+                Assert.Contains("Let there be light", cp.BibleText.Text)
             End Sub)
     End Sub
 
@@ -319,13 +329,18 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub ResettingTheFontOfANoteGivesItTheColourChosenForNotes()
+    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotes_AndResettingItsFontGivesTheirColour()
         Run(Sub(cp)
                 Dim saved As Color = cp.settings.NScriptureFontColor
+                Dim savedBack As Color = cp.settings.NScriptureBGColor
                 cp.settings.NScriptureFontColor = Color.DarkBlue
+                cp.settings.NScriptureBGColor = Color.Honeydew
+                cp.settings.NotesPinSC = True
                 cp.settings.SaveSettings()
                 Try
                     Dim note As Notes = OpenNote(cp, 14)
+                    Assert.Equal(Color.Honeydew.ToArgb, note.NotesText.BackColor.ToArgb)
+                    Assert.True(note.TBTop.Pushed)
                     note.NotesText.Select(3, 1)
                     AnswerMessage(DialogResult.Yes)
                     Press(note, note.TBReset)
@@ -334,6 +349,8 @@ Public Class StudyTests
                     note.Close()
                 Finally
                     cp.settings.NScriptureFontColor = saved
+                    cp.settings.NScriptureBGColor = savedBack
+                    cp.settings.NotesPinSC = False
                     cp.settings.SaveSettings()
                 End Try
             End Sub)

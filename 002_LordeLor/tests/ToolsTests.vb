@@ -232,27 +232,33 @@ Public Class ToolsTests
     Public Sub DataFilesAreBackedUpAndRestored()
         Dim cp As CopyPassage = MainWindow()
         Dim backup As String = Path.Combine(DataFolder, "backup-" & Guid.NewGuid.ToString("N"))
-        Dim note As String = Path.Combine(DataFolder, "Notes", "Jude1_1.rtf")
-        Directory.CreateDirectory(Path.GetDirectoryName(note))
-        File.WriteAllText(note, "{\rtf1\ansi kept}")
+        Dim kept As String() = {Path.Combine("Notes", "Jude1_1.rtf"), Path.Combine("attachments", "scan1.png"), Path.Combine("referencestudy", "page1.png")}
+        For Each name As String In kept
+            Directory.CreateDirectory(Path.Combine(DataFolder, Path.GetDirectoryName(name)))
+            File.WriteAllText(Path.Combine(DataFolder, name), "{\rtf1\ansi kept}")
+        Next
         OnUi(Sub() Modal(Sub() cp.MMBackup.PerformClick(),
                          Sub(f)
                              CType(f, BackupRestore).txtFolder.Text = backup
                              CType(f, BackupRestore).btnOK.PerformClick()
                          End Sub,
                          Answer("Yes")))
-        For Each name As String In {"settings.cfg", "KJV.adb", "data.hlt", "contacts.db", "data.rdb", Path.Combine("Notes", "Jude1_1.rtf")}
+        For Each name As String In kept.Concat({"settings.cfg", "KJV.adb", "data.hlt", "contacts.db", "data.rdb"})
             Assert.True(File.Exists(Path.Combine(backup, name)), name)
         Next
 
-        File.Delete(note)
+        For Each name As String In kept
+            File.Delete(Path.Combine(DataFolder, name))
+        Next
         OnUi(Sub() Modal(Sub() cp.MMRestore.PerformClick(),
                          Sub(f)
                              CType(f, BackupRestore).txtFolder.Text = backup
                              CType(f, BackupRestore).btnOK.PerformClick()
                          End Sub,
                          Answer("Yes")))
-        Assert.Equal("{\rtf1\ansi kept}", File.ReadAllText(note))
+        For Each name As String In kept
+            Assert.Equal("{\rtf1\ansi kept}", File.ReadAllText(Path.Combine(DataFolder, name)))
+        Next
         OnUi(Sub() Assert.StartsWith("* King James Version *", cp.BibleVersion.Text))
     End Sub
 
@@ -383,6 +389,11 @@ Public Class ToolsTests
                  listen(2).PerformClick()
                  Assert.Equal("Genesis 1:1", settings.AudioMark)
                  cp.MenuItem38.PerformClick()
+                 File.Delete(mp3)
+                 Modal(Sub() listen(0).PerformClick(), Sub(f)
+                                                           Assert.Contains("Could not find the audio file", Shown(f))
+                                                           Answer("OK")(f)
+                                                       End Sub)
              End Sub)
         Assert.Equal({mp3, mp3, mp3}, Opened(record, 3))
     End Sub

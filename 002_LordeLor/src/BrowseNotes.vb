@@ -2,12 +2,13 @@ Imports System.IO
 Imports System.Data.OleDb
 Imports System.Globalization
 Imports System.Text.RegularExpressions
+Imports LordeLor.DataAccess
 
 ''' <summary>
 ''' Dialog that lists the saved files of one kind: "Notes" (verse notes), "Journal" (daily
-''' journals) or "Documents" (the General folder). Choosing a note sets VerseID to its verse in
-''' Version for the main window to go to; a journal or document opens in the notes editor through
-''' the owner's ShowNoteForm.
+''' journals) or "Documents" (the documents of wxr.db). Choosing a note sets VerseID to its verse
+''' in Version for the main window to go to; a journal opens in the notes editor through the
+''' owner's ShowNoteForm, a document in ReferenceStudy.
 ''' </summary>
 Public Class BrowseNotes
 
@@ -29,6 +30,10 @@ Public Class BrowseNotes
     ''' </summary>
     Public Class NoteItem
         Public FileName As String
+        ''' <summary>
+        ''' A document's id in wxr.db; documents have no file.
+        ''' </summary>
+        Public ReferenceID As Integer = -1
         Public Text As String
         Public BookName As String = ""
         Public Chapter As String = ""
@@ -47,8 +52,9 @@ Public Class BrowseNotes
         InitializeComponent()
         m_kind = kind
 
-        ' The editor saves under the same folders: Notes, Journal and General, in ConvergeFolder
-        ' when convergence is on and otherwise in the working folder.
+        ' The editor saves under the same folders, Notes and Journal, in ConvergeFolder when
+        ' convergence is on and otherwise in the working folder. Documents are in the wxr.db of
+        ' ConvergeFolder, or else of the program's folder (ReferenceDB's choice for a blank path).
         Dim settings As New AppSettings
         settings.LoadSettings()
         Dim folder As String = "Notes"
@@ -58,7 +64,7 @@ Public Class BrowseNotes
                 Me.Text = "Browse Journals"
                 Label1.Text = "Choose a day's journal to open:"
             Case "Documents"
-                folder = "General"
+                folder = ""
                 Me.Text = "Browse Documents"
                 Label1.Text = "Choose a document to open:"
             Case Else
@@ -73,7 +79,7 @@ Public Class BrowseNotes
     End Sub
 
     ''' <summary>
-    ''' The folder whose .rtf files are listed.
+    ''' The folder whose .rtf files are listed, or for documents the folder of wxr.db.
     ''' </summary>
     Public Property Folder() As String
         Get
@@ -90,6 +96,15 @@ Public Class BrowseNotes
     ''' </summary>
     Public Function GetSavedItems() As List(Of NoteItem)
         Dim items As New List(Of NoteItem)
+        If m_kind = "Documents" Then
+            ' By title, newest first, as the Documents menu lists them.
+            Dim db As New ReferenceDB(m_folder)
+            For Each t As ReferenceTitle In db.GetTitles
+                items.Add(New NoteItem With {.Text = t.Title, .ReferenceID = t.ReferenceID})
+            Next
+            db.CloseConnection()
+            Return items
+        End If
         If Not Directory.Exists(m_folder) Then Return items
 
         Dim books As Dictionary(Of String, KeyValuePair(Of Integer, String)) = Nothing
@@ -182,15 +197,19 @@ Public Class BrowseNotes
                     Return
                 End If
                 Me.DialogResult = DialogResult.OK
+            ElseIf m_kind = "Documents" Then
+                ' As a document of the Documents menu opens; the caller then reloads the titles.
+                Me.DialogResult = DialogResult.OK
+                Dim rs As New ReferenceStudy(item.ReferenceID)
+                rs.StartPosition = FormStartPosition.CenterParent
+                rs.ShowDialog()
             Else
                 Me.DialogResult = DialogResult.OK
                 ' The editor opens once this dialog has closed, so that it is not left behind the
                 ' main window when that is activated again.
                 Dim cp As CopyPassage = TryCast(Me.Owner, CopyPassage)
                 If cp IsNot Nothing Then
-                    Dim notetype As String = "General"
-                    If m_kind = "Journal" Then notetype = "Journal"
-                    cp.BeginInvoke(New Action(Of String, String)(AddressOf cp.ShowNoteForm), notetype, item.FileName)
+                    cp.BeginInvoke(New Action(Of String, String)(AddressOf cp.ShowNoteForm), "Journal", item.FileName)
                 End If
             End If
         Catch ex As Exception

@@ -21,16 +21,13 @@ Public Class DialogsTests
     End Sub
 
     <Fact>
-    Public Sub BrowseNotesListsJournalsNewestFirstAndDocumentsByTitle()
+    Public Sub BrowseNotesListsJournalsNewestFirst()
         Dim journals As New BrowseNotes("Journal")
         journals.Folder = NewFolder("03052024.rtf", "01012025.rtf", "12252023.rtf")
-        Dim documents As New BrowseNotes("Documents")
-        documents.Folder = NewFolder("Sermon plan.rtf", "apple harvest.rtf")
 
         Dim days = journals.GetSavedItems()
         Assert.Equal(New String() {"01012025.rtf", "03052024.rtf", "12252023.rtf"}, days.Select(Function(i) i.FileName).ToArray())
         Assert.Equal(New Date(2025, 1, 1).ToLongDateString, days(0).Text)
-        Assert.Equal(New String() {"apple harvest", "Sermon plan"}, documents.GetSavedItems().Select(Function(i) i.Text).ToArray())
     End Sub
 
     Private Shared Function NewFolder(ByVal ParamArray files() As String) As String

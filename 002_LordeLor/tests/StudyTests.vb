@@ -392,6 +392,30 @@ Public Class StudyTests
     End Sub
 
     <Fact>
+    Public Sub BrowseDocumentsListsTheSavedDocumentsAndOpensTheChosenOne()
+        Run(Sub(cp)
+                For Each title As String In {"Harvest plan", "Psalm study"}
+                    Answer(Of ReferenceStudy)(Sub(f)
+                                                  f.txtTitle.Text = title
+                                                  f.btnSave.PerformClick()
+                                              End Sub)
+                    cp.MenuItem12.PerformClick()
+                Next
+                Dim opened As String = ""
+                Answer(Of BrowseNotes)(Sub(f)
+                                           Dim titles As List(Of String) = f.lbxNotes.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList
+                                           Assert.Contains("Psalm study", titles)
+                                           Assert.Contains("Harvest plan", titles)
+                                           f.lbxNotes.SelectedIndex = titles.IndexOf("Harvest plan")
+                                           Answer(Of ReferenceStudy)(Sub(d) opened = d.txtTitle.Text)
+                                           f.btnOpen.PerformClick()
+                                       End Sub)
+                cp.MenuItem15.PerformClick()
+                Assert.Equal("Harvest plan", opened)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TasksAreShownAddedEditedAndDeleted()
         Run(Sub(cp)
                 cp.MenuItem53.PerformClick()

@@ -93,6 +93,9 @@ Partial Public Class CopyPassage
                         .parentwin = Me
                         .TopMost = settings.NotesPinSC()
                         .FullVerse = cscripture.GetPlainFullScripture
+                        ' Shown before the note is loaded, as Mono gives the whole text the box's
+                        ' font when the window is made.
+                        .Show()
                         ' In Bibles mode a note belongs to one verse reference. In other modes it
                         ' covers the whole chapter.
                         If settings.LastRead = "Bibles" Then
@@ -104,14 +107,6 @@ Partial Public Class CopyPassage
                         End If
                         ' Set after Reload, whose save of the note shown before marks that note's verse.
                         .cScripture = cscripture
-
-                        .Show()
-                        myfont = New Font(settings.NScriptureFontFace, settings.NScriptureFontSize(), FontStyle.Regular, GraphicsUnit.Point)
-                        mycolor = settings.NScriptureFontColor
-                        .NotesText.SelectionFont = myfont
-                        .NotesText.Font = myfont
-                        .NotesText.SelectionColor = mycolor
-                        .NotesText.ForeColor = mycolor
                         .Focus()
                     End With
 
@@ -172,15 +167,19 @@ Partial Public Class CopyPassage
                         .TopMost = settings.NotesPinGN()
                         .StartPosition = FormStartPosition.CenterParent
                         .Text = "Notes - Untitled"
+                        ' A new window gets the default font before the note is loaded, so that a
+                        ' saved note keeps its own.
+                        If Not .Visible Then
+                            myfont = New Font(settings.NGeneralFontFace, settings.NGeneralFontSize, FontStyle.Regular, GraphicsUnit.Point)
+                            mycolor = settings.NGeneralFontColor
+                            .NotesText.SelectionFont = myfont
+                            .NotesText.Font = myfont
+                            .NotesText.SelectionColor = mycolor
+                            .NotesText.ForeColor = mycolor
+                        End If
                         .Show()
                         ' Only the General form receives AddText.
                         .Reload(notefile, AddText)
-                        myfont = New Font(settings.NGeneralFontFace, settings.NGeneralFontSize, FontStyle.Regular, GraphicsUnit.Point)
-                        mycolor = settings.NGeneralFontColor
-                        .NotesText.SelectionFont = myfont
-                        .NotesText.Font = myfont
-                        .NotesText.SelectionColor = mycolor
-                        .NotesText.ForeColor = mycolor
                         .Focus()
                     End With
 

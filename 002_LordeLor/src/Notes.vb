@@ -653,6 +653,7 @@ Public Class Notes
             Loop
 
             NotesText.Rtf = line2
+            m_New = False
 
             sr.Close()
 
@@ -671,6 +672,7 @@ Public Class Notes
         NotesText.Select(NotesText.TextLength, 0)
 
         Dim mysettings As New LordeLor.AppSettings
+        mysettings.LoadSettings()
 
         Select Case m_NotesType
             Case "Notes"

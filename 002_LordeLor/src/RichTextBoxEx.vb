@@ -443,6 +443,10 @@ Public Class RichTextBoxEx
     ' characters with the font, takes the picture's own width for it.
     Private Const PictureChar As Char = ControlChars.Tab
 
+    ' The character that stands where a highlight changes in RTF written here; in RTF read here,
+    ' with the number of its colour added.
+    Private Const HighlightMark As Char = ChrW(&HE000)
+
     ' The rest of an RTF group, with the groups inside it, after its opening brace.
     Private Const GroupRest As String = "(?>[^{}]+|\{(?<d>)|\}(?<-d>))*(?(d)(?!))\}"
 
@@ -459,29 +463,95 @@ Public Class RichTextBoxEx
 
     ''' <summary>
     ''' The whole text as RTF. Mono's RichTextBox puts a picture that it reads at the start of its
-    ''' line, or shows a picture with properties as text, and writes none back; under Mono this
-    ''' property places the pictures where they stand and writes them back.
+    ''' line, or shows a picture with properties as text, and writes none back; it neither reads
+    ''' nor writes highlights, nor writes a paragraph's alignment. Under Mono this property places
+    ''' the pictures where they stand and the highlights, and writes them back with the alignment.
     ''' </summary>
     Public Shadows Property Rtf() As String
         Get
-            If m_pictures.Count = 0 Then Return MyBase.Rtf
+            If Not MonoText.Available Then Return MyBase.Rtf
             MendPictures()
             Dim places As List(Of KeyValuePair(Of Integer, Object)) = MonoText.Pictures(Me).FindAll(Function(p) m_pictures.ContainsKey(p.Value))
             Dim groups As New Queue(Of String)(places.Select(Function(p) m_pictures(p.Value).Group))
+            ' Each place where the highlight changes, with its character, and the highlight from there.
+            Dim t As String = Text
+            Dim marks As New List(Of KeyValuePair(Of Integer, Object))
+            Dim backs As New List(Of Color)
+            For Each run As TextRun In If(MonoText.ReadRuns(Me), New List(Of TextRun))
+                If run.Picture Is Nothing AndAlso Not SameColor(run.BackColor, If(backs.Count = 0, Color.Empty, backs.Last)) Then
+                    marks.Add(New KeyValuePair(Of Integer, Object)(run.Start, t(run.Start)))
+                    backs.Add(run.BackColor)
+                End If
+            Next
             ' Mono writes a picture's character as text; for this, the picture mark stands in it,
-            ' written as \'FFFC, and the group goes in its place.
+            ' written as \'FFFC, and the group goes in its place. So the highlight mark stands in
+            ' the character where the highlight changes, and \highlight and the character go there.
             MonoText.SetPictureChars(Me, places, PictureMark)
+            MonoText.SetPictureChars(Me, marks, HighlightMark)
             Dim value As String = MyBase.Rtf
             MonoText.SetPictureChars(Me, places, PictureChar)
-            Return System.Text.RegularExpressions.Regex.Replace(value, "\\'FFFC", Function(m) groups.Dequeue())
+            MonoText.SetPictureChars(Me, marks, Nothing)
+            value = System.Text.RegularExpressions.Regex.Replace(value, "\\'FFFC", Function(m) groups.Dequeue())
+            ' The highlights' colours follow Mono's, which count from 0, or the automatic colour.
+            Dim colours As List(Of Color) = backs.Where(Function(c) Not c.IsEmpty).Distinct().ToList()
+            If colours.Count > 0 AndAlso Not value.Contains("{\colortbl ") Then value = value.Replace("{\*\generator", "{\colortbl ;}" & Environment.NewLine & "{\*\generator")
+            Dim table As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\{\\colortbl ([^}]*)\}")
+            Dim first As Integer = table.Groups(1).Value.Split(";"c).Length - 1
+            If table.Success Then value = value.Insert(table.Index + table.Length - 1, String.Concat(colours.Select(Function(c) String.Format("\red{0}\green{1}\blue{2};", c.R, c.G, c.B))))
+            Dim k As Integer = -1
+            value = System.Text.RegularExpressions.Regex.Replace(value, "\\'E000", Function(m)
+                                                                           k += 1
+                                                                           Dim c As Char = CChar(marks(k).Value)
+                                                                           Return "\highlight" & If(backs(k).IsEmpty, 0, first + colours.IndexOf(backs(k))) & " " &
+                                                                               If(AscW(c) > 127, "\'" & Hex(AscW(c)), If("\{}".Contains(c), "\" & c, CStr(c)))
+                                                                       End Function)
+            ' Mono starts the first paragraph with \pard, and ends each other one with its line
+            ' feed, \par and a new line; each paragraph starts anew there in its alignment.
+            Dim para As Integer = 0
+            Return System.Text.RegularExpressions.Regex.Replace(value, "(?<=RichTextBox;\})\\pard|\n\\par\n", Function(m)
+                                                                                                   Dim align As HorizontalAlignment = MonoText.Alignment(Me, para)
+                                                                                                   para = t.IndexOf(ControlChars.Lf, para) + 1
+                                                                                                   Return m.Value.Replace("\pard", "") & "\pard " & {"", "\qr ", "\qc "}(align)
+                                                                                               End Function)
         End Get
         Set(ByVal value As String)
             m_pictures.Clear()
             Dim groups As List(Of String) = TakePictures(value)
+            ' Mono reads no highlight: in RTF written here, the highlight mark with the number of its
+            ' colour stands in each.
+            Dim colours As String() = System.Text.RegularExpressions.Regex.Match(value, "\{\\colortbl ?([^}]*)\}").Groups(1).Value.Split(";"c)
+            If MonoText.Available AndAlso value.Contains("{\*\generator Mono RichTextBox;}") Then value = System.Text.RegularExpressions.Regex.Replace(value, "\\highlight(\d+) ?", Function(m) "\u" & (AscW(HighlightMark) - &H10000 + CInt(m.Groups(1).Value)) & "?")
             MyBase.Rtf = value
             PlacePictures(groups, 0)
+            If MonoText.Available Then PlaceHighlights(colours)
+            ' Taking out the marks is no change to undo.
+            ClearUndo()
         End Set
     End Property
+
+    ''' <summary>
+    ''' Takes out the highlight marks of the RTF read and highlights the text from each to the next
+    ''' in the colour of its number in colours, or in none for 0.
+    ''' </summary>
+    Private Sub PlaceHighlights(ByVal colours As String())
+        Dim marks As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(Text, "[\uE000-\uE0FF]")
+        If marks.Count = 0 Then Return
+        For k As Integer = marks.Count - 1 To 0 Step -1
+            Me.Select(marks(k).Index, 1)
+            SelectedText = ""
+        Next
+        Dim stretches As New List(Of TextRun)
+        For k As Integer = 0 To marks.Count - 1
+            Dim n As Integer = AscW(marks(k).Value) - AscW(HighlightMark)
+            Dim rgb As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(If(n > 0 AndAlso n < colours.Length, colours(n), ""), "\\red(\d+)\\green(\d+)\\blue(\d+)")
+            Dim ends As Integer = If(k + 1 < marks.Count, marks(k + 1).Index - k - 1, TextLength)
+            If rgb.Success Then stretches.Add(New TextRun With {.Start = marks(k).Index - k, .Length = ends - marks(k).Index + k,
+                                                              .BackColor = Color.FromArgb(CInt(rgb.Groups(1).Value), CInt(rgb.Groups(2).Value), CInt(rgb.Groups(3).Value))})
+        Next
+        MonoText.SetHighlights(Me, stretches)
+        m_highlighted = stretches.Count > 0
+        Me.Select(TextLength, 0)
+    End Sub
 
     ''' <summary>
     ''' Under Mono, takes each picture group out of rtf, leaving the picture mark in its place.
@@ -818,6 +888,7 @@ Public Class RichTextBoxEx
         Private Shared ReadOnly GetLine As MethodInfo
         Private Shared ReadOnly LineText As FieldInfo
         Private Shared ReadOnly LineTags As FieldInfo
+        Private Shared ReadOnly LineAlignment As FieldInfo
         Private Shared ReadOnly TagNext As FieldInfo
         Private Shared ReadOnly TagStart As PropertyInfo
         Private Shared ReadOnly TagLength As PropertyInfo
@@ -851,7 +922,8 @@ Public Class RichTextBoxEx
             Dim lineType As Type = GetLine.ReturnType
             LineText = lineType.GetField("text", Flags)
             LineTags = lineType.GetField("tags", Flags)
-            If LineText Is Nothing OrElse LineTags Is Nothing Then Return
+            LineAlignment = lineType.GetField("alignment", Flags)
+            If LineText Is Nothing OrElse LineTags Is Nothing OrElse LineAlignment Is Nothing Then Return
             Dim tagType As Type = LineTags.FieldType
             TagNext = tagType.GetField("next", Flags)
             TagStart = tagType.GetProperty("Start", Flags)
@@ -926,6 +998,16 @@ Public Class RichTextBoxEx
         End Function
 
         ''' <summary>
+        ''' The alignment of the line that holds character at; Left when the lines cannot be
+        ''' matched to the text.
+        ''' </summary>
+        Public Shared Function Alignment(ByVal box As RichTextBox, ByVal at As Integer) As HorizontalAlignment
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            If lineList Is Nothing Then Return HorizontalAlignment.Left
+            Return CType(LineAlignment.GetValue(lineList.FindLast(Function(l) l.Value <= at).Key), HorizontalAlignment)
+        End Function
+
+        ''' <summary>
         ''' The place of each picture in the text, with its picture object.
         ''' </summary>
         Public Shared Function Pictures(ByVal box As RichTextBox) As List(Of KeyValuePair(Of Integer, Object))
@@ -963,13 +1045,14 @@ Public Class RichTextBoxEx
         End Function
 
         ''' <summary>
-        ''' Sets the character of each picture at its place.
+        ''' Sets the character of each picture at its place; with c Nothing, the character that each
+        ''' place holds.
         ''' </summary>
         Public Shared Sub SetPictureChars(ByVal box As RichTextBox, ByVal places As List(Of KeyValuePair(Of Integer, Object)), ByVal c As Char)
             Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
             For Each place As KeyValuePair(Of Integer, Object) In places
                 Dim entry As KeyValuePair(Of Object, Integer) = lineList.FindLast(Function(l) l.Value <= place.Key)
-                CType(LineText.GetValue(entry.Key), System.Text.StringBuilder)(place.Key - entry.Value) = c
+                CType(LineText.GetValue(entry.Key), System.Text.StringBuilder)(place.Key - entry.Value) = If(c = Nothing, CChar(place.Value), c)
             Next
         End Sub
 

@@ -653,6 +653,7 @@ Public Class Notes
             Loop
 
             NotesText.Rtf = line2
+            m_New = False
 
             sr.Close()
 

@@ -345,7 +345,7 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotes_AndResettingItsFontGivesTheirColour()
+    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotesAndResettingItsFontGivesTheirColour()
         Run(Sub(cp)
                 Dim saved As Color = cp.settings.NScriptureFontColor
                 Dim savedBack As Color = cp.settings.NScriptureBGColor

@@ -104,6 +104,12 @@ Public Class ReferenceScans
         Me.TextBox1.Focus()
     End Sub
 
+    ' The form disposes itself once it has closed, as ReferenceStudy does, so that no message box
+    ' shown over it is left for its finalizer to let go at exit.
+    Private Sub ReferenceScans_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
+
     Private Sub aqScan_ImageAcquired(ByVal sender As Object, ByVal e As Atalasoft.Twain.AcquireEventArgs) Handles aqScan.ImageAcquired
 
         If e.Image IsNot Nothing Then

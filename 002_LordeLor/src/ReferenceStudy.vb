@@ -310,6 +310,15 @@ Public Class ReferenceStudy
         m_db.CloseConnection()
     End Sub
 
+    ''' <summary>
+    ''' The form disposes itself once it has closed, as Notes does. Mono makes it the owner of the
+    ''' message boxes shown over it, and the finalizer of a form left undisposed lets them go by
+    ''' laying the form out again, at exit, when its font may be gone already.
+    ''' </summary>
+    Private Sub ReferenceStudy_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
+
 #End Region
 
 End Class

@@ -392,9 +392,7 @@ Public Class StudyTests
     <Fact>
     Public Sub DocumentsAreWrittenWithAScanListedMadeActiveAndGivenVerses()
         Run(Sub(cp)
-                Dim picture As String = Path.Combine(DataFolder, "scan.png")
-                Call New Bitmap(8, 8).Save(picture)
-                Environment.SetEnvironmentVariable("LORDELOR_SCAN_IMAGE", picture)
+                ScanBlankPicture()
                 Answer(Of ReferenceStudy)(Sub(f)
                                               f.txtTitle.Text = "Sermon"
                                               f.rtbNotes.Text = "Outline."
@@ -445,6 +443,33 @@ Public Class StudyTests
                                        End Sub)
                 cp.MenuItem15.PerformClick()
                 Assert.Equal("Harvest plan", opened)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ADocumentAndItsScanClosedAfterTheirPromptsLeaveNothingForTheFinalizerToLayOut()
+        Run(Sub(cp)
+                ScanBlankPicture()
+                Dim forms As New List(Of Form)
+                Answer(Of ReferenceStudy)(Sub(f)
+                                              forms.Add(f)
+                                              f.txtTitle.Text = "Closing"
+                                              Answer(Of ReferenceScans)(Sub(s)
+                                                                            forms.Add(s)
+                                                                            s.Button1.PerformClick()
+                                                                            AnswerMessage(DialogResult.OK)
+                                                                            s.Button1.PerformClick()
+                                                                        End Sub)
+                                              f.btnScan.PerformClick()
+                                              AnswerMessage(DialogResult.Yes)
+                                              f.btnClose.PerformClick()
+                                          End Sub)
+                cp.MenuItem12.PerformClick()
+                ' At exit the finalizers run in any order: a form's font can go before the form.
+                For Each f As Form In forms
+                    f.Font.Dispose()
+                    GetType(System.ComponentModel.Component).GetMethod("Finalize", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, Nothing)
+                Next
             End Sub)
     End Sub
 
@@ -590,6 +615,15 @@ Public Class StudyTests
 
     Private Shared Sub Press(ByVal note As Notes, ByVal button As ToolBarButton)
         GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(note.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(button)})
+    End Sub
+
+    ''' <summary>
+    ''' Has the Twain stand-in scan a blank picture.
+    ''' </summary>
+    Private Shared Sub ScanBlankPicture()
+        Dim picture As String = Path.Combine(DataFolder, "scan.png")
+        Call New Bitmap(8, 8).Save(picture)
+        Environment.SetEnvironmentVariable("LORDELOR_SCAN_IMAGE", picture)
     End Sub
 
     Private Shared Sub AnswerTopic(ByVal name As String)

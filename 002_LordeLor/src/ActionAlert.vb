@@ -76,4 +76,9 @@ Public Class ActionAlert
         Return Nothing
     End Function
 
+    ' The form disposes itself once it has closed, as ReferenceStudy does (see there).
+    Private Sub ActionAlert_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
+
 End Class

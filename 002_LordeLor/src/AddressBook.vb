@@ -955,6 +955,7 @@ Public Class AddressBook
                 ' index is -1 and the selection is cleared.
                 ContactItems.SelectedIndex = i
                 myreader.Close()
+                addform.Dispose()
                 Exit Sub
             End If
             myreader.Close()
@@ -995,6 +996,7 @@ Public Class AddressBook
                 ContactItems.SelectedIndex = i
             End If
         End If
+        addform.Dispose()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -1276,6 +1278,7 @@ Public Class AddressBook
                     cbAddressBooks.SelectedIndex = i
                     m_hold = False
                 End If
+                nb.Dispose()
             Else
                 m_addressbook = cbAddressBooks.Items(cbAddressBooks.SelectedIndex)
             End If
@@ -1306,6 +1309,7 @@ Public Class AddressBook
                     GetOutlookContacts(dlg.FolderName.EntryID)
                     Cursor = Cursors.Default
                 End If
+                dlg.Dispose()
             End If
 
         Catch ex As Exception

@@ -38,6 +38,7 @@ Public Class Attachments
 
     Private Sub Attachments_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         db.CloseConnection()
+        Me.Dispose()
     End Sub
 
     ''' <summary>
@@ -93,6 +94,7 @@ Public Class Attachments
         If sf.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso sf.si IsNot Nothing Then
             LoadFiles(sf.si.ID)
         End If
+        sf.Dispose()
     End Sub
 
     Private Sub btnAddFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddFile.Click
@@ -114,6 +116,7 @@ Public Class Attachments
         If sf.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             LoadFiles(si.ID)
         End If
+        sf.Dispose()
     End Sub
 
     ''' <summary>

@@ -120,6 +120,7 @@ Public Class BackupRestore
         If progress.cancelled Then
             MessageBox.Show(If(IsBackup(), "The backup was cancelled.", "The restore was cancelled."), "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
+        progress.Dispose()
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 

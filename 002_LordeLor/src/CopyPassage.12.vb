@@ -373,6 +373,7 @@ Partial Public Class CopyPassage
             dbh.ReOpen()
             LoadTopicsMenu()
         End If
+        topicsForm.Dispose()
 
         Return
 

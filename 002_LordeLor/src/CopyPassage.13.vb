@@ -458,6 +458,7 @@ Partial Public Class CopyPassage
             BackupDlg.ShowDialog(Me)
             settings.LastBackupAppSetting = BackupDlg.GetBackupOnExit
             settings.LastBackupDirectory = BackupDlg.GetInitialDir
+            BackupDlg.Dispose()
             settings.LastBackupOverwrite = True
             settings.SaveSettings()
             dbh.OpenDB(dd.ShortName)
@@ -487,6 +488,7 @@ Partial Public Class CopyPassage
             settings.LoadSettings()
             settings.LastBackupAppSetting = BackupDlg.GetBackupOnExit
             settings.LastBackupDirectory = BackupDlg.GetInitialDir
+            BackupDlg.Dispose()
             settings.LastBackupOverwrite = True
             settings.Version = 0
             settings.Commentary = 0
@@ -582,6 +584,7 @@ Partial Public Class CopyPassage
         bnd.VerseID = -1
         bnd.StartPosition = FormStartPosition.CenterParent
         bnd.ShowDialog(Me)
+        bnd.Dispose()
     End Sub
 
     Private Sub MenuItem12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
@@ -600,6 +603,7 @@ Partial Public Class CopyPassage
         bnd = New BrowseNotes("Documents")
         bnd.StartPosition = FormStartPosition.CenterParent
         bnd.ShowDialog(Me)
+        bnd.Dispose()
         LoadActiveStudies()
     End Sub
 

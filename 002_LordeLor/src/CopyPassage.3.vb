@@ -479,24 +479,25 @@ Partial Public Class CopyPassage
             'backup data if forced
             If settings.LastBackupAppSetting = True Then
 
-                Dim dlgBackupRestore As New BRProgress
-                dlgBackupRestore.Text = "Backup Up Data"
-                dlgBackupRestore.overwrite = True
-                dlgBackupRestore.pathtext = settings.LastBackupDirectory
-                dlgBackupRestore.brtype = "backup"
+                Using dlgBackupRestore As New BRProgress
+                    dlgBackupRestore.Text = "Backup Up Data"
+                    dlgBackupRestore.overwrite = True
+                    dlgBackupRestore.pathtext = settings.LastBackupDirectory
+                    dlgBackupRestore.brtype = "backup"
 
 
-                If dlgBackupRestore.ShowDialog(Me) = DialogResult.OK Then
-                    If dlgBackupRestore.cancelled = True Then
-                        MessageBox.Show("The backup was cancelled.", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                        Exit Sub
-                    ElseIf dlgBackupRestore.pathexists = False Then
-                        MessageBox.Show("The backup path does not exist!", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                        Exit Sub
-                    Else
-                        Exit Sub
+                    If dlgBackupRestore.ShowDialog(Me) = DialogResult.OK Then
+                        If dlgBackupRestore.cancelled = True Then
+                            MessageBox.Show("The backup was cancelled.", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                            Exit Sub
+                        ElseIf dlgBackupRestore.pathexists = False Then
+                            MessageBox.Show("The backup path does not exist!", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                            Exit Sub
+                        Else
+                            Exit Sub
+                        End If
                     End If
-                End If
+                End Using
 
             End If
 

@@ -99,6 +99,7 @@ Partial Public Class CopyPassage
                     ScrollToVerse(hlrange, False)
                 Else : LoadBibleText()
                 End If
+                formBrowseNotes.Dispose()
             Else : MessageBox.Show("To browse your scripture notes, please switch to Bibles first.", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception

@@ -124,4 +124,9 @@ Public Class ListTopics
             End If
         End If
     End Sub
+
+    ' The form disposes itself once it has closed, as ReferenceStudy does (see there).
+    Private Sub ListTopics_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
 End Class

@@ -279,6 +279,7 @@ Public Class Notes
                         NotesText.InsertImage(ci.MyImage)
                     End If
                 End If
+                ci.Dispose()
 
                 Exit Sub
             Case "cut"

@@ -411,6 +411,11 @@ Partial Public Class OptionsForm
       Me.DialogResult = Windows.Forms.DialogResult.OK
    End Sub
 
+   ' The form disposes itself once it has closed, as ReferenceStudy does (see there).
+   Private Sub OptionsForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+      Me.Dispose()
+   End Sub
+
    ''' <summary>
    ''' One set of note controls edits three note types. Switching type reloads those controls from
    ''' that type's own settings. NotesTypeBox.Text already holds the new type when FontFaceBoxN and

@@ -136,4 +136,9 @@ Public Class OtherXRef
 
     End Sub
 
+    ' The form disposes itself once it has closed, as ReferenceStudy does (see there).
+    Private Sub OtherXRef_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
+
 End Class

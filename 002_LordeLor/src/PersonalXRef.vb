@@ -676,4 +676,9 @@ Public Class PersonalXRef
             Me.Close()
         End If
     End Sub
+
+    ' The form disposes itself once it has closed, as ReferenceStudy does (see there).
+    Private Sub PersonalXRef_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Me.Dispose()
+    End Sub
 End Class

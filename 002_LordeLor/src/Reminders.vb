@@ -29,6 +29,7 @@ Public Class Reminders
 
     Private Sub Reminders_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         db.CloseConnection()
+        Me.Dispose()
     End Sub
 
     ''' <summary>

@@ -447,7 +447,7 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub ADocumentAndItsScanClosedAfterTheirPromptsLeaveNothingForTheFinalizerToLayOut()
+    Public Sub DialogsClosedAfterTheirMessagesLeaveNothingForTheFinalizerToLayOut()
         Run(Sub(cp)
                 ScanBlankPicture()
                 Dim forms As New List(Of Form)
@@ -465,6 +465,43 @@ Public Class StudyTests
                                               f.btnClose.PerformClick()
                                           End Sub)
                 cp.MenuItem12.PerformClick()
+                ' A new contact and a reminder, each first without its text.
+                Answer(Of AddContact)(Sub(f)
+                                          forms.Add(f)
+                                          AnswerMessage(DialogResult.OK)
+                                          f.btnOK.PerformClick()
+                                          f.btnCancel.PerformClick()
+                                      End Sub)
+                cp.MenuItem56.PerformClick()
+                Dim ab As AddressBook = Application.OpenForms.OfType(Of AddressBook).Single
+                ab.Button3.PerformClick()
+                ab.Close()
+                Answer(Of Reminders)(Sub(f)
+                                         forms.Add(f)
+                                         AnswerMessage(DialogResult.OK)
+                                         f.btnAdd.PerformClick()
+                                         f.btnClose.PerformClick()
+                                     End Sub)
+                cp.MenuItem58.PerformClick()
+                ' A backup to a new folder, then a restore from a folder that holds none and from the backup.
+                Dim backup As String = Path.Combine(DataFolder, "backup-" & Guid.NewGuid.ToString("N"))
+                Answer(Of BackupRestore)(Sub(f)
+                                             forms.Add(f)
+                                             f.txtFolder.Text = backup
+                                             AnswerMessage(DialogResult.Yes)
+                                             f.btnOK.PerformClick()
+                                         End Sub)
+                cp.MMBackup.PerformClick()
+                Answer(Of BackupRestore)(Sub(f)
+                                             forms.Add(f)
+                                             f.txtFolder.Text = backup & "-none"
+                                             AnswerMessage(DialogResult.OK)
+                                             f.btnOK.PerformClick()
+                                             f.txtFolder.Text = backup
+                                             AnswerMessage(DialogResult.Yes)
+                                             f.btnOK.PerformClick()
+                                         End Sub)
+                cp.MMRestore.PerformClick()
                 ' At exit the finalizers run in any order: a form's font can go before the form.
                 For Each f As Form In forms
                     f.Font.Dispose()

@@ -288,7 +288,7 @@ Partial Public Class CopyPassage
                 ' ignored. Split always gives a second part here because "#" was found.
                 If Uri.TryCreate(Convert.ToString(Parts(1)), UriKind.Absolute, target) AndAlso _
                     (target.Scheme = Uri.UriSchemeHttp OrElse target.Scheme = Uri.UriSchemeHttps) Then
-                    System.Diagnostics.Process.Start(target.AbsoluteUri)
+                    System.Diagnostics.Process.Start("xdg-open", target.AbsoluteUri)
                 End If
             Else
                 If settings.LastRead = "Books" Then

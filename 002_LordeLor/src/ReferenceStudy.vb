@@ -204,7 +204,7 @@ Public Class ReferenceStudy
             Exit Sub
         End If
         Try
-            Process.Start(file)
+            Process.Start("xdg-open", """" & file & """")
         Catch ex As Exception
             Dim ef As New ErrorForm(ex, file)
             ef.ShowDialog()

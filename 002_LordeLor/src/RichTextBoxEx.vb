@@ -18,6 +18,7 @@ Public Class RichTextBoxEx
     Private m_runsText As String
     Private m_highlighted As Boolean
     Private m_hidden As String = ""
+    Private m_hiddenAt As New Dictionary(Of Integer, String)
 
     ''' <summary>
     ''' A stretch of text marked as a link, with the text it held when marked.
@@ -102,14 +103,17 @@ Public Class RichTextBoxEx
 
     ''' <summary>
     ''' Makes the selected text a link, or no longer one. A click on a link raises LinkClicked
-    ''' with the link's text. A link lasts while its text stays where it was.
+    ''' with the link's text, and the hidden text that the RTF set through Rtf held right after it.
+    ''' A link lasts while its text stays where it was.
     ''' </summary>
     Public Sub SetSelectionLink(ByVal link As Boolean)
         Dim start As Integer = SelectionStart
         Dim linkText As String = SelectedText
         m_links.RemoveAll(Function(r) r.Start < start + linkText.Length AndAlso start < r.Start + r.Length)
         If link AndAlso linkText.Length > 0 Then
-            m_links.Add(New LinkRange With {.Start = start, .Length = linkText.Length, .Text = linkText, .Hidden = m_hidden})
+            Dim hidden As String = Nothing
+            If Not m_hiddenAt.TryGetValue(start + linkText.Length, hidden) Then hidden = m_hidden
+            m_links.Add(New LinkRange With {.Start = start, .Length = linkText.Length, .Text = linkText, .Hidden = hidden})
         End If
     End Sub
 
@@ -447,6 +451,9 @@ Public Class RichTextBoxEx
     ' with the number of its colour added.
     Private Const HighlightMark As Char = ChrW(&HE000)
 
+    ' The character that stands for a hidden part in RTF read here.
+    Private Const HiddenMark As Char = ChrW(&HE100)
+
     ' The rest of an RTF group, with the groups inside it, after its opening brace.
     Private Const GroupRest As String = "(?>[^{}]+|\{(?<d>)|\}(?<-d>))*(?(d)(?!))\}"
 
@@ -464,8 +471,10 @@ Public Class RichTextBoxEx
     ''' <summary>
     ''' The whole text as RTF. Mono's RichTextBox puts a picture that it reads at the start of its
     ''' line, or shows a picture with properties as text, and writes none back; it neither reads
-    ''' nor writes highlights, nor writes a paragraph's alignment. Under Mono this property places
-    ''' the pictures where they stand and the highlights, and writes them back with the alignment.
+    ''' nor writes highlights, nor writes a paragraph's alignment; it drops hidden text and links no
+    ''' e-mail address. Under Mono this property places the pictures where they stand and the
+    ''' highlights, and writes them back with the alignment; it keeps each hidden part by its place,
+    ''' and with DetectUrls makes each e-mail address a link.
     ''' </summary>
     Public Shadows Property Rtf() As String
         Get
@@ -521,9 +530,15 @@ Public Class RichTextBoxEx
             ' colour stands in each.
             Dim colours As String() = System.Text.RegularExpressions.Regex.Match(value, "\{\\colortbl ?([^}]*)\}").Groups(1).Value.Split(";"c)
             If MonoText.Available AndAlso value.Contains("{\*\generator Mono RichTextBox;}") Then value = System.Text.RegularExpressions.Regex.Replace(value, "\\highlight(\d+) ?", Function(m) "\u" & (AscW(HighlightMark) - &H10000 + CInt(m.Groups(1).Value)) & "?")
+            Dim hidden As New Queue(Of String)
+            If MonoText.Available Then value = System.Text.RegularExpressions.Regex.Replace(value, "\\v (.*?)\\v0", Function(m)
+                                                                                                      hidden.Enqueue(m.Groups(1).Value)
+                                                                                                      Return "\u" & (AscW(HiddenMark) - &H10000) & "?"
+                                                                                                  End Function)
             MyBase.Rtf = value
             PlacePictures(groups, 0)
             If MonoText.Available Then PlaceHighlights(colours)
+            PlaceHidden(hidden)
             ' Taking out the marks is no change to undo.
             ClearUndo()
         End Set
@@ -551,6 +566,25 @@ Public Class RichTextBoxEx
         MonoText.SetHighlights(Me, stretches)
         m_highlighted = stretches.Count > 0
         Me.Select(TextLength, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Takes out the hidden marks of the RTF read and keeps each hidden part by the place where it
+    ''' stood; under Mono with DetectUrls, makes each e-mail address a link.
+    ''' </summary>
+    Private Sub PlaceHidden(ByVal hidden As Queue(Of String))
+        m_hiddenAt.Clear()
+        Dim at As Integer = Text.IndexOf(HiddenMark)
+        While at >= 0
+            Me.Select(at, 1)
+            SelectedText = ""
+            m_hiddenAt(at) = hidden.Dequeue()
+            at = Text.IndexOf(HiddenMark)
+        End While
+        If Not MonoText.Available OrElse Not DetectUrls Then Return
+        For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(Text, "[\w.+-]+@[\w-]+(\.[\w-]+)+")
+            m_links.Add(New LinkRange With {.Start = m.Index, .Length = m.Length, .Text = m.Value, .Hidden = ""})
+        Next
     End Sub
 
     ''' <summary>

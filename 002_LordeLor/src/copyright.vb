@@ -14,11 +14,11 @@ Public Class copyright
   Private Sub RichTextBox1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles RichTextBox1.LinkClicked
 
     If e.LinkText.IndexOf("@"c) >= 0 Then
-      System.Diagnostics.Process.Start("mailto:" + e.LinkText)
+      System.Diagnostics.Process.Start("xdg-open", "mailto:" + e.LinkText)
     ElseIf e.LinkText.StartsWith("http://") Then
-      System.Diagnostics.Process.Start(e.LinkText)
+      System.Diagnostics.Process.Start("xdg-open", e.LinkText)
     ElseIf e.LinkText.StartsWith("www.") Then
-      System.Diagnostics.Process.Start("http://" + e.LinkText)
+      System.Diagnostics.Process.Start("xdg-open", "http://" + e.LinkText)
     End If
 
   End Sub

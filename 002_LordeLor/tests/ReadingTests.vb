@@ -97,17 +97,36 @@ Public Class ReadingTests
         Dim dialogs As List(Of String) = Reading(
             Sub(cp)
                 Copy(cp, "Genesis 2:7")
-                ClickLink(cp)
+                ClickLink(cp, "[1]")
                 Dim notes As Footnotes = Application.OpenForms.OfType(Of Footnotes)().Single()
                 Assert.Equal("Genesis 2:7, Note 1", notes.Text)
                 Assert.Contains("sounds like the word for ground, adamah.", notes.FootText.Text)
                 notes.Close()
 
                 cp.MMViewBooks.PerformClick()
-                ClickLink(cp)
+                ClickLink(cp, "[1]")
             End Sub)
         Assert.Equal(1, dialogs.Count)
         Assert.Contains("James 2:19: You believe that God is one.", dialogs(0))
+    End Sub
+
+    <Fact>
+    Public Sub TheCopyrightsWebAndEmailLinksAndABooksWebLinkAreHandedToTheOpener()
+        Dim record As String = ToolsTests.Opener()
+        Dim main As CopyPassage = MainWindow()
+        OnUi(Sub() ToolsTests.Modal(Sub() main.BibleTree.SelectedNode = main.BibleTree.Nodes(0),
+                                    Sub(f)
+                                        Dim box As RichTextBoxEx = CType(f, copyright).RichTextBox1
+                                        Click(box, box.Text.IndexOf("www."))
+                                        Click(box, box.Text.IndexOf("editor@"))
+                                        f.Close()
+                                    End Sub))
+        Assert.Empty(Reading(
+            Sub(cp)
+                cp.MMViewBooks.PerformClick()
+                ClickLink(cp, "[3]")
+            End Sub))
+        Assert.Equal({"http://www.kingjames.example", "mailto:editor@kingjames.example", "http://www.demons.example/"}, ToolsTests.Opened(record, 3))
     End Sub
 
     <Fact>
@@ -212,12 +231,25 @@ Public Class ReadingTests
     End Function
 
     ''' <summary>
-    ''' A left click on the first [1] link in the reading pane.
+    ''' A left click on the first link of this text in the reading pane, with the mouse over it.
     ''' </summary>
-    Private Shared Sub ClickLink(ByVal cp As CopyPassage)
-        Dim p As Point = PointAt(cp, cp.BibleText.Text.IndexOf("[1]") + 1)
-        Dim up As MethodInfo = GetType(RichTextBoxEx).GetMethod("OnMouseUp", Flags)
-        up.Invoke(cp.BibleText, New Object() {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)})
+    Private Shared Sub ClickLink(ByVal cp As CopyPassage, ByVal link As String)
+        Dim index As Integer = cp.BibleText.Text.IndexOf(link) + 1
+        PointAt(cp, index)
+        Click(cp.BibleText, index)
+    End Sub
+
+    ''' <summary>
+    ''' A left click on the box's character at index: the mouse moves there, goes down and up. Mono
+    ''' finds the web addresses that it makes links as it draws the box.
+    ''' </summary>
+    Private Shared Sub Click(ByVal box As RichTextBoxEx, ByVal index As Integer)
+        box.Refresh()
+        Dim p As Point = box.GetPositionFromCharIndex(index)
+        p.Offset(2, 4)
+        For Each name As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(RichTextBoxEx).GetMethod(name, Flags).Invoke(box, {New MouseEventArgs(If(name = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, p.X, p.Y, 0)})
+        Next
     End Sub
 
     ''' <summary>

@@ -390,7 +390,9 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub DocumentsAreWrittenWithAScanListedMadeActiveAndGivenVerses()
+    Public Sub DocumentsAreWrittenWithAScanThatOpensListedMadeActiveAndGivenVerses()
+        Dim record As String = ToolsTests.Opener()
+        Dim file As String = Nothing
         Run(Sub(cp)
                 ScanBlankPicture()
                 Answer(Of ReferenceStudy)(Sub(f)
@@ -410,6 +412,9 @@ Public Class StudyTests
                 Popup(cp, cp.DispText.GetBeginOfLineP(5) + 15)
                 Answer(Of ReferenceStudy)(Sub(f)
                                               Assert.Equal("Page one", f.lvFiles.Items(0).Text)
+                                              f.lvFiles.Items(0).Selected = True
+                                              f.btnOpenFile.PerformClick()
+                                              file = Path.Combine(DataFolder, "referencestudy", CType(f.lvFiles.Items(0).Tag, ReferenceFile).FileName)
                                               f.btnSave.PerformClick()
                                               f.btnClose.PerformClick()
                                           End Sub)
@@ -420,6 +425,7 @@ Public Class StudyTests
                                           End Sub)
                 cp.MenuItem64.MenuItems(4).PerformClick()
             End Sub)
+        Assert.Equal({file}, ToolsTests.Opened(record, 1))
     End Sub
 
     <Fact>

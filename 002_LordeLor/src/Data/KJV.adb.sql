@@ -69,7 +69,7 @@ insert into books (id, book, abbrev, chapters) values (63, '2 John', '2 John', 1
 insert into books (id, book, abbrev, chapters) values (64, '3 John', '3 John', 1);
 insert into books (id, book, abbrev, chapters) values (65, 'Jude', 'Jude', 1);
 insert into books (id, book, abbrev, chapters) values (66, 'Revelation', 'Rev', 22);
-insert into details (description, comments) values ('King James Version', '\b The Holy Bible, King James Version\b0\par The text of the King James Version (Authorized Version, 1611; standard text of 1769) is in the public domain. In the United Kingdom the rights are vested in the Crown.\par This sample volume holds Genesis 1-2, Psalm 23, John 3 and 1 John 2.\par ');
+insert into details (description, comments) values ('King James Version', '\b The Holy Bible, King James Version\b0\par The text of the King James Version (Authorized Version, 1611; standard text of 1769) is in the public domain. In the United Kingdom the rights are vested in the Crown.\par This sample volume holds Genesis 1-2, Psalm 23, John 3 and 1 John 2.\par Web: www.kingjames.example E-mail: editor@kingjames.example\par ');
 insert into bible (id, [book id], chapter, verse, scripture) values (1001001, 1, 1, 1, 'In the beginning God created the heaven and the earth.');
 insert into bible (id, [book id], chapter, verse, scripture) values (1001002, 1, 1, 2, 'And the earth was without form, and void; and darkness was upon the face of the deep. And the Spirit of God moved upon the face of the waters.');
 insert into bible (id, [book id], chapter, verse, scripture) values (1001003, 1, 1, 3, 'And God said, Let there be light: and there was light.');

@@ -159,8 +159,13 @@ Public Class RichTextBoxEx
     Private Function LinkAt(ByVal pt As Point) As String
         If m_links.Count = 0 OrElse TextLength = 0 Then Return Nothing
         Dim i As Integer = GetCharIndexFromPosition(pt)
-        ' The nearest character can lie beside the point, as past the end of a line.
+        ' The nearest character can lie beside the point, as past the end of a line. Mono gives the
+        ' character after the point for the right part of a character.
         Dim left As Point = GetPositionFromCharIndex(i)
+        If pt.X < left.X AndAlso i > 0 AndAlso GetPositionFromCharIndex(i - 1).Y = left.Y Then
+            i -= 1
+            left = GetPositionFromCharIndex(i)
+        End If
         Dim right As Integer = left.X + Font.Height
         If i + 1 < TextLength Then
             Dim nextChar As Point = GetPositionFromCharIndex(i + 1)

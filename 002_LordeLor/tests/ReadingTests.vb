@@ -240,13 +240,13 @@ Public Class ReadingTests
     End Sub
 
     ''' <summary>
-    ''' A left click on the box's character at index: the mouse moves there, goes down and up. Mono
+    ''' A left click on the right part of the box's character at index: the mouse moves there, goes down and up. Mono
     ''' finds the web addresses that it makes links as it draws the box.
     ''' </summary>
     Private Shared Sub Click(ByVal box As RichTextBoxEx, ByVal index As Integer)
         box.Refresh()
         Dim p As Point = box.GetPositionFromCharIndex(index)
-        p.Offset(2, 4)
+        p.Offset((box.GetPositionFromCharIndex(index + 1).X - p.X) * 3 \ 4, 4)
         For Each name As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
             GetType(RichTextBoxEx).GetMethod(name, Flags).Invoke(box, {New MouseEventArgs(If(name = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, p.X, p.Y, 0)})
         Next

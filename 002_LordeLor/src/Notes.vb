@@ -273,7 +273,7 @@ Public Class Notes
                 Dim myimage As Image = Nothing
                 ci = New ChooseInsert
                 ci.TopMost = Me.TopMost
-                If ci.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If ci.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     If ci.MyImage IsNot Nothing Then
                         ' Put in as RTF: Mono's clipboard does not give back a bitmap.
                         NotesText.InsertImage(ci.MyImage)
@@ -366,6 +366,10 @@ Public Class Notes
                 FontPicker.Font = NotesText.SelectionFont
                 FontPicker.Color = NotesText.SelectionColor
                 FontPicker.ShowColor = True
+                ' Mono's font dialog makes its window before it takes the owner given here, and so
+                ' opened under a note kept on top; its window is given the note as owner first.
+                Dim dialogForm As Reflection.FieldInfo = GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(FontPicker), Form).Owner = Me
                 FontPicker.ShowDialog(Me)
                 NotesText.SelectionFont = FontPicker.Font
                 NotesText.SelectionColor = FontPicker.Color

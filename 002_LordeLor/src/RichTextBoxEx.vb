@@ -18,6 +18,7 @@ Public Class RichTextBoxEx
     Private m_runsText As String
     Private m_highlighted As Boolean
     Private m_hidden As String = ""
+    Private m_colours As New List(Of String)
 
     ''' <summary>
     ''' A stretch of text marked as a link, with the text it held when marked.
@@ -238,18 +239,34 @@ Public Class RichTextBoxEx
 
     ''' <summary>
     ''' The selected text as RTF. Mono writes its colour table without the leading automatic
-    ''' colour and counts colours from 0, the first of them in use from the start; read here, the
-    ''' table and numbers are as Windows writes them, so RTF that the program puts around them
-    ''' (with its own colour table) keeps the colours. Mono's RTF reader drops hidden text
-    ''' (\v ... \v0): under Mono the hidden text of the last RTF set here is kept, and the next
-    ''' link's click names it after the link's text, as on Windows.
+    ''' colour, in the order that it meets the colours, a colour set again (as the highlighter's
+    ''' black) as an entry of its own; it counts colours from 0, the first of them in use from the
+    ''' start, and writes no highlight. Read here, each colour has the number of its first entry
+    ''' in the colour table of the RTF last set in Rtf, without its empty entries, other colours
+    ''' following, so RTF that the program puts around the selection (with its own colour table,
+    ''' made so) keeps the colours; the highlights are written as Rtf writes them. Mono's RTF
+    ''' reader drops hidden text (\v ... \v0): under Mono the hidden text of the last RTF set here
+    ''' is kept, and the next link's click names it after the link's text, as on Windows.
     ''' </summary>
     Public Shadows Property SelectedRtf() As String
         Get
+            If Not MonoText.Available Then Return MyBase.SelectedRtf
+            Dim backs As New List(Of Color)
+            Dim marks As List(Of KeyValuePair(Of Integer, Object)) = HighlightChanges(SelectionStart, SelectionStart + SelectedLength(), backs)
+            MonoText.SetPictureChars(Me, marks, HighlightMark)
             Dim rtf As String = MyBase.SelectedRtf
-            If Not MonoText.Available OrElse Not rtf.Contains("{\colortbl \red") Then Return rtf
-            rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\cf(\d+)", Function(m) "\cf" & (CInt(m.Groups(1).Value) + 1))
-            Return rtf.Replace("{\colortbl ", "{\colortbl ;").Replace("{\*\generator Mono RichTextBox;}", "{\*\generator Mono RichTextBox;}\cf1")
+            MonoText.SetPictureChars(Me, marks, Nothing)
+            If Not rtf.Contains("{\colortbl ") Then rtf = rtf.Replace("{\*\generator", "{\colortbl }" & Environment.NewLine & "{\*\generator")
+            Dim mono As String() = System.Text.RegularExpressions.Regex.Match(rtf, "\{\\colortbl ([^}]*)\}").Groups(1).Value.Split(";"c)
+            Dim table As New List(Of String)(m_colours)
+            Dim number As Func(Of String, Integer) = Function(c)
+                                                         If Not table.Contains(c) Then table.Add(c)
+                                                         Return table.IndexOf(c) + 1
+                                                     End Function
+            rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\cf(\d+)", Function(m) "\cf" & number(mono(CInt(m.Groups(1).Value))))
+            rtf = PutHighlights(rtf, marks, backs, Function(c) number(String.Format("\red{0}\green{1}\blue{2}", c.R, c.G, c.B)))
+            If mono(0) <> "" Then rtf = rtf.Replace("{\*\generator Mono RichTextBox;}", "{\*\generator Mono RichTextBox;}\cf" & number(mono(0)))
+            Return System.Text.RegularExpressions.Regex.Replace(rtf, "\{\\colortbl [^}]*\}", "{\colortbl ;" & String.Concat(table.Select(Function(c) c & ";")) & "}")
         End Get
         Set(ByVal value As String)
             Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\\v (.*?)\\v0")
@@ -473,16 +490,9 @@ Public Class RichTextBoxEx
             MendPictures()
             Dim places As List(Of KeyValuePair(Of Integer, Object)) = MonoText.Pictures(Me).FindAll(Function(p) m_pictures.ContainsKey(p.Value))
             Dim groups As New Queue(Of String)(places.Select(Function(p) m_pictures(p.Value).Group))
-            ' Each place where the highlight changes, with its character, and the highlight from there.
             Dim t As String = Text
-            Dim marks As New List(Of KeyValuePair(Of Integer, Object))
             Dim backs As New List(Of Color)
-            For Each run As TextRun In If(MonoText.ReadRuns(Me), New List(Of TextRun))
-                If run.Picture Is Nothing AndAlso Not SameColor(run.BackColor, If(backs.Count = 0, Color.Empty, backs.Last)) Then
-                    marks.Add(New KeyValuePair(Of Integer, Object)(run.Start, t(run.Start)))
-                    backs.Add(run.BackColor)
-                End If
-            Next
+            Dim marks As List(Of KeyValuePair(Of Integer, Object)) = HighlightChanges(0, t.Length, backs)
             ' Mono writes a picture's character as text; for this, the picture mark stands in it,
             ' written as \'FFFC, and the group goes in its place. So the highlight mark stands in
             ' the character where the highlight changes, and \highlight and the character go there.
@@ -498,13 +508,7 @@ Public Class RichTextBoxEx
             Dim table As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(value, "\{\\colortbl ([^}]*)\}")
             Dim first As Integer = table.Groups(1).Value.Split(";"c).Length - 1
             If table.Success Then value = value.Insert(table.Index + table.Length - 1, String.Concat(colours.Select(Function(c) String.Format("\red{0}\green{1}\blue{2};", c.R, c.G, c.B))))
-            Dim k As Integer = -1
-            value = System.Text.RegularExpressions.Regex.Replace(value, "\\'E000", Function(m)
-                                                                           k += 1
-                                                                           Dim c As Char = CChar(marks(k).Value)
-                                                                           Return "\highlight" & If(backs(k).IsEmpty, 0, first + colours.IndexOf(backs(k))) & " " &
-                                                                               If(AscW(c) > 127, "\'" & Hex(AscW(c)), If("\{}".Contains(c), "\" & c, CStr(c)))
-                                                                       End Function)
+            value = PutHighlights(value, marks, backs, Function(c) first + colours.IndexOf(c))
             ' Mono starts the first paragraph with \pard, and ends each other one with its line
             ' feed, \par and a new line; each paragraph starts anew there in its alignment.
             Dim para As Integer = 0
@@ -521,6 +525,7 @@ Public Class RichTextBoxEx
             ' colour stands in each.
             Dim colours As String() = System.Text.RegularExpressions.Regex.Match(value, "\{\\colortbl ?([^}]*)\}").Groups(1).Value.Split(";"c)
             If MonoText.Available AndAlso value.Contains("{\*\generator Mono RichTextBox;}") Then value = System.Text.RegularExpressions.Regex.Replace(value, "\\highlight(\d+) ?", Function(m) "\u" & (AscW(HighlightMark) - &H10000 + CInt(m.Groups(1).Value)) & "?")
+            m_colours = colours.Select(Function(c) c.Trim()).Where(Function(c) c <> "").ToList()
             MyBase.Rtf = value
             PlacePictures(groups, 0)
             If MonoText.Available Then PlaceHighlights(colours)
@@ -528,6 +533,37 @@ Public Class RichTextBoxEx
             ClearUndo()
         End Set
     End Property
+
+    ''' <summary>
+    ''' Each place from start up to ends where the highlight changes, with its character; backs
+    ''' gets the highlight from each.
+    ''' </summary>
+    Private Function HighlightChanges(ByVal start As Integer, ByVal ends As Integer, ByVal backs As List(Of Color)) As List(Of KeyValuePair(Of Integer, Object))
+        Dim t As String = Text
+        Dim marks As New List(Of KeyValuePair(Of Integer, Object))
+        For Each run As TextRun In If(MonoText.ReadRuns(Me), New List(Of TextRun))
+            Dim at As Integer = Math.Max(run.Start, start)
+            If run.Picture Is Nothing AndAlso at < Math.Min(run.Start + run.Length, ends) AndAlso Not SameColor(run.BackColor, If(backs.Count = 0, Color.Empty, backs.Last)) Then
+                marks.Add(New KeyValuePair(Of Integer, Object)(at, t(at)))
+                backs.Add(run.BackColor)
+            End If
+        Next
+        Return marks
+    End Function
+
+    ''' <summary>
+    ''' Puts \highlight, with the number that number gives its colour (0 for none), and the
+    ''' character of its place where Mono wrote each highlight mark in rtf.
+    ''' </summary>
+    Private Shared Function PutHighlights(ByVal rtf As String, ByVal marks As List(Of KeyValuePair(Of Integer, Object)), ByVal backs As List(Of Color), ByVal number As Func(Of Color, Integer)) As String
+        Dim k As Integer = -1
+        Return System.Text.RegularExpressions.Regex.Replace(rtf, "\\'E000", Function(m)
+                                                                      k += 1
+                                                                      Dim c As Char = CChar(marks(k).Value)
+                                                                      Return "\highlight" & If(backs(k).IsEmpty, 0, number(backs(k))) & " " &
+                                                                          If(AscW(c) > 127, "\'" & Hex(AscW(c)), If("\{}".Contains(c), "\" & c, CStr(c)))
+                                                                  End Function)
+    End Function
 
     ''' <summary>
     ''' Takes out the highlight marks of the RTF read and highlights the text from each to the next
@@ -1085,6 +1121,17 @@ Public Class RichTextBoxEx
                                 TagStart.SetValue(following, start + 1, Nothing)
                                 following = TagNext.GetValue(following)
                             End While
+                            layOut = True
+                        End If
+                        ' A character typed after a picture goes into the tag before it, and the
+                        ' picture onto that character; the picture is moved back onto its own.
+                        If start > 1 AndAlso start <= text.Length AndAlso text(start - 1) <> PictureChar AndAlso text(start - 2) = PictureChar Then
+                            While following IsNot Nothing AndAlso CInt(TagStart.GetValue(following, Nothing)) = start + 1
+                                TagStart.SetValue(following, start, Nothing)
+                                following = TagNext.GetValue(following)
+                            End While
+                            start -= 1
+                            TagStart.SetValue(tag, start, Nothing)
                             layOut = True
                         End If
                         If before Is Nothing Then

@@ -45,20 +45,33 @@ Public Class PrintHelpTests
     End Sub
 
     <Fact>
-    Public Sub PrintSelectedTextPrintsReferencesInTheirColourAndTheTextInBlack()
+    Public Sub PrintSelectedTextPrintsReferencesInTheirColourAndTheTextInBlackWithItsHighlights()
         Dim cp As CopyPassage = ShowGenesis1()
         OnUi(Sub()
-                 SelectVerses2To4(cp)
-                 Answering(DialogResult.Cancel, Sub() cp.MenuItemFilePrintSel.PerformClick())
-                 Dim t As RichTextBoxEx = cp.tmpBibleText
-                 Assert.StartsWith("Genesis 1:2 And the earth", t.Text)
-                 ' Mono numbers the colours of SelectedRtf from 0, which swapped the two colours
-                 ' in the colour table that the print puts around it.
-                 t.Select(0, 7)
-                 Assert.Equal(cp.settings.ReferenceColor.ToArgb(), t.SelectionColor.ToArgb())
-                 t.Select(t.Text.IndexOf("the earth"), 5)
-                 Assert.Equal(Color.Black.ToArgb(), t.SelectionColor.ToArgb())
-                 Assert.Single(PrintOnBitmaps(cp.PrintSpecial))
+                 Dim light As Integer = cp.BibleText.Text.IndexOf("Let there be light")
+                 cp.BibleText.Select(light, 10)
+                 cp.HLMenuYellow.PerformClick()
+                 Try
+                     Dim from As Integer = cp.BibleText.Text.IndexOf("the earth was")
+                     cp.BibleText.Select(from, cp.BibleText.Text.IndexOf("saw the light") - from)
+                     Answering(DialogResult.Cancel, Sub() cp.MenuItemFilePrintSel.PerformClick())
+                     Dim t As RichTextBoxEx = cp.tmpBibleText
+                     Assert.StartsWith("the earth was without form", t.Text)
+                     ' Mono numbers the colours of SelectedRtf by their first use, from 0, and the
+                     ' highlighter's black apart from the text's: in the colour table that the
+                     ' print puts around it, they were other colours, the highlighted text white.
+                     t.Select(t.Text.IndexOf("Genesis 1:3"), 7)
+                     Assert.Equal(cp.settings.ReferenceColor.ToArgb(), t.SelectionColor.ToArgb())
+                     For Each words As String In {"the earth", "Let there"}
+                         t.Select(t.Text.IndexOf(words), 5)
+                         Assert.Equal(Color.Black.ToArgb(), t.SelectionColor.ToArgb())
+                     Next
+                     Assert.Equal(Color.Yellow.ToArgb(), t.SelectionBackColor.ToArgb())
+                     Assert.Contains(Ink(PrintOnBitmaps(cp.PrintSpecial).Single()), Function(c) c.ToArgb() = Color.Yellow.ToArgb())
+                 Finally
+                     cp.BibleText.Select(light, 10)
+                     cp.HLMenuNone.PerformClick()
+                 End Try
              End Sub)
     End Sub
 

@@ -230,11 +230,16 @@ Public Class StudyTests
                 note.NotesText.AppendText(vbLf & "Seas.")
                 Press(note, note.TBRight)
                 Press(note, note.TBRule)
+                ' A new line typed after the rule, with the caret at the end as End puts it.
+                note.NotesText.Select(note.NotesText.TextLength, 0)
+                note.NotesText.AppendText(vbLf & "Land.")
+                Press(note, note.TBCenter)
                 AnswerMessage(DialogResult.OK)
                 Press(note, note.TBSpell)
                 Press(note, note.TBSave)
                 Assert.True(File.Exists(Path.Combine(DataFolder, "Notes", "Genesis1_9.rtf")), "saved")
                 Assert.True(Marked(cp, 9), "marked")
+                ' Closing saves a second time.
                 note.Close()
 
                 note = OpenNote(cp, 9)
@@ -246,9 +251,11 @@ Public Class StudyTests
                 note.NotesText.Select(dry + 5, 1)
                 Assert.Equal("DejaVu Serif", note.NotesText.SelectionFont.Name)
                 Assert.Equal(note.NotesText.BackColor.ToArgb, note.NotesText.SelectionBackColor.ToArgb)
-                Assert.Contains("Seas." & vbTab, note.NotesText.Text)
+                Assert.Contains("Seas." & vbTab & vbLf & "Land.", note.NotesText.Text)
                 note.NotesText.Select(note.NotesText.Text.IndexOf("Seas."), 0)
                 Assert.Equal(HorizontalAlignment.Right, note.NotesText.SelectionAlignment)
+                note.NotesText.Select(note.NotesText.Text.IndexOf("Land."), 0)
+                Assert.Equal(HorizontalAlignment.Center, note.NotesText.SelectionAlignment)
                 note.Close()
                 Answer(Of BrowseNotes)(Sub(f)
                                            f.lbxNotes.SelectedIndex = f.lbxNotes.FindStringExact("Genesis 1:9")
@@ -345,7 +352,7 @@ Public Class StudyTests
     End Sub
 
     <Fact>
-    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotesAndResettingItsFontGivesTheirColour()
+    Public Sub ANoteShowsTheBackgroundAndPinChosenForNotesOwnsItsDialogsAndResettingItsFontGivesTheirColour()
         Run(Sub(cp)
                 Dim saved As Color = cp.settings.NScriptureFontColor
                 Dim savedBack As Color = cp.settings.NScriptureBGColor
@@ -357,6 +364,18 @@ Public Class StudyTests
                     Dim note As Notes = OpenNote(cp, 14)
                     Assert.Equal(Color.Honeydew.ToArgb, note.NotesText.BackColor.ToArgb)
                     Assert.True(note.TBTop.Pushed)
+                    ' A dialog that the pinned note does not own opens under it.
+                    Answer(Of ChooseInsert)(Sub(f) Assert.Same(note, f.Owner))
+                    Press(note, note.TBImage)
+                    ' The font dialog's window, made before it is shown, is owned only through Owner.
+                    WhenShown(Function(f) f.GetType.Name = "DialogForm", Sub(f) Assert.Contains(f, note.OwnedForms))
+                    Press(note, note.TBFont)
+                    note.NotesText.AppendText("Seaz")
+                    WhenShown(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) Assert.Same(note, f.Owner))
+                    Press(note, note.TBSpell)
+                    Dim spelling As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = note.SpellCheck1.Texts.DialogTitleText)
+                    Assert.Same(note, spelling.Owner)
+                    spelling.Controls.OfType(Of Button).First(Function(b) b.Text = note.SpellCheck1.Texts.IgnoreButtonText).PerformClick()
                     note.NotesText.Select(3, 1)
                     AnswerMessage(DialogResult.Yes)
                     Press(note, note.TBReset)

@@ -1,6 +1,7 @@
 ' Stands in for Keyoti.RapidSpell.RapidSpellDialog (spell checker): Check() walks the words of
 ' TextBoxBaseToCheck and shows each misspelt one in a dialog with suggestions, to be changed,
-' ignored or added. The form properties that the designer sets are applied to that dialog.
+' ignored or added. The form properties that the designer sets are applied to that dialog; it and
+' the closing message are owned by the window of TextBoxBaseToCheck.
 Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Drawing
@@ -78,7 +79,7 @@ Namespace Keyoti.RapidSpell
                 m_form = Nothing
                 If m_done Then Finished()
             Else
-                m_form.Show()
+                m_form.Show(TextBoxBaseToCheck.FindForm())
             End If
         End Sub
 
@@ -136,7 +137,7 @@ Namespace Keyoti.RapidSpell
 
         Private Sub Finished()
             If ShowFinishedBoxAtEnd Then
-                MessageBox.Show(Texts.CheckCompletePopUpText, Texts.CheckCompletePopUpTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(TextBoxBaseToCheck.FindForm(), Texts.CheckCompletePopUpText, Texts.CheckCompletePopUpTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         End Sub
 

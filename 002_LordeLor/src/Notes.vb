@@ -219,8 +219,10 @@ Public Class Notes
         SaveNotes(True)
     End Sub
 
-    Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
+    Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick, ToolBar1.ButtonDropDown
         Dim myfont As Font
+        ' Mono's toolbar takes the focus from the text on a click, which Windows never moves.
+        NotesText.Focus()
         If NotesText.SelectionFont Is Nothing Then
 
 
@@ -358,7 +360,7 @@ Public Class Notes
                 'Used for note printing
                 NotePrinter.DocumentName = "LordeLor Note"
                 PrintDlg.Document = NotePrinter
-                If PrintDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                If ShowOwned(PrintDlg) = Windows.Forms.DialogResult.OK Then
                     NotePrinter.Print()
                 End If
 
@@ -367,11 +369,7 @@ Public Class Notes
                 FontPicker.Font = NotesText.SelectionFont
                 FontPicker.Color = NotesText.SelectionColor
                 FontPicker.ShowColor = True
-                ' Mono's font dialog makes its window before it takes the owner given here, and so
-                ' opened under a note kept on top; its window is given the note as owner first.
-                Dim dialogForm As Reflection.FieldInfo = GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-                If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(FontPicker), Form).Owner = Me
-                FontPicker.ShowDialog(Me)
+                ShowOwned(FontPicker)
                 NotesText.SelectionFont = FontPicker.Font
                 NotesText.SelectionColor = FontPicker.Color
                 Exit Sub
@@ -411,6 +409,17 @@ Public Class Notes
 
         End Select
     End Sub
+
+    ''' <summary>
+    ''' Shows a dialog owned by the note. Mono's common dialogs make their window before they take
+    ''' the owner given to ShowDialog, and so opened under a note kept on top; the window is given
+    ''' the note as owner first.
+    ''' </summary>
+    Private Function ShowOwned(ByVal dialog As CommonDialog) As DialogResult
+        Dim dialogForm As Reflection.FieldInfo = GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(dialog), Form).Owner = Me
+        Return dialog.ShowDialog(Me)
+    End Function
 
     Private Sub NotePrinter_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles NotePrinter.PrintPage
         Dim g As Graphics = e.Graphics

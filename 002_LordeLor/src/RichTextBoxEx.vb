@@ -282,7 +282,10 @@ Public Class RichTextBoxEx
             m_hidden = If(MonoText.Available AndAlso m.Success, m.Groups(1).Value, "")
             Dim groups As List(Of String) = TakePictures(value)
             Dim start As Integer = SelectionStart
+            Dim after As Integer = TextLength - start - SelectedLength()
             MyBase.SelectedRtf = value
+            ' Mono leaves the caret before the last character put in where it ends a line.
+            Me.Select(TextLength - after, 0)
             PlacePictures(groups, start)
         End Set
     End Property
@@ -699,6 +702,19 @@ Public Class RichTextBoxEx
     End Sub
 
     ''' <summary>
+    ''' Mono puts the caret before a picture wherever the picture is clicked; a click on its right
+    ''' half puts it after the picture, as a click on a letter does.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        Dim at As Integer = SelectionStart
+        Dim entry As PictureEntry = Nothing
+        If e.Button = MouseButtons.Left AndAlso SelectionLength = 0 AndAlso m_pictures.Count > 0 AndAlso
+           MonoText.Pictures(Me).Exists(Function(p) p.Key = at AndAlso m_pictures.TryGetValue(p.Value, entry)) AndAlso
+           e.X > GetPositionFromCharIndex(at).X + entry.WidthTwips \ 30 Then Me.Select(at + 1, 0)
+    End Sub
+
+    ''' <summary>
     ''' Draws the pictures after Mono has drawn the text, which leaves their places empty.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As Message)
@@ -964,6 +980,7 @@ Public Class RichTextBoxEx
         Private Shared ReadOnly LineText As FieldInfo
         Private Shared ReadOnly LineTags As FieldInfo
         Private Shared ReadOnly LineAlignment As FieldInfo
+        Private Shared ReadOnly LineRecalc As FieldInfo
         Private Shared ReadOnly TagNext As FieldInfo
         Private Shared ReadOnly TagStart As PropertyInfo
         Private Shared ReadOnly TagLength As PropertyInfo
@@ -998,6 +1015,7 @@ Public Class RichTextBoxEx
             LineText = lineType.GetField("text", Flags)
             LineTags = lineType.GetField("tags", Flags)
             LineAlignment = lineType.GetField("alignment", Flags)
+            LineRecalc = lineType.GetField("recalc", Flags)
             If LineText Is Nothing OrElse LineTags Is Nothing OrElse LineAlignment Is Nothing Then Return
             Dim tagType As Type = LineTags.FieldType
             TagNext = tagType.GetField("next", Flags)
@@ -1026,7 +1044,7 @@ Public Class RichTextBoxEx
             TagLinkText = tagType.GetProperty("LinkText", Flags)
             SetWidthFromTwips = PictureType.GetMethod("SetWidthFromTwips", Flags)
             SetHeightFromTwips = PictureType.GetMethod("SetHeightFromTwips", Flags)
-            PicturesAvailable = DocumentWrap IsNot Nothing AndAlso UpdateView IsNot Nothing AndAlso TagLinkText IsNot Nothing AndAlso TagPicture IsNot Nothing AndAlso TagPrevious IsNot Nothing AndAlso CopyFormatting IsNot Nothing AndAlso SetWidthFromTwips IsNot Nothing AndAlso SetHeightFromTwips IsNot Nothing
+            PicturesAvailable = LineRecalc IsNot Nothing AndAlso DocumentWrap IsNot Nothing AndAlso UpdateView IsNot Nothing AndAlso TagLinkText IsNot Nothing AndAlso TagPicture IsNot Nothing AndAlso TagPrevious IsNot Nothing AndAlso CopyFormatting IsNot Nothing AndAlso SetWidthFromTwips IsNot Nothing AndAlso SetHeightFromTwips IsNot Nothing
         End Sub
 
         ''' <summary>
@@ -1133,9 +1151,10 @@ Public Class RichTextBoxEx
 
         ''' <summary>
         ''' Mono's caret steps off a picture onto the tag before or after it, and fails where the
-        ''' picture begins or ends its line; each such picture gets an empty text tag beside it.
-        ''' The back links, which Mono's InsertPicture leaves pointing past the picture, are set
-        ''' again.
+        ''' picture begins or ends its line, as where Return before a picture moves it to a new
+        ''' line; each picture gets an empty text tag before it, and one after it where it ends its
+        ''' line. The back links, which Mono's InsertPicture leaves pointing past the picture, are
+        ''' set again, and a line whose tags were moved is measured again.
         ''' </summary>
         Public Shared Sub MendPictureTags(ByVal box As RichTextBox)
             Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
@@ -1163,7 +1182,8 @@ Public Class RichTextBoxEx
                             layOut = True
                         End If
                         ' A character typed after a picture goes into the tag before it, and the
-                        ' picture onto that character; the picture is moved back onto its own.
+                        ' picture onto that character; the picture (and the empty tag before it) is
+                        ' moved back onto its own.
                         If start > 1 AndAlso start <= text.Length AndAlso text(start - 1) <> PictureChar AndAlso text(start - 2) = PictureChar Then
                             While following IsNot Nothing AndAlso CInt(TagStart.GetValue(following, Nothing)) = start + 1
                                 TagStart.SetValue(following, start, Nothing)
@@ -1171,12 +1191,15 @@ Public Class RichTextBoxEx
                             End While
                             start -= 1
                             TagStart.SetValue(tag, start, Nothing)
+                            If before IsNot Nothing AndAlso CInt(TagStart.GetValue(before, Nothing)) > start Then TagStart.SetValue(before, start, Nothing)
                             layOut = True
                         End If
-                        If before Is Nothing Then
-                            before = EmptyTag(entry.Key, tag, start)
-                            LineTags.SetValue(entry.Key, before)
-                            TagNext.SetValue(before, tag)
+                        If before Is Nothing OrElse CInt(TagLength.GetValue(before, Nothing)) > 0 Then
+                            Dim empty As Object = EmptyTag(entry.Key, tag, start)
+                            If before Is Nothing Then LineTags.SetValue(entry.Key, empty) Else TagNext.SetValue(before, empty)
+                            TagPrevious.SetValue(empty, before, Nothing)
+                            TagNext.SetValue(empty, tag)
+                            before = empty
                         End If
                         If TagNext.GetValue(tag) Is Nothing Then TagNext.SetValue(tag, EmptyTag(entry.Key, tag, start + 1))
                     End If
@@ -1184,7 +1207,10 @@ Public Class RichTextBoxEx
                     before = tag
                     tag = TagNext.GetValue(tag)
                 End While
-                If layOut Then UpdateView.Invoke(DocumentField.GetValue(box), New Object() {entry.Key, 0})
+                If layOut Then
+                    LineRecalc.SetValue(entry.Key, True)
+                    UpdateView.Invoke(DocumentField.GetValue(box), New Object() {entry.Key, 0})
+                End If
             Next
         End Sub
 

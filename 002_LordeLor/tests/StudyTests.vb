@@ -320,6 +320,37 @@ Public Class StudyTests
     End Sub
 
     <Fact>
+    Public Sub ClickingTheNotesToolbarLeavesTheFocusInTheTextAndReturnBeforeARuleAtALineEndMovesTheRuleOn()
+        Run(Sub(cp)
+                Dim note As Notes = OpenNote(cp, 10)
+                Dim box As RichTextBoxEx = note.NotesText
+                For Each c As Char In "Seas."
+                    Send(box, &H102, AscW(c))
+                Next
+                For Each b As ToolBarButton In {note.TBRight, note.TBRule}
+                    Click(note.ToolBar1, New Point(b.Rectangle.X + b.Rectangle.Width \ 2, b.Rectangle.Y + b.Rectangle.Height \ 2))
+                Next
+                ' The caret goes after the rule, in the text, which keeps the focus.
+                Assert.True(box.Focused, "focused")
+                Assert.Equal(box.TextLength, box.SelectionStart)
+                ' So does a click at the end of the line, on the right part of the rule as it is drawn.
+                box.Select(0, 0)
+                Click(box, New Point(box.ClientSize.Width - 8, box.GetPositionFromCharIndex(box.TextLength - 1).Y + 3))
+                Assert.Equal(box.TextLength, box.SelectionStart)
+                ' A letter typed there goes after the rule, laid out past it.
+                Send(box, &H102, AscW("x"c))
+                Assert.InRange(box.GetPositionFromCharIndex(box.TextLength - 1).X - box.GetPositionFromCharIndex(box.TextLength - 2).X, 400, 500)
+                ' Return before the rule moves it onto a line of its own, which takes an alignment.
+                box.Select(box.TextLength - 2, 0)
+                Send(box, &H102, 13)
+                Press(note, note.TBCenter)
+                Assert.EndsWith("Seas." & vbLf & vbTab & "x", box.Text)
+                Assert.Equal(HorizontalAlignment.Center, box.SelectionAlignment)
+                note.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WithoutConvergenceNotesAreKeptInTheWorkingFolderAndReopened()
         Run(Sub(cp)
                 cp.settings.EnableConvergence = False
@@ -674,6 +705,23 @@ Public Class StudyTests
         cp.BibleText.Select(cp.DispText.GetBeginOfLineP(verse) + 2, 1)
         Return cp.BibleText.SelectionFont.Underline
     End Function
+
+    ''' <summary>
+    ''' Clicks control at a point, through the window messages of a click.
+    ''' </summary>
+    Private Shared Sub Click(ByVal control As Control, ByVal at As Point)
+        Send(control, &H201, 1, at)
+        Send(control, &H202, 0, at)
+    End Sub
+
+    ''' <summary>
+    ''' Hands control a window message (a key's character as wParam, a point as the mouse's), as
+    ''' Mono's message loop does.
+    ''' </summary>
+    Private Shared Sub Send(ByVal control As Control, ByVal msg As Integer, ByVal wParam As Integer, Optional ByVal at As Point = Nothing)
+        Dim m As Message = Message.Create(control.Handle, msg, New IntPtr(wParam), New IntPtr(at.Y << 16 Or at.X))
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, New Object() {m})
+    End Sub
 
     Private Shared Sub Press(ByVal note As Notes, ByVal button As ToolBarButton)
         GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(note.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(button)})

@@ -47,6 +47,9 @@ Public Class StartTests
                 cp.settings.MinimizeToTray = False
                 Process.Start("openbox", "--exit").WaitForExit()
                 manager.WaitForExit()
+                ' The window manager leaves the window last active named on the root window, and Mono
+                ' gives later modal dialogs that window as their owner.
+                Process.Start("xprop", "-root -remove _NET_ACTIVE_WINDOW").WaitForExit()
             End Try
         End Using
     End Sub

@@ -320,6 +320,17 @@ Public Class RichTextBoxEx
     End Sub
 
     ''' <summary>
+    ''' Mono wraps the lines to the width left beside its vertical scroll bar at the time, and not
+    ''' again when the text's height shows or hides the bar: a text set through Rtf, which empties
+    ''' the box first and so hides the bar, would run under it. Showing or hiding the bar lays the
+    ''' box out; there the lines are wrapped again, as after a size change.
+    ''' </summary>
+    Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
+        MyBase.OnLayout(levent)
+        If levent.AffectedProperty = "Visible" Then OnSizeChanged(EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
     ''' Makes a change after which Mono lays the text out again (a size, font, colour or
     ''' alignment change), and as it does joins runs that differ only in highlight. The
     ''' highlights are read before and put back after; a box that never had one skips this.

@@ -365,6 +365,17 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub TheReadingPaneStaysWrappedLeftOfItsScrollBarAfterOptionsOK()
+        Dim cp As CopyPassage = MainWindow()
+        OnUi(Sub()
+                 cp.BibleTree.SelectedNode = cp.BibleTree.Nodes(1).Nodes(0)
+                 Modal(Sub() cp.MMOptions.PerformClick(), Sub(f) CType(f, OptionsForm).btnOkay.PerformClick())
+                 Dim box As RichTextBoxEx = cp.BibleText
+                 Assert.InRange(Enumerable.Range(0, box.TextLength).Max(Function(i) box.GetPositionFromCharIndex(i).X), 0, box.ClientSize.Width - SystemInformation.VerticalScrollBarWidth - 1)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheChapterIsPlayedNowOrFromItsAudiomark()
         Dim cp As CopyPassage = MainWindow()
         Dim record As String = Opener()

@@ -126,7 +126,8 @@ Public Class ReadingTests
                 cp.MMViewBooks.PerformClick()
                 ClickLink(cp, "[3]")
             End Sub))
-        Assert.Equal({"http://www.kingjames.example", "mailto:editor@kingjames.example", "http://www.demons.example/"}, ToolsTests.Opened(record, 3))
+        ' Each link starts its own opener, so they may write in any order.
+        Assert.Equal({"http://www.demons.example/", "http://www.kingjames.example", "mailto:editor@kingjames.example"}, ToolsTests.Opened(record, 3).OrderBy(Function(l) l, StringComparer.Ordinal))
     End Sub
 
     <Fact>

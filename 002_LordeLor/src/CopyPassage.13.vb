@@ -483,8 +483,8 @@ Partial Public Class CopyPassage
             BackupDlg.SetOptions(settings.LastBackupDirectory, settings.LastBackupOverwrite, settings.LastBackupAppSetting)
             BackupDlg.ShowDialog(Me)
             ' The settings are reloaded after the dialog, since a restore can replace them. The
-            ' Version, Commentary and Book indexes are then reset to 0 before everything is
-            ' reapplied.
+            ' Version, Commentary and Book indexes are then reset to 0 and saved, since
+            ' ApplySettings reloads them before everything is reapplied.
             settings.LoadSettings()
             settings.LastBackupAppSetting = BackupDlg.GetBackupOnExit
             settings.LastBackupDirectory = BackupDlg.GetInitialDir
@@ -493,6 +493,7 @@ Partial Public Class CopyPassage
             settings.Version = 0
             settings.Commentary = 0
             settings.Book = 0
+            settings.SaveSettings()
             ApplySettings(True)
         Catch ex As Exception
             Dim frmError As New ErrorForm(ex, "")

@@ -260,6 +260,18 @@ Public Class ToolsTests
             Assert.Equal("{\rtf1\ansi kept}", File.ReadAllText(Path.Combine(DataFolder, name)))
         Next
         OnUi(Sub() Assert.StartsWith("* King James Version *", cp.BibleVersion.Text))
+
+        ' The restore's folder and Overwrite are kept, after a restart too.
+        Dim saved As New AppSettings
+        saved.LoadSettings()
+        Assert.Equal(backup, saved.LastBackupDirectory)
+        Dim shown As String = Nothing
+        OnUi(Sub() Modal(Sub() cp.MMBackup.PerformClick(),
+                         Sub(f)
+                             shown = CType(f, BackupRestore).txtFolder.Text & " " & CType(f, BackupRestore).chkOverwrite.Checked
+                             f.Close()
+                         End Sub))
+        Assert.Equal(backup & " True", shown)
     End Sub
 
     <Fact>

@@ -91,7 +91,6 @@ Partial Public Class CopyPassage
 
                     With m_notesformSC
                         .parentwin = Me
-                        .TopMost = settings.NotesPinSC()
                         .FullVerse = cscripture.GetPlainFullScripture
                         ' Shown before the note is loaded, as Mono gives the whole text the box's
                         ' font when the window is made.
@@ -105,6 +104,9 @@ Partial Public Class CopyPassage
                             .Text = "Notes for " & cscripture.BookName & " - Chapter " & cscripture.Chapter
                             .Reload(StringToFileName(cscripture.BookName & " - Chapter " & cscripture.Chapter, True, notetype))
                         End If
+                        ' Set after the title: Mono writes a shown window's state anew when its title
+                        ' changes, without the state that keeps it on top.
+                        .TopMost = settings.NotesPinSC()
                         ' Set after Reload, whose save of the note shown before marks that note's verse.
                         .cScripture = cscripture
                         .Focus()

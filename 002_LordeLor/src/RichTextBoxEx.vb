@@ -292,6 +292,7 @@ Public Class RichTextBoxEx
 
     Public Shadows Property SelectionFont() As Font
         Get
+            MonoText.MendSelectionLength(Me, SelectedLength())
             Return MyBase.SelectionFont
         End Get
         Set(ByVal value As Font)
@@ -301,6 +302,7 @@ Public Class RichTextBoxEx
 
     Public Shadows Property SelectionColor() As Color
         Get
+            MonoText.MendSelectionLength(Me, SelectedLength())
             Return MyBase.SelectionColor
         End Get
         Set(ByVal value As Color)
@@ -380,7 +382,7 @@ Public Class RichTextBoxEx
         Dim start As Integer = SelectionStart
         Dim length As Integer = SelectedLength()
         If length = 0 Then
-            Dim f As Font = If(MyBase.SelectionFont, Font)
+            Dim f As Font = If(SelectionFont, Font)
             MyBase.SelectionFont = New Font(f, Restyle(f.Style, style, turnOn))
             Return
         End If
@@ -1011,11 +1013,13 @@ Public Class RichTextBoxEx
         Private Shared ReadOnly SetWidthFromTwips As MethodInfo
         Private Shared ReadOnly SetHeightFromTwips As MethodInfo
         Private Shared ReadOnly InsertPictureAt As MethodInfo
+        Private Shared ReadOnly SelectionLengthField As FieldInfo
         Public Shared ReadOnly Available As Boolean
         Public Shared ReadOnly PicturesAvailable As Boolean
 
         Shared Sub New()
             If Type.GetType("Mono.Runtime") Is Nothing Then Return
+            SelectionLengthField = GetType(TextBoxBase).GetField("selection_length", Flags)
             DocumentField = GetType(TextBoxBase).GetField("document", Flags)
             If DocumentField Is Nothing Then Return
             Dim documentType As Type = DocumentField.FieldType
@@ -1056,6 +1060,16 @@ Public Class RichTextBoxEx
             SetWidthFromTwips = PictureType.GetMethod("SetWidthFromTwips", Flags)
             SetHeightFromTwips = PictureType.GetMethod("SetHeightFromTwips", Flags)
             PicturesAvailable = LineRecalc IsNot Nothing AndAlso DocumentWrap IsNot Nothing AndAlso UpdateView IsNot Nothing AndAlso TagLinkText IsNot Nothing AndAlso TagPicture IsNot Nothing AndAlso TagPrevious IsNot Nothing AndAlso CopyFormatting IsNot Nothing AndAlso SetWidthFromTwips IsNot Nothing AndAlso SetHeightFromTwips IsNot Nothing
+        End Sub
+
+        ''' <summary>
+        ''' Mono's SelectionFont and SelectionColor read the selection's length from a field that
+        ''' only Select and SelectionLength set: after the caret is moved by a key or the mouse they
+        ''' read the length of an earlier selection, and on an empty line find no run and throw.
+        ''' The field is given the selection's length.
+        ''' </summary>
+        Public Shared Sub MendSelectionLength(ByVal box As RichTextBox, ByVal length As Integer)
+            If SelectionLengthField IsNot Nothing Then SelectionLengthField.SetValue(box, length)
         End Sub
 
         ''' <summary>

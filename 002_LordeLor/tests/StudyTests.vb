@@ -328,7 +328,7 @@ Public Class StudyTests
                     Send(box, &H102, AscW(c))
                 Next
                 For Each b As ToolBarButton In {note.TBRight, note.TBRule}
-                    Click(note.ToolBar1, New Point(b.Rectangle.X + b.Rectangle.Width \ 2, b.Rectangle.Y + b.Rectangle.Height \ 2))
+                    Click(note.ToolBar1, Middle(b))
                 Next
                 ' The caret goes after the rule, in the text, which keeps the focus.
                 Assert.True(box.Focused, "focused")
@@ -346,6 +346,27 @@ Public Class StudyTests
                 Press(note, note.TBCenter)
                 Assert.EndsWith("Seas." & vbLf & vbTab & "x", box.Text)
                 Assert.Equal(HorizontalAlignment.Center, box.SelectionAlignment)
+                note.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AToolbarButtonWorksOnAnEmptyLineThatTheCaretReachedByKeysAfterABoldWord()
+        Run(Sub(cp)
+                Dim note As Notes = OpenNote(cp, 13)
+                Dim box As RichTextBoxEx = note.NotesText
+                box.Select(box.TextLength, 0)
+                For Each c As Char In "Third day."
+                    Send(box, &H102, AscW(c))
+                Next
+                box.Select(box.TextLength - 4, 4)
+                Click(note.ToolBar1, Middle(note.TBBold))
+                Send(box, &H100, Keys.End)
+                Send(box, &H102, 13)
+                Click(note.ToolBar1, Middle(note.TBItalic))
+                Send(box, &H102, AscW("x"c))
+                box.Select(box.TextLength - 1, 1)
+                Assert.Equal(FontStyle.Bold Or FontStyle.Italic, box.SelectionFont.Style)
                 note.Close()
             End Sub)
     End Sub
@@ -395,8 +416,12 @@ Public Class StudyTests
                     Dim note As Notes = OpenNote(cp, 14)
                     Assert.Equal(Color.Honeydew.ToArgb, note.NotesText.BackColor.ToArgb)
                     Assert.True(note.TBTop.Pushed)
-                    ' A dialog that the pinned note does not own opens under it.
-                    Answer(Of ChooseInsert)(Sub(f) Assert.Same(note, f.Owner))
+                    ' A dialog that the pinned note does not own opens under it; so does its file dialog.
+                    Answer(Of ChooseInsert)(Sub(f)
+                                                Assert.Same(note, f.Owner)
+                                                WhenShown(Function(d) d.GetType.Name = "DialogForm", Sub(d) Assert.Contains(d, f.OwnedForms))
+                                                f.btnFile.PerformClick()
+                                            End Sub)
                     Press(note, note.TBImage)
                     ' The font dialog's window, made before it is shown, is owned only through Owner.
                     WhenShown(Function(f) f.GetType.Name = "DialogForm", Sub(f) Assert.Contains(f, note.OwnedForms))
@@ -713,6 +738,13 @@ Public Class StudyTests
         Send(control, &H201, 1, at)
         Send(control, &H202, 0, at)
     End Sub
+
+    ''' <summary>
+    ''' The middle of a toolbar button, where a click presses it.
+    ''' </summary>
+    Private Shared Function Middle(ByVal b As ToolBarButton) As Point
+        Return New Point(b.Rectangle.X + b.Rectangle.Width \ 2, b.Rectangle.Y + b.Rectangle.Height \ 2)
+    End Function
 
     ''' <summary>
     ''' Hands control a window message (a key's character as wParam, a point as the mouse's), as

@@ -517,6 +517,10 @@ Public Class RichTextBoxEx
     Public Shadows Property Rtf() As String
         Get
             If Not MonoText.Available Then Return MyBase.Rtf
+            ' A format change leaves Mono empty runs, whose formats it writes too, unlike the text
+            ' read back: they are dropped first, and the caret and selection put on the runs left.
+            MonoText.DropEmptyRuns(Me)
+            Me.Select(SelectionStart, SelectedLength())
             MendPictures()
             Dim places As List(Of KeyValuePair(Of Integer, Object)) = MonoText.Pictures(Me).FindAll(Function(p) m_pictures.ContainsKey(p.Value))
             Dim groups As New Queue(Of String)(places.Select(Function(p) m_pictures(p.Value).Group))
@@ -539,13 +543,17 @@ Public Class RichTextBoxEx
             Dim first As Integer = table.Groups(1).Value.Split(";"c).Length - 1
             If table.Success Then value = value.Insert(table.Index + table.Length - 1, String.Concat(colours.Select(Function(c) String.Format("\red{0}\green{1}\blue{2};", c.R, c.G, c.B))))
             value = PutHighlights(value, marks, backs, Function(c) first + colours.IndexOf(c))
+            ' Mono ends the last paragraph with \par at times, and reads that back as the start of
+            ' another, empty one: it is left out.
+            value = System.Text.RegularExpressions.Regex.Replace(value, "\\par\n\}(?=\s*$)", "}")
             ' Mono starts the first paragraph with \pard, and ends each other one with its line
-            ' feed, \par and a new line; each paragraph starts anew there in its alignment.
+            ' end, \par and a new line; each paragraph starts anew there in its alignment. The line
+            ' end is written as a line feed, which RTF read back gives.
             Dim para As Integer = 0
-            Return System.Text.RegularExpressions.Regex.Replace(value, "(?<=RichTextBox;\})\\pard|\n\\par\n", Function(m)
+            Return System.Text.RegularExpressions.Regex.Replace(value, "(?<=RichTextBox;\})\\pard|\r?\n\\par\n", Function(m)
                                                                                                    Dim align As HorizontalAlignment = MonoText.Alignment(Me, para)
                                                                                                    para = t.IndexOf(ControlChars.Lf, para) + 1
-                                                                                                   Return m.Value.Replace("\pard", "") & "\pard " & {"", "\qr ", "\qc "}(align)
+                                                                                                   Return m.Value.Replace("\pard", "").Replace(vbCr, "") & "\pard " & {"", "\qr ", "\qc "}(align)
                                                                                                End Function)
         End Get
         Set(ByVal value As String)
@@ -994,6 +1002,7 @@ Public Class RichTextBoxEx
         Private Shared ReadOnly LineTags As FieldInfo
         Private Shared ReadOnly LineAlignment As FieldInfo
         Private Shared ReadOnly LineRecalc As FieldInfo
+        Private Shared ReadOnly LineStreamline As MethodInfo
         Private Shared ReadOnly TagNext As FieldInfo
         Private Shared ReadOnly TagStart As PropertyInfo
         Private Shared ReadOnly TagLength As PropertyInfo
@@ -1031,6 +1040,7 @@ Public Class RichTextBoxEx
             LineTags = lineType.GetField("tags", Flags)
             LineAlignment = lineType.GetField("alignment", Flags)
             LineRecalc = lineType.GetField("recalc", Flags)
+            LineStreamline = lineType.GetMethod("Streamline", Flags)
             If LineText Is Nothing OrElse LineTags Is Nothing OrElse LineAlignment Is Nothing Then Return
             Dim tagType As Type = LineTags.FieldType
             TagNext = tagType.GetField("next", Flags)
@@ -1114,6 +1124,18 @@ Public Class RichTextBoxEx
             Next
             Return runs
         End Function
+
+        ''' <summary>
+        ''' Drops the empty runs of each line but those that Mono keeps (the last line's last, and
+        ''' those beside a picture), and joins the runs that look the same.
+        ''' </summary>
+        Public Shared Sub DropEmptyRuns(ByVal box As RichTextBox)
+            Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
+            If lineList Is Nothing OrElse LineStreamline Is Nothing Then Return
+            For Each entry As KeyValuePair(Of Object, Integer) In lineList
+                LineStreamline.Invoke(entry.Key, New Object() {lineList.Count})
+            Next
+        End Sub
 
         ''' <summary>
         ''' The alignment of the line that holds character at; Left when the lines cannot be

@@ -237,10 +237,12 @@ Public Class StudyTests
                 AnswerMessage(DialogResult.OK)
                 Press(note, note.TBSpell)
                 Press(note, note.TBSave)
-                Assert.True(File.Exists(Path.Combine(DataFolder, "Notes", "Genesis1_9.rtf")), "saved")
+                Dim noteFile As String = Path.Combine(DataFolder, "Notes", "Genesis1_9.rtf")
+                Assert.True(File.Exists(noteFile), "saved")
                 Assert.True(Marked(cp, 9), "marked")
                 ' Closing saves a second time.
                 note.Close()
+                Dim saved As String = File.ReadAllText(noteFile)
 
                 note = OpenNote(cp, 9)
                 Dim dry As Integer = note.NotesText.Text.IndexOf("Dry land.")
@@ -256,7 +258,9 @@ Public Class StudyTests
                 Assert.Equal(HorizontalAlignment.Right, note.NotesText.SelectionAlignment)
                 note.NotesText.Select(note.NotesText.Text.IndexOf("Land."), 0)
                 Assert.Equal(HorizontalAlignment.Center, note.NotesText.SelectionAlignment)
+                ' Reopened and saved with no change, the note is written as it was read.
                 note.Close()
+                Assert.Equal(saved, File.ReadAllText(noteFile))
                 Answer(Of BrowseNotes)(Sub(f)
                                            f.lbxNotes.SelectedIndex = f.lbxNotes.FindStringExact("Genesis 1:9")
                                            f.btnOpen.PerformClick()

@@ -1126,8 +1126,8 @@ Public Class RichTextBoxEx
         End Function
 
         ''' <summary>
-        ''' Drops the empty runs of each line but those that Mono keeps (the last line's last, and
-        ''' those beside a picture), and joins the runs that look the same.
+        ''' Drops the empty text runs of each line, as Mono does after a deletion, and joins the runs
+        ''' that look the same; MendPictureTags gives a picture its empty neighbours back.
         ''' </summary>
         Public Shared Sub DropEmptyRuns(ByVal box As RichTextBox)
             Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)

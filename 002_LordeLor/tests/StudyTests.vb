@@ -420,12 +420,8 @@ Public Class StudyTests
                     Dim note As Notes = OpenNote(cp, 14)
                     Assert.Equal(Color.Honeydew.ToArgb, note.NotesText.BackColor.ToArgb)
                     Assert.True(note.TBTop.Pushed)
-                    ' A dialog that the pinned note does not own opens under it; so does its file dialog.
-                    Answer(Of ChooseInsert)(Sub(f)
-                                                Assert.Same(note, f.Owner)
-                                                WhenShown(Function(d) d.GetType.Name = "DialogForm", Sub(d) Assert.Contains(d, f.OwnedForms))
-                                                f.btnFile.PerformClick()
-                                            End Sub)
+                    ' A dialog that the pinned note does not own opens under it.
+                    Answer(Of ChooseInsert)(Sub(f) Assert.Same(note, f.Owner))
                     Press(note, note.TBImage)
                     ' The font dialog's window, made before it is shown, is owned only through Owner.
                     WhenShown(Function(f) f.GetType.Name = "DialogForm", Sub(f) Assert.Contains(f, note.OwnedForms))

@@ -28,11 +28,7 @@ Public Class ChooseInsert
         ofd.FilterIndex = 1
         ofd.Multiselect = False
         ofd.Title = "Insert Picture"
-        ' As the note's font dialog: Mono makes the dialog's window before it takes the owner given
-        ' here, and so opened it under a note kept on top; its window is given this one as owner first.
-        Dim dialogForm As Reflection.FieldInfo = GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(ofd), Form).Owner = Me
-        If ofd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If Notes.ShowOwned(ofd, Me) = Windows.Forms.DialogResult.OK Then
             Try
                 ' A copy, so the file is not kept open.
                 Using source As Image = Image.FromFile(ofd.FileName)

@@ -360,7 +360,7 @@ Public Class Notes
                 'Used for note printing
                 NotePrinter.DocumentName = "LordeLor Note"
                 PrintDlg.Document = NotePrinter
-                If ShowOwned(PrintDlg) = Windows.Forms.DialogResult.OK Then
+                If ShowOwned(PrintDlg, Me) = Windows.Forms.DialogResult.OK Then
                     NotePrinter.Print()
                 End If
 
@@ -369,7 +369,7 @@ Public Class Notes
                 FontPicker.Font = NotesText.SelectionFont
                 FontPicker.Color = NotesText.SelectionColor
                 FontPicker.ShowColor = True
-                ShowOwned(FontPicker)
+                ShowOwned(FontPicker, Me)
                 NotesText.SelectionFont = FontPicker.Font
                 NotesText.SelectionColor = FontPicker.Color
                 Exit Sub
@@ -411,14 +411,14 @@ Public Class Notes
     End Sub
 
     ''' <summary>
-    ''' Shows a dialog owned by the note. Mono's common dialogs make their window before they take
-    ''' the owner given to ShowDialog, and so opened under a note kept on top; the window is given
-    ''' the note as owner first.
+    ''' Shows a dialog owned by owner (a note, or a dialog of one). Mono's common dialogs make their
+    ''' window before they take the owner given to ShowDialog, and so opened under a note kept on
+    ''' top; the window is given its owner first.
     ''' </summary>
-    Private Function ShowOwned(ByVal dialog As CommonDialog) As DialogResult
+    Friend Shared Function ShowOwned(ByVal dialog As CommonDialog, ByVal owner As Form) As DialogResult
         Dim dialogForm As Reflection.FieldInfo = GetType(CommonDialog).GetField("form", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-        If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(dialog), Form).Owner = Me
-        Return dialog.ShowDialog(Me)
+        If dialogForm IsNot Nothing Then CType(dialogForm.GetValue(dialog), Form).Owner = owner
+        Return dialog.ShowDialog(owner)
     End Function
 
     Private Sub NotePrinter_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles NotePrinter.PrintPage

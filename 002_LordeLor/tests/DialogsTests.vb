@@ -11,21 +11,27 @@ Public Class DialogsTests
     <Fact>
     Public Sub BrowseNotesListsNotesByVerseInBibleOrder()
         Dim folder As String = NewFolder("Psalm23_1.rtf", "John3_16.rtf", "1John2_1.rtf", "Genesis1_1.rtf", "Psalm-Chapter23.rtf", "readme.txt")
-        Dim dlg As New BrowseNotes("Notes")
-        dlg.Version = "KJV"
-        dlg.Folder = folder
-
-        Dim texts = dlg.GetSavedItems().Select(Function(i) i.Text).ToArray()
+        Dim texts As String() = Nothing
+        ' The window is made on the program's window thread, as the program makes it.
+        OnUi(Sub()
+                 Dim dlg As New BrowseNotes("Notes")
+                 dlg.Version = "KJV"
+                 dlg.Folder = folder
+                 texts = dlg.GetSavedItems().Select(Function(i) i.Text).ToArray()
+             End Sub)
 
         Assert.Equal(New String() {"Genesis 1:1", "Psalm 23:1", "John 3:16", "1 John 2:1"}, texts)
     End Sub
 
     <Fact>
     Public Sub BrowseNotesListsJournalsNewestFirst()
-        Dim journals As New BrowseNotes("Journal")
-        journals.Folder = NewFolder("03052024.rtf", "01012025.rtf", "12252023.rtf")
-
-        Dim days = journals.GetSavedItems()
+        Dim folder As String = NewFolder("03052024.rtf", "01012025.rtf", "12252023.rtf")
+        Dim days As List(Of BrowseNotes.NoteItem) = Nothing
+        OnUi(Sub()
+                 Dim journals As New BrowseNotes("Journal")
+                 journals.Folder = folder
+                 days = journals.GetSavedItems()
+             End Sub)
         Assert.Equal(New String() {"01012025.rtf", "03052024.rtf", "12252023.rtf"}, days.Select(Function(i) i.FileName).ToArray())
         Assert.Equal(New Date(2025, 1, 1).ToLongDateString, days(0).Text)
     End Sub

@@ -387,6 +387,10 @@ Public Class RichTextBoxEx
             Return
         End If
         Dim runs As List(Of TextRun) = ReadRuns()
+        ' Mono's Select leaves no selection where both its ends fall at the start of a line and the
+        ' length that it last kept (as the SelectionFont getter sets it) is the new one, as for a
+        ' selection that ends at the end of a wrapped line: the caret is put at the start first.
+        Me.Select(start, 0)
         ' Mono's SelectionFont also changes the character after a selection that ends at the end
         ' of a shown line. Going forward, each run mends the one before it; the character after
         ' the selection is mended last.
@@ -1036,6 +1040,13 @@ Public Class RichTextBoxEx
             GetLine = documentType.GetMethod("GetLine", Flags, Nothing, New Type() {GetType(Integer)}, Nothing)
             If LineCount Is Nothing OrElse GetLine Is Nothing Then Return
             Dim lineType As Type = GetLine.ReturnType
+            ' Mono counts a font as kerned once a line that begins in it measures otherwise as a whole
+            ' than character by character, as any line of two fonts does, and from then on measures
+            ' each character of such a line with all the text before it in the character's own font:
+            ' the text after a change of font was drawn over it. Its list of those fonts is replaced
+            ' by one that keeps none, and each character is measured alone.
+            Dim kerningFonts As FieldInfo = lineType.GetField("kerning_fonts", BindingFlags.Static Or BindingFlags.NonPublic)
+            If kerningFonts IsNot Nothing Then kerningFonts.SetValue(Nothing, New NoKerning())
             LineText = lineType.GetField("text", Flags)
             LineTags = lineType.GetField("tags", Flags)
             LineAlignment = lineType.GetField("alignment", Flags)
@@ -1071,6 +1082,17 @@ Public Class RichTextBoxEx
             SetHeightFromTwips = PictureType.GetMethod("SetHeightFromTwips", Flags)
             PicturesAvailable = LineRecalc IsNot Nothing AndAlso DocumentWrap IsNot Nothing AndAlso UpdateView IsNot Nothing AndAlso TagLinkText IsNot Nothing AndAlso TagPicture IsNot Nothing AndAlso TagPrevious IsNot Nothing AndAlso CopyFormatting IsNot Nothing AndAlso SetWidthFromTwips IsNot Nothing AndAlso SetHeightFromTwips IsNot Nothing
         End Sub
+
+        ''' <summary>
+        ''' Mono's list of the fonts that it measures as kerned; it keeps none.
+        ''' </summary>
+        Private NotInheritable Class NoKerning
+            Inherits System.Collections.Hashtable
+
+            Public Overrides Sub Add(ByVal key As Object, ByVal value As Object)
+            End Sub
+
+        End Class
 
         ''' <summary>
         ''' Mono's SelectionFont and SelectionColor read the selection's length from a field that

@@ -216,9 +216,12 @@ Public Class StudyTests
                 Dim note As Notes = OpenNote(cp, 9)
                 Assert.StartsWith("Genesis 1:9 And God said", note.NotesText.Text)
                 note.NotesText.AppendText("Dry land.")
-                note.NotesText.Select(note.NotesText.TextLength - 9, 3)
+                ' "Dry " as a double-click selects it.
+                note.NotesText.Select(note.NotesText.TextLength - 9, 4)
                 For Each b As ToolBarButton In {note.TBBold, note.TBItalic, note.TBBUnderline, note.TBCenter}
                     Press(note, b)
+                    ' The rest of the line is laid out again, not drawn over the wider word.
+                    Assert.True(note.NotesText.GetPositionFromCharIndex(note.NotesText.TextLength - 4).X > note.NotesText.GetPositionFromCharIndex(note.NotesText.TextLength - 5).X, b.Name)
                 Next
                 Assert.Equal(FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, note.NotesText.SelectionFont.Style)
                 Assert.Equal(HorizontalAlignment.Center, note.NotesText.SelectionAlignment)
@@ -350,6 +353,29 @@ Public Class StudyTests
                 Press(note, note.TBCenter)
                 Assert.EndsWith("Seas." & vbLf & vbTab & "x", box.Text)
                 Assert.Equal(HorizontalAlignment.Center, box.SelectionAlignment)
+                note.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BoldOnASelectionDraggedToTheEndOfAWrappedLineLeavesTheNextLineAsItWas()
+        Run(Sub(cp)
+                Dim note As Notes = OpenNote(cp, 15)
+                Dim box As RichTextBoxEx = note.NotesText
+                box.AppendText(vbLf & String.Join(" ", Enumerable.Repeat("Lights in the firmament.", 20)))
+                Dim last As Integer = box.GetLineFromCharIndex(box.TextLength)
+                Dim from As Integer = box.GetFirstCharIndexFromLine(last - 1)
+                Dim upTo As Integer = box.GetFirstCharIndexFromLine(last)
+                Dim p As Point = box.GetPositionFromCharIndex(from)
+                Dim ends As New Point(box.ClientSize.Width - 30, p.Y + 4)
+                Send(box, &H201, 1, New Point(p.X + 1, p.Y + 4))
+                Send(box, &H200, 1, ends)
+                Send(box, &H202, 0, ends)
+                Press(note, note.TBBold)
+                box.Select(upTo - 2, 1)
+                Assert.True(box.SelectionFont.Bold, "bold")
+                box.Select(upTo, 1)
+                Assert.False(box.SelectionFont.Bold, "next line")
                 note.Close()
             End Sub)
     End Sub

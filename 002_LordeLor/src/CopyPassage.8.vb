@@ -123,7 +123,7 @@ Partial Public Class CopyPassage
                             Dim sdx As New SysDB(sd)
                             sdr = sdx.GetReader(sSql)
 
-                            While sdr.Read
+                            While SearchResults.Items.Count < 1000 AndAlso sdr.Read
                                 cv = StripText(sdr("scripture"))
                                 ' The SQL LIKE only narrows the rows. This in-memory test keeps a
                                 ' row only when the phrase appears as whole words. StripText pads
@@ -171,9 +171,9 @@ Partial Public Class CopyPassage
 
                         Dim s As Array
 
-                        ' The text is split on single spaces and upper-cased to match StripText
-                        ' output.
-                        s = SearchBox.Text.ToUpper.Split(" ")
+                        ' The text is split on spaces, empty pieces dropped, and upper-cased to
+                        ' match StripText output.
+                        s = SearchBox.Text.ToUpper.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                         Dim Where3 As String = ""
                         For i = 0 To UBound(s)
                             w = s(i)
@@ -215,7 +215,7 @@ Partial Public Class CopyPassage
                             Dim sdx As New SysDB(sd)
                             sdr = sdx.GetReader(sSql)
 
-                            While sdr.Read
+                            While SearchResults.Items.Count < 1000 AndAlso sdr.Read
                                 cv = StripText(sdr("scripture"))
                                 AddScripture = True
                                 For i = 0 To UBound(s)
@@ -273,7 +273,7 @@ Partial Public Class CopyPassage
                         End Select
                         Dim s As Array, cText As String
 
-                        s = SearchBox.Text.Split(" ")
+                        s = SearchBox.Text.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                         Dim Where3 As String = ""
                         For i = 0 To UBound(s)
                             w = s(i)
@@ -309,7 +309,7 @@ Partial Public Class CopyPassage
                             Dim sdx As New SysDB(sd)
                             sdr = sdx.GetReader(sSql)
 
-                            While sdr.Read
+                            While SearchResults.Items.Count < 1000 AndAlso sdr.Read
 
                                 cText = StripText(sdr("scripture"))
                                 AddScripture = False

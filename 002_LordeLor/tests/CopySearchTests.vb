@@ -66,6 +66,9 @@ Public Class CopySearchTests
                    Assert.Equal("Genesis 1:4, Genesis 1:5, Genesis 1:18", Found(cp))
                    Search(cp, 2, 2, "shepherd Nicodemus")
                    Assert.Equal("John 3:1, John 3:4, John 3:9", Found(cp))
+                   ' A doubled or trailing space adds no word.
+                   Search(cp, 2, 2, "shepherd  Nicodemus ")
+                   Assert.Equal("John 3:1, John 3:4, John 3:9", Found(cp))
                    cp.CopyBox.Text = "Psalm 23:1"
                    Search(cp, 0, 1, "the LORD")
                    Assert.Equal("Psalm 23:1, Psalm 23:6", Found(cp))
@@ -116,6 +119,38 @@ Public Class CopySearchTests
                    cp.TransitionOption.Checked = True
                    cp.TransitionOption.Checked = False
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TooManyResultsEndTheSearchInEveryBibleChosen()
+        Dim kjv As String = IO.Path.Combine(DataFolder, "KJV.adb")
+        Dim db As New SysDB()
+        db.Execute("insert into bible (id, [book id], chapter, verse, scripture) with recursive n(i) as (select 1 union all select i + 1 from n where i < 1000) " &
+                   "select 43100000 + i, 43, 100, i, 'In the beginning was the Word.' from n", kjv)
+        Try
+            OnMain(Sub(cp, d)
+                       d.Answer = Sub(f)
+                                      Dim s As Search = CType(f, Search)
+                                      s.lbCheckedBibles.SetItemChecked(0, True)
+                                      s.lbCheckedBibles.SetItemChecked(1, True)
+                                      s.btnOK.PerformClick()
+                                  End Sub
+                       cp.Button1.PerformClick()
+                       d.Seen.Clear()
+                       Try
+                           For type As Integer = 0 To 2
+                               Search(cp, type, 0, "beginning")
+                               Assert.Equal(1001, cp.SearchResults.Items.Count)
+                               Assert.DoesNotContain(" WEB", Found(cp))
+                           Next
+                       Finally
+                           cp.TransitionOption.Checked = True
+                           cp.TransitionOption.Checked = False
+                       End Try
+                   End Sub)
+        Finally
+            db.Execute("delete from bible where [book id] = 43 and chapter = 100", kjv)
+        End Try
     End Sub
 
     <Fact>

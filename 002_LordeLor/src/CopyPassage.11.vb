@@ -56,7 +56,7 @@ Partial Public Class CopyPassage
             control.BeginUpdate()
             CompareText.BeginUpdate()
 
-            If VerseList.Count = 0 Then Exit Sub
+            If VerseList.Count = 0 Then control.EndUpdate() : CompareText.EndUpdate() : db.CloseConnection() : Exit Sub
 
             ReadError = "LoadBibleText(): 2"
 
@@ -567,7 +567,7 @@ Partial Public Class CopyPassage
 
                     scripturecnt += 1
 
-                    dbh.SetVersion = ddx.ShortName
+                    dbh.SetVersion = ThisDDX.ShortName
 
                     HighList = dbh.GetHighlights(Scripture.ID)
 
@@ -602,7 +602,7 @@ Partial Public Class CopyPassage
                             If settings.LastRead = "Commentaries" Then
                                 CharHL = 0
                             Else
-                                CharHL = TextBlock.GetBeginOfLineP(scripturecnt)
+                                CharHL = If(ssc Is tecC, tecC, TextBlock).GetBeginOfLineP(scripturecnt)
                             End If
 
                             If Scripture.ShowReference = True Then

@@ -183,6 +183,29 @@ Public Class ReadingTests
     End Sub
 
     <Fact>
+    Public Sub TheCompareViewShowsItsOwnVersionsHighlightsOnItsText()
+        Dim hl As New HighlightDB(DataFolder)
+        hl.SetVersion = "WEB"
+        hl.AddHighlight(1002009, 0, 3, "Yellow")
+        Try
+            Assert.Empty(Reading(
+                Sub(cp)
+                    cp.settings.CompareView = "WEB"
+                    Try
+                        cp.BibleTree.SelectedNode = cp.BibleTree.Nodes(1).Nodes(1)
+                        cp.CompareText.Select(cp.CompareText.Text.IndexOf("Out of the ground Yahweh"), 3)
+                        Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb(), cp.CompareText.SelectionBackColor.ToArgb())
+                    Finally
+                        cp.settings.CompareView = ""
+                    End Try
+                End Sub))
+        Finally
+            hl.DeleteHighlight(1002009)
+            hl.CloseConnection()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ApplyingSettingsTakesTheCommentaryIndexFromTheCommentarySetting()
         Dim before As New AppSettings
         before.LoadSettings()

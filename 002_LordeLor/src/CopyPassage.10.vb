@@ -11,6 +11,8 @@ Partial Public Class CopyPassage
 
     Private Sub ScrollToVerse(ByVal VerseList As ArrayList, ByVal special As Boolean)
         Dim CurrentFunction As String = ""
+        Dim sysData As SysDB = Nothing
+        Dim dr As OleDbDataReader = Nothing
         Try
             Dim bookid As Integer
             Dim BookName As String
@@ -18,9 +20,7 @@ Partial Public Class CopyPassage
             Dim newChap As String
             Dim oldVerse As String
             Dim newVerse As String
-            Dim sysData As SysDB
             Dim ddx As DataDetail
-            Dim dr As OleDbDataReader = Nothing
 
             ddx = BibleVersion.SelectedItem
             sysData = New SysDB(ddx)
@@ -160,12 +160,14 @@ Partial Public Class CopyPassage
             End If
             BibleText.EndUpdate()
             BibleText.Refresh()
-            dr.Close()
-            sysData.CloseConnection()
 
         Catch ex As Exception
+            BibleText.EndUpdate()
             Dim ef As New ErrorForm(ex, CurrentFunction)
             ef.ShowDialog()
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            If sysData IsNot Nothing Then sysData.CloseConnection()
         End Try
     End Sub
 
@@ -235,8 +237,8 @@ Partial Public Class CopyPassage
                         tn = BibleTree.Nodes(rowNumb)
                         s = Convert.ToInt32(chapter)
                         tn.Expand()
-                        ' If the chapter node does not exist, the error is ignored and
-                        ' tnBookParent stays Nothing.
+                        ' If the chapter node does not exist, the error is ignored,
+                        ' tnBookParent stays Nothing and no note is selected.
                         Try
                             CurrentFunction = nodetag & " -- Node (Commentaries):" & CInt(s) - 1
                             tnBookParent = tn.Nodes(CInt(s) - 1)
@@ -253,7 +255,7 @@ Partial Public Class CopyPassage
                             CurrentFunction = nodetag & " -- Node (Commentaries):" & k
                             BibleTree.SelectedNode = tn.Nodes(k)
                             tn = BibleTree.SelectedNode
-                        Else
+                        ElseIf tnBookParent IsNot Nothing Then
                             Dim child As TreeNode
                             ' If no child tag matches, childIndex keeps its value of 0 and the
                             ' first child is selected.

@@ -390,7 +390,7 @@ Partial Public Class CopyPassage
             first = True
 
             ' An empty list returns before any query is run.
-            If VerseList.Count = 0 Then Exit Sub
+            If VerseList.Count = 0 Then db.CloseConnection() : Exit Sub
 
             cList = ""
             ' The verse ids are joined for the IN list. For example, [12, 13] gives ",12,13", and

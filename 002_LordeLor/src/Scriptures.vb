@@ -391,13 +391,17 @@ Public Class Scriptures
                         Dim nextSpace As Integer
 
                         nextSpace = data.IndexOf(" "c, i)
-                        AddedLen = AddedLen + (i - nextSpace + 1)
+                        ' With no space after it, the code runs to the end of the text.
+                        If nextSpace < 0 Then nextSpace = data.Length - 1
+                        AddedLen = AddedLen + (nextSpace - i + 1)
                         ' Skip past space after found code (that gets compressed to zero size)
                         i = nextSpace + 1
+                        Done = True
                     End If
                 End If
             Else
                 i = 0
+                Done = True
             End If
         End While
         Return AddedLen
@@ -525,7 +529,7 @@ Public Class Scriptures
             End If
         Next
 
-        Return RetScripture.BookName & RetScripture.Chapter & "_" & RetScripture.Verse & ".rtf"
+        Return RetScripture.BookName.Replace(" ", "") & RetScripture.Chapter & "_" & RetScripture.Verse & ".rtf"
 
     End Function
 

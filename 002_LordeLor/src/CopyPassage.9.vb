@@ -38,9 +38,10 @@ Partial Public Class CopyPassage
     End Function
 
     Private Sub CopyToClipboard(ByVal verses As String, ByVal fmtCopy As String)
+        Dim SysDB As SysDB = Nothing
         Try
             Dim dtlSelectedVersion As DataDetail = CType(BibleVersion.SelectedItem, DataDetail)
-            Dim SysDB As New SysDB(dtlSelectedVersion)
+            SysDB = New SysDB(dtlSelectedVersion)
             Dim dr As OleDb.OleDbDataReader
 
             ' Ordered by id, the first row gives the start of the range and the last row the end.
@@ -138,16 +139,17 @@ Partial Public Class CopyPassage
 
             Dim done As Integer = 0
             ' The clipboard can be held by another process, so setting it is tried up to ten
-            ' times. After ten failures the loop ends without raising.
+            ' times. The tenth failure is raised and shown, and nothing is reported as copied.
             Do While done < 10
                 Try
                     Clipboard.SetDataObject(New DataObject())
                     ' Bare line feeds become CR LF, and True keeps the data on the clipboard after
                     ' the program exits.
-                    Clipboard.SetDataObject(CopyText.Replace(Chr(10), vbCrLf) & vbCrLf, True)
+                    Clipboard.SetDataObject(CopyText.Replace(m_vbCrLf, Chr(10)).Replace(Chr(10), vbCrLf) & vbCrLf, True)
                     Exit Do
                 Catch exCopyText As Exception
                     done += 1
+                    If done = 10 Then Throw
                 End Try
             Loop
 
@@ -158,6 +160,8 @@ Partial Public Class CopyPassage
         Catch ex As Exception
             Dim err As New ErrorForm(ex, "")
             err.ShowDialog()
+        Finally
+            If SysDB IsNot Nothing Then SysDB.CloseConnection()
         End Try
     End Sub
 
@@ -336,8 +340,8 @@ Partial Public Class CopyPassage
         ScrollToVerse(hlrange, special)
     End Sub
     ''' <summary>
-    ''' Listed control words and braces are removed by plain substring replacement, then spaces are
-    ''' collapsed and the result is trimmed.
+    ''' Listed control words and braces are removed by plain substring replacement, each word before
+    ''' any shorter word that begins it, then spaces are collapsed and the result is trimmed.
     ''' </summary>
     Private Function RemoveRTF(ByVal text As String) As String
         Dim tr As New ArrayList
@@ -347,25 +351,25 @@ Partial Public Class CopyPassage
         tr.Add("{")
         tr.Add("\*")
         tr.Add("\'B7")
-        tr.Add("\b")
         tr.Add("\b0")
+        tr.Add("\b")
         tr.Add("\cf1")
         tr.Add("\f1")
         tr.Add("\fi-720")
-        tr.Add("\fs")
         tr.Add("\fs16")
         tr.Add("\fs28")
         tr.Add("\fs36")
+        tr.Add("\fs")
         tr.Add("\li720")
         tr.Add("\ri720")
         tr.Add("\page")
         tr.Add("\par")
-        tr.Add("\pn")
         tr.Add("\pnf1")
         tr.Add("\pnindent0")
         tr.Add("\pnlvlblt")
         tr.Add("\pntext")
         tr.Add("\pntxtb")
+        tr.Add("\pn")
         tr.Add("\qc")
         tr.Add("\qj")
         tr.Add("\super")

@@ -61,8 +61,8 @@ Partial Public Class CopyPassage
     ''' </summary>
     Public Const EM_LINESCROLL As Integer = &HB6
     Public Const EM_SETSEL As Integer = &HB1
-    Public Const EM_SCROLLCARET As Integer = &H431
-    Public Const EM_CHARFROMPOS As Integer = &H427
+    Public Const EM_SCROLLCARET As Integer = &HB7
+    Public Const EM_CHARFROMPOS As Integer = &HD7
     Public Const EM_GETFIRSTVISIBLELINE = &HCE
     Public Const EM_SETMARGINS As Integer = &HD3
     Public Const EC_LEFTMARGIN As Integer = &H1
@@ -99,7 +99,7 @@ Partial Public Class CopyPassage
             ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
     'Register Window message
-    Public Declare Unicode Function RegisterWindowMessage Lib "USER32.DLL" _
+    Public Declare Function RegisterWindowMessage Lib "USER32.DLL" _
                   Alias "RegisterWindowMessageA" (ByVal pString As String) As Integer
 
     Private components As System.ComponentModel.IContainer

@@ -160,11 +160,12 @@ Public Class Notes
         End If
 
         ' Changing a General note's title renames its file before writing. m_OriginalFile then
-        ' follows the new name so later saves do not move it again.
+        ' follows the name saved under, a new note's first name included, so later saves move
+        ' the file only on another title change.
         If m_OriginalFile <> "" And m_OriginalFile <> "Untitled" And m_OriginalFile <> NotesFile And m_NotesType = "General" Then
             File.Move(dirprefix & m_NotesType & "\" & m_OriginalFile, dirprefix & m_NotesType & "\" & NotesFile)
-            m_OriginalFile = NotesFile
         End If
+        m_OriginalFile = NotesFile
 
         ' An empty note is written only for a titled General note. Verse and journal notes with
         ' blank text are not written here, and closing deletes them instead.
@@ -672,7 +673,7 @@ Public Class Notes
             sr.Close()
 
             If m_NotesType = "General" And FullVerse <> "" Then
-                NotesText.Text = NotesText.Text & vbNewLine & FullVerse & vbCrLf & vbCrLf
+                NotesText.AppendText(vbNewLine & FullVerse & vbCrLf & vbCrLf)
             End If
         Else
             ' A note that has no file starts with the verse text. m_New then makes the type's
@@ -762,7 +763,7 @@ Public Class Notes
         NotesText.Clear()
         LoadForm()
         If addtext <> "" Then
-            NotesText.Text = NotesText.Text & vbCrLf & addtext & vbcrlf
+            NotesText.AppendText(vbCrLf & addtext & vbcrlf)
             NotesText.Focus()
         End If
         NotesText.Select(NotesText.TextLength, 0)

@@ -434,6 +434,29 @@ Public Class StudyTests
     End Sub
 
     <Fact>
+    Public Sub AGeneralNoteRetitledAfterASaveKeepsOneFileAndTextAddedOnReopeningKeepsItsFormats()
+        Run(Sub(cp)
+                cp.ShowNoteForm("General", "")
+                Dim note As Notes = Application.OpenForms.OfType(Of Notes).Single
+                note.NotesTitle.Text = "Harvest"
+                note.NotesText.AppendText("Sow in spring.")
+                note.NotesText.Select(0, 3)
+                Press(note, note.TBBold)
+                Press(note, note.TBSave)
+                note.NotesTitle.Text = "Harvest plan"
+                note.Close()
+                Assert.False(File.Exists(Path.Combine(DataFolder, "General", "Harvest.rtf")), "old title's file")
+                Assert.True(File.Exists(Path.Combine(DataFolder, "General", "Harvest plan.rtf")), "new title's file")
+                cp.ShowNoteForm("General", "Harvest plan.rtf", "Genesis 8:22 Seedtime and harvest.")
+                note = Application.OpenForms.OfType(Of Notes).Single
+                Assert.Contains("Sow in spring." & vbCrLf & "Genesis 8:22 Seedtime and harvest.", note.NotesText.Text)
+                note.NotesText.Select(1, 1)
+                Assert.True(note.NotesText.SelectionFont.Bold, "bold kept")
+                note.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ANoteShowsTheBackgroundAndPinChosenForNotesOwnsItsDialogsAndResettingItsFontGivesTheirColour()
         Run(Sub(cp)
                 Dim saved As Color = cp.settings.NScriptureFontColor

@@ -32,9 +32,10 @@ Public Class ScanForm
                         Select Case ofd.FilterIndex
                             Case 1
                                 IsImage = True
-                                ' Image.FromFile keeps the source file locked while the image is
-                                ' in use.
-                                SizeBox(Image.FromFile(ofd.FileName))
+                                ' The box shows a copy, so the file is let go at once.
+                                Using img As Image = Image.FromFile(ofd.FileName)
+                                    SizeBox(New Bitmap(img))
+                                End Using
                             Case Else
                                 IsImage = False
                                 SizeBox(My.Resources.attach)
@@ -69,12 +70,12 @@ Public Class ScanForm
                             ' format; Load relies on this extension to tell images from documents.
                             PictureBox1.Image.Save(IO.Path.Combine(IO.Path.Combine(WorkingFolder, "attachments"), fn))
 
-                            ' Quotes are doubled to keep the text inside the SQL literal; #
-                            ' delimits an Access date literal.
+                            ' Quotes are doubled to keep the text inside the SQL literal; the
+                            ' date goes as a parameter, whatever the culture's date format.
                             Dim SQL As String = "insert into abScans(descr, filename, datestamp, type) values('" & _
-                                TextBox1.Text.Replace("'", "''") & "', '" & fn & "', #" & DateTime.Now & "#, '" & _
+                                TextBox1.Text.Replace("'", "''") & "', '" & fn & "', ?, '" & _
                                 Type.Replace("'", "''") & "')"
-                            db.Execute(SQL)
+                            db.ExecuteWithValues(SQL, DateTime.Now)
                             db.ReOpen()
                             ' The new row is read back by its file name to get the counter id.
                             SQL = "select * from abScans where filename = '" & fn & "'"
@@ -94,9 +95,9 @@ Public Class ScanForm
                             ' exists.
                             File.Copy(cfile, WorkingFolder & "\attachments\" & fn)
                             Dim SQL As String = "insert into abScans(descr, filename, datestamp, type) values('" & _
-                                TextBox1.Text.Replace("'", "''") & "', '" & fn & "', #" & DateTime.Now & "#, '" & _
+                                TextBox1.Text.Replace("'", "''") & "', '" & fn & "', ?, '" & _
                                 Type.Replace("'", "''") & "')"
-                            db.Execute(SQL)
+                            db.ExecuteWithValues(SQL, DateTime.Now)
                             db.ReOpen()
                             SQL = "select * from abScans where filename = '" & fn & "'"
                             Dim dr = db.GetReader(SQL)
@@ -207,18 +208,16 @@ Public Class ScanForm
 
     ''' <summary>
     ''' The designer starts every item disabled; this enables the ones that apply to the clicked
-    ''' text box.
+    ''' text box and disables the others.
     ''' </summary>
     Private Sub EditContext_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditContext.Popup
         Dim mnu As ContextMenu = sender
         Dim txt As TextBox = mnu.SourceControl
-        If txt.CanUndo Then miUndo.Enabled = True
-        If Clipboard.ContainsText Then miPaste.Enabled = True
-        If txt.SelectionLength > 0 Then
-            miCut.Enabled = True
-            miCopy.Enabled = True
-            miDelete.Enabled = True
-        End If
+        miUndo.Enabled = txt.CanUndo
+        miPaste.Enabled = Clipboard.ContainsText
+        miCut.Enabled = txt.SelectionLength > 0
+        miCopy.Enabled = txt.SelectionLength > 0
+        miDelete.Enabled = txt.SelectionLength > 0
         miSelectAll.Enabled = True
     End Sub
 

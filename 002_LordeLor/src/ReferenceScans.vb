@@ -58,7 +58,7 @@ Public Class ReferenceScans
             Return _forbrowse
         End Get
         Set(ByVal Value As Boolean)
-            _forbrowse = True
+            _forbrowse = Value
         End Set
     End Property
     Public Property Editing() As Boolean
@@ -138,7 +138,10 @@ Public Class ReferenceScans
                         Select Case IO.Path.GetExtension(fd.FileName).ToLower
                             Case ".jpg", ".gif", ".png", ".bmp"
                                 _IsImage = True
-                                SizeBox(Image.FromFile(fd.FileName))
+                                ' The box shows a copy, so the file is let go at once.
+                                Using img As Image = Image.FromFile(fd.FileName)
+                                    SizeBox(New Bitmap(img))
+                                End Using
                             Case Else
                                 _IsImage = False
                                 SizeBox(My.Resources.attach)
@@ -282,20 +285,18 @@ Public Class ReferenceScans
     End Sub
 
     ''' <summary>
-    ''' The menu items start disabled in the designer and are enabled here from the text box's
-    ''' current state.
+    ''' The menu items start disabled in the designer and are enabled or disabled here from the
+    ''' text box's current state.
     ''' </summary>
     Private Sub EditContext_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditContext.Popup
         Dim c As ContextMenu = CType(sender, ContextMenu)
         Dim tb As TextBox = CType(c.SourceControl, TextBox)
 
-        If tb.CanUndo = True Then Me.miUndo.Enabled = True
-        If Clipboard.ContainsText = True Then Me.miPaste.Enabled = True
-        If tb.SelectionLength > 0 Then
-            Me.miCut.Enabled = True
-            Me.miCopy.Enabled = True
-            Me.miDelete.Enabled = True
-        End If
+        Me.miUndo.Enabled = tb.CanUndo
+        Me.miPaste.Enabled = Clipboard.ContainsText
+        Me.miCut.Enabled = tb.SelectionLength > 0
+        Me.miCopy.Enabled = tb.SelectionLength > 0
+        Me.miDelete.Enabled = tb.SelectionLength > 0
         Me.miSelectAll.Enabled = True
 
     End Sub

@@ -13,9 +13,9 @@ Public Class copyright
 
   Private Sub RichTextBox1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles RichTextBox1.LinkClicked
 
-    If e.LinkText.IndexOf("@"c) >= 0 Then
-      System.Diagnostics.Process.Start("xdg-open", "mailto:" + e.LinkText)
-    ElseIf e.LinkText.StartsWith("http://") Then
+    If e.LinkText.IndexOf("@"c) >= 0 And e.LinkText.IndexOf("://") < 0 And Not e.LinkText.StartsWith("www.") Then
+      System.Diagnostics.Process.Start("xdg-open", If(e.LinkText.StartsWith("mailto:"), "", "mailto:") + e.LinkText)
+    ElseIf e.LinkText.StartsWith("http://") Or e.LinkText.StartsWith("https://") Then
       System.Diagnostics.Process.Start("xdg-open", e.LinkText)
     ElseIf e.LinkText.StartsWith("www.") Then
       System.Diagnostics.Process.Start("xdg-open", "http://" + e.LinkText)

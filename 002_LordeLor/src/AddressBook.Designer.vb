@@ -839,7 +839,7 @@ Partial Class AddressBook
         Me.cbSuffix.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.cbSuffix.ForeColor = System.Drawing.SystemColors.ControlText
         Me.cbSuffix.FormattingEnabled = True
-        Me.cbSuffix.Items.AddRange(New Object() {"Dr.", "Mr.", "Mrs.", "Ms.", "Miss"})
+        Me.cbSuffix.Items.AddRange(New Object() {"Jr.", "Sr.", "II", "III", "IV", "Ph.D."})
         Me.cbSuffix.Location = New System.Drawing.Point(93, 130)
         Me.cbSuffix.MaxLength = 20
         Me.cbSuffix.Name = "cbSuffix"

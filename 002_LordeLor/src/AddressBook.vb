@@ -783,6 +783,7 @@ Public Class AddressBook
 
             End Try
         End If
+        myReader.Close()
 
         ' Reset after loading, because filling each field above raised TextChanged and marked the
         ' record as changed.
@@ -986,6 +987,7 @@ Public Class AddressBook
                 ci.Suffix = myreader.Item("suffix").ToString
                 ci.Company = myreader.Item("company").ToString
                 ci.JobTitle = myreader.Item("jobtitle").ToString
+                myreader.Close()
 
                 ' A pending edit is offered for saving while m_lastindex still names its contact.
                 ContactItems.SelectedIndex = -1
@@ -994,6 +996,8 @@ Public Class AddressBook
                 ' Selecting the new entry runs the selection handler, which loads its row into the
                 ' fields.
                 ContactItems.SelectedIndex = i
+            Else
+                myreader.Close()
             End If
         End If
         addform.Dispose()
@@ -1090,7 +1094,7 @@ Public Class AddressBook
             Dim fbd As New FolderBrowserDialog
             Dim contactexists As Boolean = False
             If fbd.ShowDialog = Windows.Forms.DialogResult.OK Then
-                If File.Exists(fbd.SelectedPath & "\" & ci.FullName & ".vcf") Then
+                If File.Exists(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf") Then
                     If MessageBox.Show("The file already exists. Do you want to overwrite it?", "Save Contact", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                         Dim sr As New StreamWriter(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf")
                         sr.Write(vCard)
@@ -1152,7 +1156,7 @@ Public Class AddressBook
                     Dim vCard As String = ci.vCardExport
                     ' Writes when the file is missing, or when it exists and overwriting was
                     ' chosen.
-                    If (File.Exists(fbd.SelectedPath & "\" & ci.FullName & ".vcf") = True And overwrite = True) Or File.Exists(fbd.SelectedPath & "\" & ci.FullName & ".vcf") = False Then
+                    If (File.Exists(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf") = True And overwrite = True) Or File.Exists(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf") = False Then
                         Dim sr As New StreamWriter(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf", False)
                         sr.Write(vCard)
                         sr.Close()
@@ -1371,8 +1375,9 @@ Public Class AddressBook
                         File.Delete(IcoPath)
                     End If
                     attach.SaveAsFile(IcoPath)
-                    ' Image.FromFile keeps the file open for as long as the image exists.
-                    ci.Photo = System.Drawing.Image.FromFile(IcoPath)
+                    ' The image is made from the file's bytes, so the file is not kept open and a
+                    ' later import of the same contact can delete it.
+                    ci.Photo = System.Drawing.Image.FromStream(New System.IO.MemoryStream(File.ReadAllBytes(IcoPath)))
                 End If
             Next
             Dim i As Integer = ContactItems.FindStringExact(ci.FullName)

@@ -400,6 +400,7 @@ Public Class PersonalXRef
                     End If
                 End If
             Next
+            sysdata.CloseConnection()
 
             cp.LoadBibleText(cp.PrintScriptures.GetAllVerses(), cp.tmpBibleText, gddx.ShortName, cp.PrintScriptures, False, Format)
             ' LF is widened to CRLF for the Windows clipboard. True keeps the data on the
@@ -468,6 +469,7 @@ Public Class PersonalXRef
                     End If
                 End If
             Next
+            sysdata.CloseConnection()
 
             ' The title is set before LoadBibleText so the prepared print output carries the topic
             ' name.

@@ -92,17 +92,21 @@ Partial Public Class CopyPassage
     Dim prn As PrintDocument = CType(sender, PrintDocument)
     Dim t As Date = Date.Now
     Dim sz As SizeF
+    Dim fntTitle As New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Bold)
+    Dim fntText As New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Regular)
 
     e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, e.MarginBounds.Top - 10, e.MarginBounds.Right, e.MarginBounds.Top - 10)
-    e.Graphics.DrawString(prn.DocumentName, New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Bold), Brushes.Black, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top - 45, e.MarginBounds.Width, 40))
+    e.Graphics.DrawString(prn.DocumentName, fntTitle, Brushes.Black, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top - 45, e.MarginBounds.Width, 40))
 
-    sz = e.Graphics.MeasureString(t.ToShortDateString.Trim, New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Regular))
-    e.Graphics.DrawString(t.ToShortDateString.Trim, New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Regular), Brushes.Gray, _
+    sz = e.Graphics.MeasureString(t.ToShortDateString.Trim, fntText)
+    e.Graphics.DrawString(t.ToShortDateString.Trim, fntText, Brushes.Gray, _
     New RectangleF(CType((e.MarginBounds.Left + ((e.MarginBounds.Width / 2) - (sz.Width / 2))), Single), CType((e.MarginBounds.Bottom + 10), Single), e.MarginBounds.Width, 40))
 
-    sz = e.Graphics.MeasureString(("Page " + m_pages.ToString.Trim), New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Regular))
-    e.Graphics.DrawString(("Page " + m_pages.ToString.Trim), New Font(settings.PrintFontName, CType(settings.PrintFontSize, Single), FontStyle.Regular), Brushes.Gray, _
+    sz = e.Graphics.MeasureString(("Page " + m_pages.ToString.Trim), fntText)
+    e.Graphics.DrawString(("Page " + m_pages.ToString.Trim), fntText, Brushes.Gray, _
     New RectangleF(CType((e.MarginBounds.Left + ((e.MarginBounds.Width / 2) - (sz.Width / 2))), Single), CType((e.MarginBounds.Bottom + 40), Single), e.MarginBounds.Width, 40))
+    fntTitle.Dispose()
+    fntText.Dispose()
 
     ' The returned index is where the next page starts. A value below TextLength means some text
     ' did not fit on this page.

@@ -187,8 +187,8 @@ Partial Public Class CopyPassage
                 SearchToolTip.Active = True
 
                 ' Static so the tooltip is reset only when the pointer moves to a different item,
-                ' not on every mouse move.
-                Static indexgot As Integer = 0
+                ' not on every mouse move. -1 is no item, so the first result gets its tooltip too.
+                Static indexgot As Integer = -1
 
                 Dim pnt As Point = SearchResults.PointToClient(Control.MousePosition)
                 Dim curindex As Integer = SearchResults.IndexFromPoint(pnt)
@@ -335,7 +335,7 @@ Partial Public Class CopyPassage
                         m_Footnotes.FootText.Rtf = "{\rtf1\ansi " & thereader("notetext").ToString & "}"
                         m_Footnotes.Show()
                         Me.Focus()
-                    Else : cur_function = "Count not find note for: " & ref.GetReference()
+                    Else : MessageBox.Show("Could not find note for: " & ref.GetReference())
                     End If
                     thereader.Close()
                     c.CloseConnection()

@@ -21,8 +21,9 @@ Partial Public Class CopyPassage
             Try
                 ' Unlike the fixed colour swatches below, this one is drawn inside e.Bounds with
                 ' the user's default highlight colour.
-                Dim b As New SolidBrush(settings.DefaultHighlight)
-                e.Graphics.FillRectangle(b, e.Bounds.Left + 1, e.Bounds.Top + 1, e.Bounds.Width - 2, e.Bounds.Height - 2)
+                Using b As New SolidBrush(settings.DefaultHighlight)
+                    e.Graphics.FillRectangle(b, e.Bounds.Left + 1, e.Bounds.Top + 1, e.Bounds.Width - 2, e.Bounds.Height - 2)
+                End Using
 
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(e.Bounds.Left + 1, e.Bounds.Top + 1, e.Bounds.Width - 2, e.Bounds.Height - 2))
             Catch ex As Exception
@@ -45,7 +46,9 @@ Partial Public Class CopyPassage
                 ' The swatches are drawn at fixed y offsets 1, 18, 35, 52, 69 and 86, a step of
                 ' 17, rather than from e.Bounds. This assumes the items are stacked as Yellow,
                 ' Green, Pink, Blue, Tan, None.
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 255, 0)), 1.0F, 1.0F, 68.0F, 14.0F)
+                Using b As New SolidBrush(Color.FromArgb(255, 255, 0))
+                    e.Graphics.FillRectangle(b, 1.0F, 1.0F, 68.0F, 14.0F)
+                End Using
 
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(1, 1, 68, 14))
             Catch ex As Exception
@@ -67,7 +70,9 @@ Partial Public Class CopyPassage
             Try
                 ' The fill colours at this line and at 117 and 138 match table entries 6-8 in the
                 ' print RTF.
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(204, 255, 153)), 1.0F, 18.0F, 68.0F, 14.0F)
+                Using b As New SolidBrush(Color.FromArgb(204, 255, 153))
+                    e.Graphics.FillRectangle(b, 1.0F, 18.0F, 68.0F, 14.0F)
+                End Using
 
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(1, 18, 68, 14))
             Catch ex As Exception
@@ -87,7 +92,9 @@ Partial Public Class CopyPassage
         Private Sub HLMenuPink_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles HLMenuPink.DrawItem, HLMenuPink1.DrawItem
 
             Try
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 189, 227)), 1.0F, 35.0F, 68.0F, 14.0F)
+                Using b As New SolidBrush(Color.FromArgb(255, 189, 227))
+                    e.Graphics.FillRectangle(b, 1.0F, 35.0F, 68.0F, 14.0F)
+                End Using
 
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(1, 35, 68, 14))
             Catch ex As Exception
@@ -108,7 +115,9 @@ Partial Public Class CopyPassage
 
             Try
 
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(203, 255, 255)), 1.0F, 52.0F, 68.0F, 14.0F)
+                Using b As New SolidBrush(Color.FromArgb(203, 255, 255))
+                    e.Graphics.FillRectangle(b, 1.0F, 52.0F, 68.0F, 14.0F)
+                End Using
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(1, 52, 68, 14))
             Catch ex As Exception
                 Dim EForm As New ErrorForm(ex, "")
@@ -127,7 +136,9 @@ Partial Public Class CopyPassage
         Private Sub HLMenuTan_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles HLMenuTan.DrawItem, HLMenuTan1.DrawItem
 
             Try
-                e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(238, 232, 170)), 1.0F, 69.0F, 68.0F, 14.0F)
+                Using b As New SolidBrush(Color.FromArgb(238, 232, 170))
+                    e.Graphics.FillRectangle(b, 1.0F, 69.0F, 68.0F, 14.0F)
+                End Using
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(1, 69, 68, 14))
             Catch ex As Exception
                 Dim EForm As New ErrorForm(ex, "")
@@ -392,9 +403,12 @@ Partial Public Class CopyPassage
 
             strErrNo = "BibleContext_Popup(): 3"
 
-            ' Compare is disabled when no version other than the one being read exists.
+            ' Compare is disabled when no version other than the one being read exists, and
+            ' enabled again when one does.
             If CompareMenu.MenuItems.Count = 0 Then
                 Me.BibleContext.MenuItems.Item(7).Enabled = False
+            Else
+                Me.BibleContext.MenuItems.Item(7).Enabled = True
             End If
 
             strErrNo = "BibleContext_Popup(): 5"

@@ -146,7 +146,9 @@ Partial Public Class OptionsForm
 
       End If
 
-      ' Any value other than these three, including an empty one, falls back to Always.
+      ' Any value other than these three, including an empty one, falls back to Always. The
+      ' handler that a check runs restarts the stored alert date, so the date is put back after.
+      Dim alertdate As String = settings.AlertDate
       Select Case settings.AlertFreq
          Case "New" : AlertNew.Checked = True
          Case "Daily" : AlertDaily.Checked = True
@@ -154,6 +156,7 @@ Partial Public Class OptionsForm
          Case Else : AlertAlways.Checked = True
 
       End Select
+      settings.AlertDate = alertdate
 
 
       'set up highlight color drop down menu

@@ -340,6 +340,30 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub OptionsOKKeepsTheStartDateOfADailyOrWeeklyAlert()
+        Dim cp As CopyPassage = MainWindow()
+        Dim saved As New AppSettings
+        saved.LoadSettings()
+        Dim started As String = Now.AddDays(-3).ToShortDateString
+        Try
+            For Each freq As String In {"Daily", "Weekly"}
+                OnUi(Sub()
+                         Dim settings As AppSettings = CType(GetType(CopyPassage).GetField("settings", Flags).GetValue(cp), AppSettings)
+                         settings.AlertFreq = freq
+                         settings.AlertDate = started
+                         Modal(Sub() cp.MMOptions.PerformClick(), Sub(f) CType(f, OptionsForm).btnOkay.PerformClick())
+                     End Sub)
+                Dim s As New AppSettings
+                s.LoadSettings()
+                Assert.Equal({freq, started}, {s.AlertFreq, s.AlertDate})
+            Next
+        Finally
+            saved.SaveSettings()
+            OnUi(Sub() GetType(CopyPassage).GetMethod("ApplySettings", Flags).Invoke(cp, {False}))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OptionsSaveNoneAsNoDefaultVersionAndResetTheChosenNotes()
         Dim name As String = "Obadiah1_" & (New Random).Next(1000, 9999) & ".rtf"
         Dim rtf As String = "{\rtf1\ansi{\fonttbl{\f0\fnil Bogus Sans;}}\f0\fs20 kept\par}"

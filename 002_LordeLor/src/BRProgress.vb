@@ -133,7 +133,7 @@ Public Class BRProgress
             ' Maximum is the file count plus one for settings.cfg. For example, 3 root matches and
             ' 10 files in Notes give 14, and the last step comes after settings.cfg is written.
             Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Maximum = filecount))
-            ProgressBar1.Step = 1
+            Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Step = 1))
 
             For Each filemask In _filelist
                 'Count *.adb in root directory 
@@ -292,7 +292,7 @@ Public Class BRProgress
             'Add one for settings.cfg
             filecount = filecount + 1
             Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Maximum = filecount))
-            ProgressBar1.Step = 1
+            Me.Invoke(New MethodInvoker(Sub() ProgressBar1.Step = 1))
 
             For Each filemask In _filelist
                 tmp2fileinfo = tmpdirinfo.GetFiles(filemask)

@@ -53,12 +53,16 @@ Public Class Splash
     End Function
 
     Private Function GetSplashImage() As Image
-        Return Image.FromStream(GetEmbeddedResourceStream("LordeLor.Splash.png"))
+        Using stream As IO.Stream = GetEmbeddedResourceStream("LordeLor.Splash.png"), img As Image = Image.FromStream(stream)
+            Return New Bitmap(img)
+        End Using
     End Function
 
     Protected Overloads Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         ' Stretches the embedded image over the whole form in place of the default background
         ' fill.
-        e.Graphics.DrawImage(GetSplashImage(), New Rectangle(0, 0, Me.Width, Me.Height))
+        Using img As Image = GetSplashImage()
+            e.Graphics.DrawImage(img, New Rectangle(0, 0, Me.Width, Me.Height))
+        End Using
     End Sub
 End Class

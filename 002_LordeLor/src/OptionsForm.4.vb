@@ -143,20 +143,23 @@ Partial Public Class OptionsForm
             ' time.
             txtbox = New RichTextBoxEx
 
-            For Each fi In files
-                txtbox.LoadFile(fi.FullName)
-                ' Applying the font to the full selection replaces per-run formatting, which is
-                ' what removes bold, italics and underlines.
-                txtbox.SelectAll()
-                txtbox.SelectionFont = NewFont
-                ' Sets the box default as well, so text without its own run format also gets the
-                ' new font.
-                txtbox.Font = NewFont
-                ' Overwrites the original file in place.
-                txtbox.SaveFile(fi.FullName)
-            Next
-
-            Cursor = Cursors.Default
+            Try
+                For Each fi In files
+                    txtbox.LoadFile(fi.FullName)
+                    ' Applying the font to the full selection replaces per-run formatting, which is
+                    ' what removes bold, italics and underlines.
+                    txtbox.SelectAll()
+                    txtbox.SelectionFont = NewFont
+                    ' Sets the box default as well, so text without its own run format also gets the
+                    ' new font.
+                    txtbox.Font = NewFont
+                    ' Overwrites the original file in place.
+                    txtbox.SaveFile(fi.FullName)
+                Next
+            Finally
+                txtbox.Dispose()
+                Cursor = Cursors.Default
+            End Try
 
         End If
 

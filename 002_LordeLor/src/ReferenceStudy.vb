@@ -156,8 +156,7 @@ Public Class ReferenceStudy
     ''' </summary>
     Private Sub AddFile(ByVal forBrowse As Boolean)
         Dim rs As New ReferenceScans(m_rd.ReferenceID)
-        ' The ForBrowse setter turns browsing on whatever it is given, so it is set only to turn it on.
-        If forBrowse Then rs.ForBrowse = True
+        rs.ForBrowse = forBrowse
         rs.StartPosition = FormStartPosition.CenterParent
         If rs.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso rs.FileData IsNot Nothing Then
             m_rd.Files.Add(rs.FileData)

@@ -12,7 +12,7 @@ Public Class SysDB
     Private cn As New OleDbConnection
     ''' <summary>
     ''' Holds the full file path when built from a DataDetail, but the bare version name when built
-    ''' from a version string. Execute(sql) uses it as the data source as is.
+    ''' from a version string.
     ''' </summary>
     Private bbl As String
     Private m_ddx As DataDetail
@@ -65,7 +65,7 @@ Public Class SysDB
         End If
 
         bbl = version
-        m_ddx = New DataDetail(bbl, GetVolumeName(bbl + ".adb"), bbl + ".adb")
+        m_ddx = New DataDetail(bbl, GetVolumeName(m_path + bbl + ".adb"), bbl + ".adb")
         If m_ddx.FileName.EndsWith("adb") Then
             m_ShowReference = True
         End If
@@ -108,7 +108,7 @@ Public Class SysDB
 
         ' GetVolumeName opens the file on its own connection, because cn is not open yet at this
         ' point.
-        m_ddx = New DataDetail(bbl, GetVolumeName(bbl & exts), bbl & exts)
+        m_ddx = New DataDetail(bbl, GetVolumeName(m_path & bbl & exts), bbl & exts)
 
         If m_ddx.FileName.EndsWith("adb") Then
             m_ShowReference = True
@@ -160,7 +160,7 @@ Public Class SysDB
     End Function
 
     Sub Execute(ByVal sql As String)
-        Execute(sql, bbl)
+        Execute(sql, m_path & m_ddx.FileName)
     End Sub
 
     ''' <summary>
@@ -277,7 +277,7 @@ Public Class SysDB
         If rs.Read Then
             BookID = rs("id").ToString
         Else
-            BookID = ""
+            BookID = "-1"
         End If
 
         rs.Close()

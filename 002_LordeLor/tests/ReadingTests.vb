@@ -160,6 +160,30 @@ Public Class ReadingTests
     End Sub
 
     <Fact>
+    Public Sub TheCompareViewAndTheCommentaryAreReadAlsoFromAnotherWorkingFolder()
+        Dim folder As String = Environment.CurrentDirectory
+        Assert.Empty(Reading(
+            Sub(cp)
+                Environment.CurrentDirectory = Path.GetTempPath()
+                cp.settings.CompareView = "KJV"
+                Try
+                    cp.BibleTree.SelectedNode = cp.BibleTree.Nodes(1).Nodes(1)
+                    Assert.StartsWith("Genesis 2:1 Thus the heavens", cp.BibleText.Text)
+                    cp.settings.CompareView = ""
+                    Copy(cp, "Psalm 23:4")
+                    Popup(cp, "Psalm 23:4")
+                    cp.MICommentaries.MenuItems.Cast(Of MenuItem)().Single(Function(m) m.Text = "The Treasury of David").PerformClick()
+                    Dim comments As Commentary = Application.OpenForms.OfType(Of Commentary)().Single()
+                    Assert.Contains("Placeholder note on Psalm 23:4", comments.CommentText.Text)
+                    comments.Close()
+                Finally
+                    cp.settings.CompareView = ""
+                    Environment.CurrentDirectory = folder
+                End Try
+            End Sub))
+    End Sub
+
+    <Fact>
     Public Sub ACopiedPassageComesToTheTopOfTheReadingPane()
         Assert.Empty(Reading(
             Sub(cp)

@@ -68,19 +68,17 @@ Public Class SysRDB
         Try
             ' A separate connection lets a command run while a reader from GetReader is still open
             ' on cn.
-            Dim cn2 As New OleDbConnection
-            cn2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & m_path & "\data.rdb;" & _
-         "Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-            cn2.Open()
+            Using cn2 As New OleDbConnection
+                cn2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & m_path & "\data.rdb;" & _
+             "Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
+                cn2.Open()
 
-            Dim cmd As New OleDbCommand(sql, cn2)
-            For Each v As Object In values
-                cmd.Parameters.AddWithValue("?", v)
-            Next
-            cmd.ExecuteNonQuery()
-
-            cn2.Close()
-            cn2.Dispose()
+                Dim cmd As New OleDbCommand(sql, cn2)
+                For Each v As Object In values
+                    cmd.Parameters.AddWithValue("?", v)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
 
         Catch ex As Exception
             Dim ef As New ErrorForm(ex, sql)

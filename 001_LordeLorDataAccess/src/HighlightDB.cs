@@ -153,7 +153,7 @@ namespace LordeLor.DataAccess
       }
       catch
       {
-        return null;
+        throw;
       }
     }
 
@@ -168,13 +168,13 @@ namespace LordeLor.DataAccess
       {
         if (sql != "")
         {
-          OleDbConnection cxn = new OleDbConnection();
-          cxn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + m_path + "\\data.hlt;Jet OLEDB:Database Password=YOUR_DB_PASSWORD;";
-          cxn.Open();
-          OleDbCommand cmd = new OleDbCommand(sql, cxn);
-          cmd.ExecuteNonQuery();
-          cxn.Close();
-          cxn.Dispose();
+          using (OleDbConnection cxn = new OleDbConnection())
+          {
+            cxn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + m_path + "\\data.hlt;Jet OLEDB:Database Password=YOUR_DB_PASSWORD;";
+            cxn.Open();
+            OleDbCommand cmd = new OleDbCommand(sql, cxn);
+            cmd.ExecuteNonQuery();
+          }
         }
       }
       catch
@@ -188,17 +188,17 @@ namespace LordeLor.DataAccess
       //use the db as a new connection, and then close it when done.
       try
       {
-        OleDbConnection cxn = new OleDbConnection();
-        cxn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + m_path + "\\data.hlt;Jet OLEDB:Database Password=YOUR_DB_PASSWORD;";
-        cxn.Open();
-        OleDbCommand cmd = new OleDbCommand(sql, cxn);
-        foreach (object value in values)
+        using (OleDbConnection cxn = new OleDbConnection())
         {
-          cmd.Parameters.AddWithValue("?", value ?? "");
+          cxn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + m_path + "\\data.hlt;Jet OLEDB:Database Password=YOUR_DB_PASSWORD;";
+          cxn.Open();
+          OleDbCommand cmd = new OleDbCommand(sql, cxn);
+          foreach (object value in values)
+          {
+            cmd.Parameters.AddWithValue("?", value ?? "");
+          }
+          cmd.ExecuteNonQuery();
         }
-        cmd.ExecuteNonQuery();
-        cxn.Close();
-        cxn.Dispose();
       }
       catch
       {

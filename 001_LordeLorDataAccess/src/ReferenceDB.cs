@@ -266,7 +266,7 @@ namespace LordeLor.DataAccess
 		}
 
 		/// <summary>
-		/// Query errors are caught, and null is returned in place of a reader.
+		/// Query errors are passed on to the caller.
 		/// </summary>
 		private SQLiteDataReader GetReader(string sql, params SQLiteParameter[] parameters)
 		{
@@ -280,7 +280,7 @@ namespace LordeLor.DataAccess
             catch (SQLiteException ex)
             {
                 string exceptionmessage = ex.Message;
-                return null;
+                throw;
             }
 		}
 
@@ -291,7 +291,7 @@ namespace LordeLor.DataAccess
 
         /// <summary>
         /// Each statement opens and closes its own connection to the same file. An empty sql string
-        /// does nothing, and exceptions are caught here rather than passed to the caller.
+        /// does nothing, and exceptions are passed on to the caller.
         /// </summary>
         private void Execute(string sql, params SQLiteParameter[] parameters)
         {
@@ -299,24 +299,22 @@ namespace LordeLor.DataAccess
             {
                 if (sql != "")
                 {
-                    SQLiteConnection l_Cxn = new SQLiteConnection();
+                    using (SQLiteConnection l_Cxn = new SQLiteConnection())
+                    {
+                        l_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
+                        l_Cxn.Open();
 
-                    l_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
-                    l_Cxn.Open();
+                        SQLiteCommand cmd = new SQLiteCommand(sql, l_Cxn);
+                        cmd.Parameters.AddRange(parameters);
 
-                    SQLiteCommand cmd = new SQLiteCommand(sql, l_Cxn);
-                    cmd.Parameters.AddRange(parameters);
-
-                    cmd.ExecuteNonQuery();
-
-                    l_Cxn.Close();
-
-                    l_Cxn.Dispose();
+                        cmd.ExecuteNonQuery();
+                    }
                 }
             }
             catch (Exception ex)
             {
                 sql = ex.Message;
+                throw;
             }
 
 

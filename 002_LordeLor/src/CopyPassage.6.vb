@@ -120,10 +120,13 @@ Partial Public Class CopyPassage
             SQL = "select comments from details"
             dr = db.GetReader(SQL)
             ' If details has no row, reading the column throws and the error form is shown.
-            dr.Read()
-            Info = dr.Item("comments").ToString
-            dr.Close()
-            db.CloseConnection()
+            Try
+                dr.Read()
+                Info = dr.Item("comments").ToString
+            Finally
+                dr.Close()
+                db.CloseConnection()
+            End Try
 
             cright.CopyrightText = Info
             cright.ShowDialog()
@@ -223,6 +226,7 @@ Partial Public Class CopyPassage
                 System.Diagnostics.Process.Start("xdg-open", "http://www.updates.example/software/lordelor/")
             End If
         End If
+        Return isnewer
     End Function
 
     Private Function GetCopyPassage(ByVal Reference As String) As String

@@ -640,9 +640,9 @@ Partial Public Class CopyPassage
                     ' version's display name is wrapped in asterisks.
                     bibleName = bible.Name.Substring(0, bible.Name.IndexOf(".")).ToUpper()
                     If settings.DefaultVersion = bibleName Then
-                        dt = New DataDetail(bibleName, "* " & volumeDB.GetVolumeName(bible.Name) & " *", bible.Name)
+                        dt = New DataDetail(bibleName, "* " & volumeDB.GetVolumeName(bible.FullName) & " *", bible.Name)
                     Else
-                        dt = New DataDetail(bibleName, volumeDB.GetVolumeName(bible.Name), bible.Name)
+                        dt = New DataDetail(bibleName, volumeDB.GetVolumeName(bible.FullName), bible.Name)
                     End If
                     BibleVersion.Items.Add(dt)
                     TransitionVersion.Items.Add(dt)

@@ -261,12 +261,15 @@ Public Class ReferenceStudy
         Dim notes As String = rtbNotes.Rtf
         m_rd.Title = title
         m_rd.Notes = notes
-        m_db.SaveReferenceData(m_rd)
-
-        ' ReferenceDB does not report a failed write, so the document is read back. The files get
-        ' new ids on every save, and the copy read back has them.
-        Dim saved As ReferenceData = m_db.GetReferenceData(m_db.GetID(title))
-        If saved.ReferenceID < 0 OrElse saved.Notes <> notes Then
+        ' A failed write throws, and the document is read back. The files get new ids on every
+        ' save, and the copy read back has them.
+        Dim saved As ReferenceData = Nothing
+        Try
+            m_db.SaveReferenceData(m_rd)
+            saved = m_db.GetReferenceData(m_db.GetID(title))
+        Catch ex As Exception
+        End Try
+        If saved Is Nothing OrElse saved.ReferenceID < 0 OrElse saved.Notes <> notes Then
             MessageBox.Show("The document could not be saved.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End If

@@ -405,11 +405,7 @@ Partial Public Class CopyPassage
 
             ' Compare is disabled when no version other than the one being read exists, and
             ' enabled again when one does.
-            If CompareMenu.MenuItems.Count = 0 Then
-                Me.BibleContext.MenuItems.Item(7).Enabled = False
-            Else
-                Me.BibleContext.MenuItems.Item(7).Enabled = True
-            End If
+            Me.BibleContext.MenuItems.Item(7).Enabled = CompareMenu.MenuItems.Count <> 0
 
             strErrNo = "BibleContext_Popup(): 5"
 

@@ -84,13 +84,7 @@ Public Class CopySearchTests
                    cp.TransitionOption.Checked = False
 
                    ' Additional Bibles...
-                   d.Answer = Sub(f)
-                                  Dim s As Search = CType(f, Search)
-                                  s.lbCheckedBibles.SetItemChecked(0, True)
-                                  s.lbCheckedBibles.SetItemChecked(1, True)
-                                  s.btnOK.PerformClick()
-                              End Sub
-                   cp.Button1.PerformClick()
+                   ChooseBothBibles(cp, d)
                    Search(cp, 0, 0, "For God so loved the world")
                    Assert.Equal("John 3:16 KJV, John 3:16 WEB", Found(cp))
                    cp.SearchResults.SelectedIndex = 1
@@ -129,13 +123,7 @@ Public Class CopySearchTests
                    "select 43100000 + i, 43, 100, i, 'In the beginning was the Word.' from n", kjv)
         Try
             OnMain(Sub(cp, d)
-                       d.Answer = Sub(f)
-                                      Dim s As Search = CType(f, Search)
-                                      s.lbCheckedBibles.SetItemChecked(0, True)
-                                      s.lbCheckedBibles.SetItemChecked(1, True)
-                                      s.btnOK.PerformClick()
-                                  End Sub
-                       cp.Button1.PerformClick()
+                       ChooseBothBibles(cp, d)
                        d.Seen.Clear()
                        Try
                            For type As Integer = 0 To 2
@@ -254,6 +242,19 @@ Public Class CopySearchTests
         Return String.Join(", ", cp.SearchResults.Items.OfType(Of DataAccess.Scripture).Select(
             Function(s) s.BookName & " " & s.Chapter & ":" & s.Verse & If(s.ShowVersion, " " & s.Version, "")))
     End Function
+
+    ''' <summary>
+    ''' Additional Bibles...: both Bibles are chosen in the Search dialog.
+    ''' </summary>
+    Private Shared Sub ChooseBothBibles(ByVal cp As CopyPassage, ByVal d As Dialogs)
+        d.Answer = Sub(f)
+                       Dim s As Search = CType(f, Search)
+                       s.lbCheckedBibles.SetItemChecked(0, True)
+                       s.lbCheckedBibles.SetItemChecked(1, True)
+                       s.btnOK.PerformClick()
+                   End Sub
+        cp.Button1.PerformClick()
+    End Sub
 
     ''' <summary>
     ''' Raises the menu's Popup as opening it does.

@@ -59,7 +59,6 @@ namespace LordeLor.DataAccess
 				if (m_path.Length > 0)
 				{
 					int i = m_path.Length - 1;
-					i = (i >= 0 ? i : m_path.Length);
 
 					if (m_path.Substring(i) != @"\")
 						m_path += @"\";
@@ -270,18 +269,10 @@ namespace LordeLor.DataAccess
 		/// </summary>
 		private SQLiteDataReader GetReader(string sql, params SQLiteParameter[] parameters)
 		{
-            try
-            {
-                SQLiteCommand cmd = new SQLiteCommand(sql, m_Cxn);
-                cmd.Parameters.AddRange(parameters);
+            SQLiteCommand cmd = new SQLiteCommand(sql, m_Cxn);
+            cmd.Parameters.AddRange(parameters);
 
-                return cmd.ExecuteReader();
-            }
-            catch (SQLiteException ex)
-            {
-                string exceptionmessage = ex.Message;
-                throw;
-            }
+            return cmd.ExecuteReader();
 		}
 
         public void Execute(string sql)
@@ -295,26 +286,18 @@ namespace LordeLor.DataAccess
         /// </summary>
         private void Execute(string sql, params SQLiteParameter[] parameters)
         {
-            try
+            if (sql != "")
             {
-                if (sql != "")
+                using (SQLiteConnection l_Cxn = new SQLiteConnection())
                 {
-                    using (SQLiteConnection l_Cxn = new SQLiteConnection())
-                    {
-                        l_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
-                        l_Cxn.Open();
+                    l_Cxn.ConnectionString = @"Data Source=" + (m_path + @"\wxr.db").Replace('\\', System.IO.Path.DirectorySeparatorChar) + @";Version=3;Password=YOUR_DB_PASSWORD;";
+                    l_Cxn.Open();
 
-                        SQLiteCommand cmd = new SQLiteCommand(sql, l_Cxn);
-                        cmd.Parameters.AddRange(parameters);
+                    SQLiteCommand cmd = new SQLiteCommand(sql, l_Cxn);
+                    cmd.Parameters.AddRange(parameters);
 
-                        cmd.ExecuteNonQuery();
-                    }
+                    cmd.ExecuteNonQuery();
                 }
-            }
-            catch (Exception ex)
-            {
-                sql = ex.Message;
-                throw;
             }
 
 

@@ -62,7 +62,6 @@ namespace LordeLor.DataAccess
         if (m_path.Length > 0)
         {
           int i = m_path.Length - 1;
-          i = (i >= 0) ? i : m_path.Length;
           if (m_path.Substring(i) != "\\")
           {
             m_path += "\\";
@@ -129,8 +128,8 @@ namespace LordeLor.DataAccess
     {
       try
       {
-        OleDbCommand m_Command = new OleDbCommand(sql, m_Cxn);
-        return m_Command.ExecuteReader();
+        OleDbCommand cmd = new OleDbCommand(sql, m_Cxn);
+        return cmd.ExecuteReader();
       }
       catch
       {
@@ -140,21 +139,14 @@ namespace LordeLor.DataAccess
 
     private OleDbDataReader GetReaderWithValues(string sql, params object[] values)
     {
-      try
+      OleDbCommand cmd = new OleDbCommand(sql, m_Cxn);
+      foreach (object value in values)
       {
-        OleDbCommand m_Command = new OleDbCommand(sql, m_Cxn);
-        foreach (object value in values)
-        {
-          // Jet binds "?" markers by position, so the values must follow the order of the markers.
-          // A null value is bound as an empty string.
-          m_Command.Parameters.AddWithValue("?", value ?? "");
-        }
-        return m_Command.ExecuteReader();
+        // Jet binds "?" markers by position, so the values must follow the order of the markers.
+        // A null value is bound as an empty string.
+        cmd.Parameters.AddWithValue("?", value ?? "");
       }
-      catch
-      {
-        throw;
-      }
+      return cmd.ExecuteReader();
     }
 
     /// <summary>
@@ -249,7 +241,7 @@ namespace LordeLor.DataAccess
     }
     public void AddHighlight(int verseid, int startoffset, int endoffset, string hcolor)
     {
-      this.AddHighlight(verseid, startoffset, endoffset, hcolor, (long)0);
+      this.AddHighlight(verseid, startoffset, endoffset, hcolor, 0);
     }
 
     public ArrayList GetHighlights(int verseid)

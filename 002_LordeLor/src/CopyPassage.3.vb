@@ -35,14 +35,13 @@ Partial Public Class CopyPassage
         End If
         If lockTaken OrElse m_Mutex.WaitOne(1, True) = False Then
 
-            Dim lpInfo As Integer = &H8
-            Dim res As Integer
+            Dim lpInfo As Integer = BSM_APPLICATIONS
             Dim flags As Integer = 0
-            flags = flags Or &H2
-            flags = flags Or &H10
+            flags = flags Or BSF_IGNORECURRENTTASK
+            flags = flags Or BSF_POSTMESSAGE
             ' The broadcast tells the instance already running to come forward; this instance then
             ' reports True and its Load disposes the form.
-            res = BroadcastSystemMessage(flags, lpInfo, MessageId, 0, 0)
+            BroadcastSystemMessage(flags, lpInfo, MessageId, 0, 0)
             Return True
         End If
     End Function

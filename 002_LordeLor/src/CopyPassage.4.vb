@@ -145,8 +145,7 @@ Partial Public Class CopyPassage
             If e.Index >= 0 Then
 
                 ' Line feeds become spaces so each result draws on a single line.
-                Dim y As String = SearchResults.Items(e.Index).ToString.Replace(Convert.ToChar(10), " "c)
-                Dim byt() As Byte = System.Text.Encoding.ASCII.GetBytes(y)
+                Dim y As String = SearchResults.Items(e.Index).ToString.Replace(ControlChars.Lf, " "c)
                 Dim thefont As New Font(SearchResults.Font, FontStyle.Bold)
 
                 ' A selected or focused item is drawn bold on the system highlight colours.
@@ -251,18 +250,12 @@ Partial Public Class CopyPassage
 
     Private Sub BibleText_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BibleText.MouseMove
         Dim curstart, curend As Scripture
-        Dim pos As Integer = 0
         Try
             If e.Button = Windows.Forms.MouseButtons.Left And settings.LastRead = "Bibles" Then
-                pos = 1
                 curstart = DispText.GetScriptureFromCharP(BibleText.SelectionStart)
-                pos = 2
                 curend = DispText.GetScriptureFromCharP(BibleText.SelectionStart + BibleText.SelectionLength - 1)
-                pos = 3
                 CopyBox.Text = curstart.BookName & " " & curstart.Chapter & ":" & curstart.Verse
-                pos = 4
                 If Not curstart Is curend Then CopyBox.Text &= "-" & curend.Verse
-                pos = 5
                 settings.CopyText = CopyBox.Text
             End If
         Catch ex As Exception
@@ -372,7 +365,7 @@ Partial Public Class CopyPassage
     Private Sub BibleText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BibleText.KeyDown
         Dim str As String
         ' KeyValue 70 is the F key, so this handles Ctrl+F.
-        If e.Control And e.KeyValue = 70 Then
+        If e.Control And e.KeyValue = Keys.F Then
             str = GetCopyPassage(CopyBox.Text)
             ' An empty passage copies nothing.
             If str = "" Then

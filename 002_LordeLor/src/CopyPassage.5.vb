@@ -360,7 +360,7 @@ Partial Public Class CopyPassage
             ' case.
             Dim selDD As DataDetail = CType(BibleVersion.SelectedItem, DataDetail)
 
-            Dim ColumnIndex As Integer
+            Dim mouseCharIndex As Integer
 
             ' ".\" is the current working directory, not necessarily the folder of the executable.
             Dim AppDir As DirectoryInfo = New DirectoryInfo(".\")
@@ -374,8 +374,7 @@ Partial Public Class CopyPassage
             Dim strTopics As String
 
 
-            ' ColumnIndex is the character index under the mouse, not a column.
-            ColumnIndex = Me.BibleText.GetCharIndexFromPosition(Me.BibleText.PointToClient(MousePosition))
+            mouseCharIndex = Me.BibleText.GetCharIndexFromPosition(Me.BibleText.PointToClient(MousePosition))
             strTopics = dbh.GetDefaultTopic()
 
             strErrNo = "BibleContext_Popup(): 2"
@@ -410,8 +409,8 @@ Partial Public Class CopyPassage
             strErrNo = "BibleContext_Popup(): 5"
 
             'if the cursor is NOT in the selection, set a selection of 0 (deselects all texts)
-            If Not (ColumnIndex >= Me.BibleText.SelectionStart And ColumnIndex < (Me.BibleText.SelectionStart + Me.BibleText.SelectionLength)) Then
-                Me.BibleText.Select(ColumnIndex, 0)
+            If Not (mouseCharIndex >= Me.BibleText.SelectionStart And mouseCharIndex < (Me.BibleText.SelectionStart + Me.BibleText.SelectionLength)) Then
+                Me.BibleText.Select(mouseCharIndex, 0)
             End If
 
 

@@ -189,7 +189,6 @@ Partial Public Class CopyPassage
         Dim ec As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding
         Dim params As Byte()
         Dim isnewer As Boolean = False
-        Dim st As AppSettings = New AppSettings
 
         Dim cvstr As String = My.Resources.ABVersion
 

@@ -9,8 +9,6 @@ Imports System.Reflection
 Partial Public Class CopyPassage
     Inherits System.Windows.Forms.Form
 
-    Private b As Integer
-
     Private Function GetRSSFeed(ByVal control As RichTextBoxEx) As Int16
         'Returns whether there is new alerts and whether to flash the menu
         'If -1 then error
@@ -75,9 +73,9 @@ Partial Public Class CopyPassage
             ' Collapsing the selection to the end makes the next SelectedRtf append instead of
             ' replacing the linked text.
             control.Select(control.Text.Length, 0)
-            Dim diffs As XmlNodeList = doc.SelectNodes("rss/channel/item")
+            Dim feedItems As XmlNodeList = doc.SelectNodes("rss/channel/item")
             Dim item As XmlNode
-            For Each item In diffs
+            For Each item In feedItems
                 rssstring = item.SelectSingleNode("title").InnerText.Trim
                 rsslink = item.SelectSingleNode("link").InnerText.Trim
                 origDate = item.SelectSingleNode("pubDate").InnerText.Trim

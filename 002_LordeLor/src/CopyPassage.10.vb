@@ -220,12 +220,12 @@ Partial Public Class CopyPassage
                         tn = BibleTree.Nodes(rowNumb)
                         s = Convert.ToInt32(chapter)
                         tn.Expand()
-                        tn.Nodes(CInt(s) - 1).Expand()
+                        tn.Nodes(s - 1).Expand()
                         ' Clearing the selection first means the assignment below counts as a
                         ' change even when that node was already selected.
                         BibleTree.SelectedNode = Nothing
-                        CurrentFunction = nodetag & " -- Node (Bible):" & CInt(s) - 1 & ":" & BibleVersion.Text
-                        BibleTree.SelectedNode = tn.Nodes(CInt(s) - 1)
+                        CurrentFunction = nodetag & " -- Node (Bible):" & s - 1 & ":" & BibleVersion.Text
+                        BibleTree.SelectedNode = tn.Nodes(s - 1)
                         tn = BibleTree.SelectedNode
                     Case "Commentaries"
                         Dim tnBookParent As TreeNode = Nothing
@@ -240,8 +240,8 @@ Partial Public Class CopyPassage
                         ' If the chapter node does not exist, the error is ignored,
                         ' tnBookParent stays Nothing and no note is selected.
                         Try
-                            CurrentFunction = nodetag & " -- Node (Commentaries):" & CInt(s) - 1
-                            tnBookParent = tn.Nodes(CInt(s) - 1)
+                            CurrentFunction = nodetag & " -- Node (Commentaries):" & s - 1
+                            tnBookParent = tn.Nodes(s - 1)
                             tnBookParent.Expand()
                         Catch ex As Exception
 
@@ -276,7 +276,7 @@ Partial Public Class CopyPassage
                         ' ignored.
                         cn = t(0) & ":" & t(1)
                         ' For Books the root node index is the book id minus one.
-                        rowNumb = CInt(bookid - 1)
+                        rowNumb = bookid - 1
                         CurrentFunction = cn & " -- Node (Books):" & rowNumb
                         tn = BibleTree.Nodes(rowNumb)
                         Dim child As TreeNode
@@ -324,7 +324,7 @@ Partial Public Class CopyPassage
     Public Sub LoadBibleText(ByVal Reference As String)
         Try
 
-            Dim strVerse As String
+            Dim strBookID As String
             Dim strChapter As String
 
             Dim ddx As DataDetail
@@ -332,7 +332,6 @@ Partial Public Class CopyPassage
             Dim dr As OleDbDataReader
             Dim sSQL As String
             Dim vgList As Array
-            Dim vList As String
             Dim rowID As String
             Dim VerseList As ArrayList
             Dim numCheck As Integer
@@ -341,35 +340,34 @@ Partial Public Class CopyPassage
             sysData = New SysDB(ddx)
             VerseList = New ArrayList
             rowID = ""
-            vList = ""
             sSQL = ""
-            ' The reference is "strVerse:strChapter[:rowID]"; the first field is compared with
+            ' The reference is "strBookID:strChapter[:rowID]"; the first field is compared with
             ' b.[book id] in every query.
             vgList = Reference.ToString.Split(":")
-            strVerse = vgList(0)
+            strBookID = vgList(0)
             strChapter = vgList(1)
             If vgList.GetLength(0) > 2 Then
                 rowID = vgList(2)
             End If
             ' Both leading fields must parse as integers before they are joined into the SQL;
             ' otherwise nothing loads.
-            If Not Integer.TryParse(strVerse, numCheck) OrElse Not Integer.TryParse(strChapter, numCheck) Then Exit Sub
+            If Not Integer.TryParse(strBookID, numCheck) OrElse Not Integer.TryParse(strChapter, numCheck) Then Exit Sub
 
             'Load Text to control
             Select Case settings.LastRead
                 Case "Bibles"
-                    sSQL = "select b.id from (bible b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strVerse & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter, b.verse"
+                    sSQL = "select b.id from (bible b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strBookID & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter, b.verse"
                 Case "Commentaries"
                     If rowID = "0" Then
-                        sSQL = "select b.id from ([chapter notes] b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strVerse & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter"
+                        sSQL = "select b.id from ([chapter notes] b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strBookID & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter"
                     Else
                         ' The row field is checked only here, because it enters the SQL only in
                         ' this branch.
                         If Not Integer.TryParse(rowID, numCheck) Then Exit Sub
-                        sSQL = "select b.id from (commentary b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strVerse & " and b.chapter = " & strChapter & " and b.[start verse] = " & rowID & " order by b.[book id], b.chapter, b.[start verse]"
+                        sSQL = "select b.id from (commentary b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strBookID & " and b.chapter = " & strChapter & " and b.[start verse] = " & rowID & " order by b.[book id], b.chapter, b.[start verse]"
                     End If
                 Case "Books"
-                    sSQL = "select b.id from (commentary b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strVerse & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter, b.paragraph"
+                    sSQL = "select b.id from (commentary b inner join books as x on x.id = b.[book id]) where b.[book id] = " & strBookID & " and b.chapter = " & strChapter & " order by b.[book id], b.chapter, b.paragraph"
             End Select
 
             ' Any failure while reading or displaying is ignored, so the pane keeps its previous

@@ -26,11 +26,11 @@ Partial Public Class CopyPassage
         Try
             Dim db As New SysDB(ddx)
             Dim highlighton As String = "", highlightoff As String = ""
-            Dim SymbolFace As String = "", VerseCommand As String = ""
+            Dim noteUnderlineOn As String = "", noteUnderlineOff As String = ""
             Dim MainHeader As String = "", Header As String = ""
-            Dim ISBN As String = "", mychapter As String = "", chapter As String = ""
+            Dim lastBookName As String = "", mychapter As String = "", chapter As String = ""
             Dim myverse As String = "", verse As String = ""
-            Dim NotFirst As Boolean = True, SQLSelect As String = ""
+            Dim IsFirst As Boolean = True, SQLSelect As String = ""
             Dim GroupLine As Boolean = False, SpecialGroup As Boolean = True
             Dim VerseFull As String = ""
             Dim dbCompare As SysDB = Nothing, DDXCompare As DataDetail = Nothing
@@ -40,11 +40,11 @@ Partial Public Class CopyPassage
             Dim FontSize As String, FontName As String, reader As OleDb.OleDbDataReader
             Dim HighList As ArrayList, rhl As DataAccess.Highlight
             Dim wjcolor As String, ssc As Scriptures
-            Dim cl As Integer, Scripture As DataAccess.Scripture, ncf As Integer
+            Dim Scripture As DataAccess.Scripture
             Dim ScripText As String, ChapterVerse As String
             Dim HLColor As System.Drawing.Color
 
-            Dim CLIB As Integer, CLIE As Integer
+            Dim linkStart As Integer, linkEnd As Integer
 
             ReadError = "LoadBibleText(): 1"
 
@@ -96,8 +96,6 @@ Partial Public Class CopyPassage
             ' Drops the leading comma. The list is not empty because of the check above.
             verselistab = verselistab.Substring(1)
 
-            ncf = 0 : cl = 0
-
             ReadError = "LoadBibleText(): 4"
 
             Dim bName As String
@@ -143,16 +141,16 @@ Partial Public Class CopyPassage
 
             ReadError = "LoadBibleText(): 6"
 
-            Dim tec As Scriptures, tecC As Scriptures
+            Dim mainScriptures As Scriptures, compareScriptures As Scriptures
 
             ' The copy target gets its own throwaway list. Other controls fill the shared
             ' TextBlock, whose line offsets are read later to place highlights.
             If control Is tmpBibleText Then
-                tec = New Scriptures(DataAccess.Format.text)
-                tecC = Nothing
+                mainScriptures = New Scriptures(DataAccess.Format.text)
+                compareScriptures = Nothing
             Else
-                tec = TextBlock
-                tecC = CompareBlock
+                mainScriptures = TextBlock
+                compareScriptures = CompareBlock
             End If
 
             ' Every query returns the same column names (verse, everse, scripture), so one reader
@@ -195,7 +193,7 @@ Partial Public Class CopyPassage
 
                 ' A row that fails is reported and skipped, and the remaining rows still load.
                 Try
-                    tec.Add(New DataAccess.Scripture(db.ShowReference, CInt(reader("id")), CInt(reader("bookid")), reader("book"), reader("chapter"), reader("verse"), reader("scripture"), Convert.ToInt32(reader("totalchapters"))))
+                    mainScriptures.Add(New DataAccess.Scripture(db.ShowReference, CInt(reader("id")), CInt(reader("bookid")), reader("book"), reader("chapter"), reader("verse"), reader("scripture"), Convert.ToInt32(reader("totalchapters"))))
 
                 Catch ex As Exception
                     Dim ef As New ErrorForm(ex, "LoadBibleText::tmpsc.Add()")
@@ -204,8 +202,8 @@ Partial Public Class CopyPassage
 
             End While
 
-            reader.Close() : tec.TextName = ddx.ShortName.ToUpper
-            sclist.Add(tec)
+            reader.Close() : mainScriptures.TextName = ddx.ShortName.ToUpper
+            sclist.Add(mainScriptures)
 
             ReadError = "LoadBibleText(): 8"
 
@@ -218,7 +216,7 @@ Partial Public Class CopyPassage
                 While reader.Read
 
                     Try
-                        tecC.Add(New DataAccess.Scripture(db.ShowReference, CInt(reader("id")), CInt(reader("bookid")), reader("book"), reader("chapter"), reader("verse"), reader("scripture"), Convert.ToInt32(reader("totalchapters"))))
+                        compareScriptures.Add(New DataAccess.Scripture(db.ShowReference, CInt(reader("id")), CInt(reader("bookid")), reader("book"), reader("chapter"), reader("verse"), reader("scripture"), Convert.ToInt32(reader("totalchapters"))))
 
                     Catch ex As Exception
                         Dim ef As New ErrorForm(ex, "LoadBibleText::tmpscC.Add()")
@@ -227,7 +225,7 @@ Partial Public Class CopyPassage
 
                 End While
 
-                reader.Close() : tecC.TextName = DDXCompare.ShortName.ToUpper : sclist.Add(tecC)
+                reader.Close() : compareScriptures.TextName = DDXCompare.ShortName.ToUpper : sclist.Add(compareScriptures)
 
             End If
 
@@ -238,7 +236,7 @@ Partial Public Class CopyPassage
                 Dim tmpcontrol As RichTextBoxEx
 
                 ' The compare version's list is written to CompareText.
-                If ssc Is tecC Then
+                If ssc Is compareScriptures Then
                     tmpcontrol = CompareText
                 Else
                     tmpcontrol = control
@@ -254,11 +252,11 @@ Partial Public Class CopyPassage
 
                 For Each Scripture In ssc
 
-                    ISBN = Scripture.BookName
+                    lastBookName = Scripture.BookName
 
-                    ' NotFirst is True only for the first scripture, so mychapter and myverse keep
+                    ' IsFirst is True only for the first scripture, so mychapter and myverse keep
                     ' the start of the run for the paragraph reference.
-                    If NotFirst Then
+                    If IsFirst Then
 
                         mychapter = Scripture.Chapter
                         myverse = Scripture.Verse
@@ -266,11 +264,11 @@ Partial Public Class CopyPassage
 
                     ' The note key is book, chapter, "_" and verse joined, e.g. "John3" & "_16".
                     If HasNote(Scripture.BookName + Scripture.Chapter + "_" & Scripture.Verse) And settings.NoteIndicator And SpecialGroup Then
-                        SymbolFace = "\ul"
-                        VerseCommand = "\ul0"
+                        noteUnderlineOn = "\ul"
+                        noteUnderlineOff = "\ul0"
                     Else
-                        SymbolFace = ""
-                        VerseCommand = ""
+                        noteUnderlineOn = ""
+                        noteUnderlineOff = ""
                     End If
 
                     ' The background uses colour entry 1 (the reference colour) and the text uses
@@ -314,8 +312,8 @@ Partial Public Class CopyPassage
 
                         Select Case DispText.FormatStyle
                             Case DataAccess.Format.text
-                                Header = highlighton & "\b1" & FontSize & SymbolFace & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
-                                & "\b0" & VerseCommand & " " & highlightoff & " "
+                                Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
+                                & "\b0" & noteUnderlineOff & " " & highlightoff & " "
                                 ' Clearing highlightoff here keeps the highlight on the header
                                 ' only, not on the verse body.
                                 highlightoff = ""
@@ -323,14 +321,14 @@ Partial Public Class CopyPassage
                                 ' Line breaks stored in the text become RTF paragraph breaks.
                                 MainHeader = FontSize & wjcolor & " " & ScripText.Replace(m_vbCrLf, "\par" & m_vbCrLf) & highlightoff & "\par\pard" & m_vbCrLf
                             Case DataAccess.Format.lines
-                                Header = highlighton & "\b1" & FontSize & SymbolFace & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
-                                & "\b0" & VerseCommand & " " & highlightoff & " \par\pard" & m_vbCrLf
+                                Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
+                                & "\b0" & noteUnderlineOff & " " & highlightoff & " \par\pard" & m_vbCrLf
                                 highlightoff = ""
 
                                 MainHeader = FontSize & wjcolor & " " & ScripText.Replace(m_vbCrLf, "\par" & m_vbCrLf) & highlightoff & "\par\pard" & m_vbCrLf
                             Case DataAccess.Format.spaced
-                                Header = highlighton & "\b1" & FontSize & SymbolFace & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
-                                & "\b0" & VerseCommand & " " & highlightoff & " \par\pard" & m_vbCrLf
+                                Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " " & Scripture.BookName & " " & Scripture.Chapter & ChapterVerse _
+                                & "\b0" & noteUnderlineOff & " " & highlightoff & " \par\pard" & m_vbCrLf
                                 highlightoff = ""
 
                                 MainHeader = FontSize & wjcolor & " " & ScripText.Replace(m_vbCrLf, "\par" & m_vbCrLf) & highlightoff & "\par" & m_vbCrLf & "\par\pard" & m_vbCrLf
@@ -351,10 +349,10 @@ Partial Public Class CopyPassage
                         If SpecialPrint Then
                             ReadError = "LoadBibleText(): 11"
 
-                            Header = highlighton & "\b1" & FontSize & SymbolFace & " " _
+                            Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " " _
                             & Scripture.BookName & " " & Scripture.Chapter & ":" _
                             & Scripture.Verse & showVersion _
-                            & "\b0" & VerseCommand & highlightoff & "\par" & m_vbCrLf
+                            & "\b0" & noteUnderlineOff & highlightoff & "\par" & m_vbCrLf
 
                             highlightoff = ""
 
@@ -378,11 +376,11 @@ Partial Public Class CopyPassage
                             Select Case DisplayFormat
                                 Case "Paragraph Format"
                                     highlightoff = ""
-                                    ' NotFirst is already False from the second verse on, so the
+                                    ' IsFirst is already False from the second verse on, so the
                                     ' first verse never gets a "(n)" number. Text builds up in
                                     ' MainHeader, and the single reference is added after the
                                     ' loop.
-                                    If VerseNumbers.Checked And Not NotFirst Then
+                                    If VerseNumbers.Checked And Not IsFirst Then
                                         MainHeader = MainHeader & FontSize & wjcolor & " (" & Scripture.Verse & ") " _
                                              & ScripText & highlightoff & " "
                                     Else
@@ -390,8 +388,8 @@ Partial Public Class CopyPassage
                                     End If
 
                                 Case "Reference Format"
-                                    Header = highlighton & "\b1" & FontSize & SymbolFace & " (" _
-                                & Scripture.BookName & " " & Scripture.Chapter & ":" & Scripture.Verse & showVersion & ")\b0" & VerseCommand & "  " & highlightoff
+                                    Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " (" _
+                                & Scripture.BookName & " " & Scripture.Chapter & ":" & Scripture.Verse & showVersion & ")\b0" & noteUnderlineOff & "  " & highlightoff
 
                                     highlightoff = ""
                                     MainHeader = FontSize & wjcolor & ScripText & highlightoff
@@ -399,8 +397,8 @@ Partial Public Class CopyPassage
                                     VersionLine = VersionLine & Header & MainHeader & "\par" & m_vbCrLf
 
                                 Case "Separate Line"
-                                    Header = highlighton & "\b1" & FontSize & SymbolFace & " " & Scripture.BookName & " " _
-                                & Scripture.Chapter & ":" & Scripture.Verse & showVersion & "\b0" & VerseCommand & highlightoff & "\par" & m_vbCrLf
+                                    Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " " & Scripture.BookName & " " _
+                                & Scripture.Chapter & ":" & Scripture.Verse & showVersion & "\b0" & noteUnderlineOff & highlightoff & "\par" & m_vbCrLf
 
                                     highlightoff = ""
                                     MainHeader = FontSize & wjcolor & ScripText & highlightoff
@@ -417,9 +415,9 @@ Partial Public Class CopyPassage
                                     VersionLine = VersionLine & Header & MainHeader
 
                                 Case "Verse Reference"
-                                    Header = highlighton & "\b1" & FontSize & SymbolFace & " (" & Scripture.BookName & " " _
+                                    Header = highlighton & "\b1" & FontSize & noteUnderlineOn & " (" & Scripture.BookName & " " _
                                 & Scripture.Chapter & ":" & Scripture.Verse & showVersion _
-                                & ")\b0" & VerseCommand & highlightoff
+                                & ")\b0" & noteUnderlineOff & highlightoff
 
                                     highlightoff = ""
                                     MainHeader = FontSize & wjcolor & ScripText & highlightoff
@@ -436,7 +434,7 @@ Partial Public Class CopyPassage
                     chapter = Scripture.Chapter
                     verse = Scripture.Verse
 
-                    NotFirst = False
+                    IsFirst = False
 
                 Next
 
@@ -467,15 +465,15 @@ Partial Public Class CopyPassage
 
                     If mychapter = chapter Then
                         If myverse = verse Then
-                            Header = highlighton & "\b1" & SymbolFace & FontSize & " " & ParaFirst & ISBN & " " _
-                            & mychapter & ":" & myverse & ParaBoth & showVersion & ParaLast & "\b0" & VerseCommand & "  " & highlightoff
+                            Header = highlighton & "\b1" & noteUnderlineOn & FontSize & " " & ParaFirst & lastBookName & " " _
+                            & mychapter & ":" & myverse & ParaBoth & showVersion & ParaLast & "\b0" & noteUnderlineOff & "  " & highlightoff
                         Else
-                            Header = highlighton & "\b1" & SymbolFace & FontSize & " " & ParaFirst & ISBN & " " _
-                            & mychapter & ":" & myverse & "-" & verse & ParaBoth & showVersion & ParaLast & "\b0" & VerseCommand & "  " & highlightoff
+                            Header = highlighton & "\b1" & noteUnderlineOn & FontSize & " " & ParaFirst & lastBookName & " " _
+                            & mychapter & ":" & myverse & "-" & verse & ParaBoth & showVersion & ParaLast & "\b0" & noteUnderlineOff & "  " & highlightoff
                         End If
                     Else
-                        Header = highlighton & "\b1" & SymbolFace & FontSize & " " & ParaFirst & ISBN & " " _
-                            & mychapter & ":" & myverse & "-" & chapter & ":" & verse & ParaBoth & showVersion & ParaLast & "\b0" & VerseCommand & "  " & highlightoff
+                        Header = highlighton & "\b1" & noteUnderlineOn & FontSize & " " & ParaFirst & lastBookName & " " _
+                            & mychapter & ":" & myverse & "-" & chapter & ":" & verse & ParaBoth & showVersion & ParaLast & "\b0" & noteUnderlineOff & "  " & highlightoff
 
                     End If
 
@@ -498,27 +496,27 @@ Partial Public Class CopyPassage
                 ' Text. Only brackets whose contents parse as Int32 become links. The search stops
                 ' when no closing bracket remains.
                 If settings.LastRead = "Books" Or settings.LastRead = "Bibles" Then
-                    CLIB = tmpcontrol.Text.IndexOf("["c)
-                    While CLIB >= 0
-                        CLIE = tmpcontrol.Text.IndexOf("]"c, CLIB + 1)
-                        If CLIE >= 0 Then
+                    linkStart = tmpcontrol.Text.IndexOf("["c)
+                    While linkStart >= 0
+                        linkEnd = tmpcontrol.Text.IndexOf("]"c, linkStart + 1)
+                        If linkEnd >= 0 Then
                             Dim value As String
                             Dim linkvalue As Integer
                             Try
-                                value = tmpcontrol.Text.Substring(CLIB + 1, CLIE - CLIB - 1)
+                                value = tmpcontrol.Text.Substring(linkStart + 1, linkEnd - linkStart - 1)
                                 linkvalue = Convert.ToInt32(value)
-                                tmpcontrol.Select(CLIB, CLIE - CLIB + 1)
+                                tmpcontrol.Select(linkStart, linkEnd - linkStart + 1)
                                 tmpcontrol.SetSelectionLink(True)
                             Catch ex As Exception
 
                             End Try
-                            If CLIE >= 0 Then
-                                CLIB = tmpcontrol.Text.IndexOf("["c, CLIE)
+                            If linkEnd >= 0 Then
+                                linkStart = tmpcontrol.Text.IndexOf("["c, linkEnd)
                             Else
-                                CLIB = -1
+                                linkStart = -1
                             End If
                         Else
-                            CLIB = -1
+                            linkStart = -1
                         End If
                     End While
                     tmpcontrol.Select(0, 0)
@@ -541,7 +539,7 @@ Partial Public Class CopyPassage
                 Dim ThisDDX As DataDetail
                 Dim tmpcontrol As RichTextBoxEx
 
-                If ssc Is tecC Then
+                If ssc Is compareScriptures Then
                     tmpcontrol = CompareText
                     ThisDDX = DDXCompare
                 Else
@@ -602,7 +600,7 @@ Partial Public Class CopyPassage
                             If settings.LastRead = "Commentaries" Then
                                 CharHL = 0
                             Else
-                                CharHL = If(ssc Is tecC, tecC, TextBlock).GetBeginOfLineP(scripturecnt)
+                                CharHL = If(ssc Is compareScriptures, compareScriptures, TextBlock).GetBeginOfLineP(scripturecnt)
                             End If
 
                             If Scripture.ShowReference = True Then
@@ -625,15 +623,15 @@ Partial Public Class CopyPassage
             ' also load highlights end
             ReadError = "LoadBibleText(): 18"
 
-            ' ISBN holds the book of the last scripture read.
+            ' lastBookName holds the book of the last scripture read.
             If control Is BibleText Then
-                BibleDescription.Text = ISBN + " (" + ddx.ShortName + ")"
+                BibleDescription.Text = lastBookName + " (" + ddx.ShortName + ")"
             End If
 
             ReadError = "LoadBibleText(): 19"
 
             If settings.CompareView <> "" Then
-                CompareDescription.Text = ISBN + " (" + DDXCompare.ShortName + ")"
+                CompareDescription.Text = lastBookName + " (" + DDXCompare.ShortName + ")"
             End If
 
 

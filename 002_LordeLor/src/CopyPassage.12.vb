@@ -4,9 +4,6 @@ Imports LordeLor.DataAccess
 Partial Public Class CopyPassage
     Inherits System.Windows.Forms.Form
 
-    Private c As Integer
-    Private f As Integer
-
     ''' <summary>
     ''' Removes each bracketed group whose text parses as an Int32, so "God[12] said" becomes "God
     ''' said".
@@ -420,7 +417,7 @@ Partial Public Class CopyPassage
     Private Sub LoadBMMenu()
         Dim bms() As MenuItem
         Dim mystring As String
-        Dim tag As MenuItem
+        Dim bookmarkItem As MenuItem
         Dim dispstring As String
         Dim array() As String
         Dim i As Integer
@@ -468,11 +465,11 @@ Partial Public Class CopyPassage
                         End If
                         bms(1).Enabled = False
                     End If
-                    tag = New MenuItem(dispstring, bms)
+                    bookmarkItem = New MenuItem(dispstring, bms)
                     ' The raw bookmark string stays in Tag for the submenu handlers, whatever text
                     ' is displayed.
-                    tag.Tag = mystring
-                    MIBookmarks.MenuItems.Add(tag)
+                    bookmarkItem.Tag = mystring
+                    MIBookmarks.MenuItems.Add(bookmarkItem)
                 Next
             Else
                 MIBookmarks.MenuItems.Item(0).Enabled = False

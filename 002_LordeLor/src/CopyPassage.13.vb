@@ -309,7 +309,7 @@ Partial Public Class CopyPassage
             End While
             rbooks.Close()
             ' The previously selected tag is reselected once the tree has been rebuilt.
-            SelectTreeNode(CType(selTag, String))
+            SelectTreeNode(selTag)
             treeloading = False
         Catch ex
             frmError = New ErrorForm(ex, "")
@@ -623,7 +623,7 @@ Partial Public Class CopyPassage
     Private Sub MenuItem29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIPCR.Click
+    Private Sub MIPCR_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIPCR.Click
         Dim dd As DataDetail = CType(BibleVersion.SelectedItem, DataDetail)
         Dim ctvf As New PersonalXRef(dbh, dd, "")
         ctvf.StartPosition = FormStartPosition.CenterParent
@@ -641,7 +641,7 @@ Partial Public Class CopyPassage
             ' The "None" item clears the active study. The menu is reloaded so its state matches
             ' the saved choice.
             If mmi.Text <> "None" Then
-                settings.ActiveStudy = CType(mmi.Text, String)
+                settings.ActiveStudy = mmi.Text
             Else
                 settings.ActiveStudy = ""
             End If

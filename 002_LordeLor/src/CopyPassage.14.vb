@@ -38,7 +38,7 @@ Partial Public Class CopyPassage
                             ' the copy is dropped with no message. Each line feed becomes a blank
                             ' line between verses, so "a" LF "b" becomes "a", CRLF, CRLF, "b",
                             ' CRLF. True keeps the data on the clipboard after the program exits.
-                            Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(Chr(10), vbCrLf & vbCrLf) & vbCrLf, True)
+                            Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(ControlChars.Lf, vbCrLf & vbCrLf) & vbCrLf, True)
                             Exit For
                         Catch ex As Exception
                             'try again
@@ -112,24 +112,24 @@ Partial Public Class CopyPassage
             ' item 0.
             Dim vs As String = CType(CurrentBM.Item(parent.Index - 4), String)
             Dim scr As DataAccess.Scripture = Nothing
-            Dim shwc As Boolean = False
+            Dim isChapterNote As Boolean = False
             scr = s.GetScripture(vs, settings.LastRead)
-            ' With Bibles, or any other LastRead value, shwc stays False. With Commentaries it is
+            ' With Bibles, or any other LastRead value, isChapterNote stays False. With Commentaries it is
             ' True only for a verse-0 entry.
             Select Case settings.LastRead
                 Case "Bibles"
-                    shwc = False
+                    isChapterNote = False
                 Case "Commentaries"
                     If scr.Verse = 0 Then
-                        shwc = True
+                        isChapterNote = True
                     Else
-                        shwc = False
+                        isChapterNote = False
                     End If
             End Select
             Select Case mi.Index
                 Case 0 'GoTo
                     hlrange.Clear()
-                    ScrollToVerse(scr.ID, shwc)
+                    ScrollToVerse(scr.ID, isChapterNote)
                     BibleText.Focus()
                 Case 1 'OverlayPassage
                     Try
@@ -139,7 +139,7 @@ Partial Public Class CopyPassage
                         For i As Integer = 0 To 9
                             Try
                                 Clipboard.SetDataObject(New DataObject)
-                                Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(Chr(10), vbCrLf & vbCrLf) & vbCrLf, True)
+                                Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(ControlChars.Lf, vbCrLf & vbCrLf) & vbCrLf, True)
                                 Exit For
                             Catch ex As Exception
                                 'try again
@@ -161,11 +161,11 @@ Partial Public Class CopyPassage
                         CopyFormat.SelectedIndex = 1
                     End If
                     txtl.Add(scr.ID)
-                    LoadBibleText(txtl, tmpBibleText, shwc)
+                    LoadBibleText(txtl, tmpBibleText, isChapterNote)
                     For i As Integer = 0 To 9
                         Try
                             Clipboard.SetDataObject(New DataObject)
-                            Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(Chr(10), vbCrLf & vbCrLf) & vbCrLf, True)
+                            Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(ControlChars.Lf, vbCrLf & vbCrLf) & vbCrLf, True)
                             Exit For
                         Catch ex As Exception
                             'try again
@@ -179,7 +179,7 @@ Partial Public Class CopyPassage
                     PrintScriptures.Add(scr)
                     ' The bookmark's menu caption becomes the printout title.
                     PrintScriptures.DocumentTitle = parent.Text
-                    LoadBibleText(PrintScriptures.GetAllVerses, tmpBibleText, bd.ShortName, PrintScriptures, shwc)
+                    LoadBibleText(PrintScriptures.GetAllVerses, tmpBibleText, bd.ShortName, PrintScriptures, isChapterNote)
                     PrintSpecial.DocumentName = "LordeLor Printout"
                     PrintDlg.Document = PrintSpecial
                     If PrintDlg.ShowDialog(Me) = DialogResult.OK Then
@@ -232,12 +232,12 @@ Partial Public Class CopyPassage
             Dim bd As DataDetail = CType(BibleVersion.SelectedItem, DataDetail)
             Dim s As New SysDB(bd)
 
-            Dim nc As String = ""
-            ' BibleList is filled by PrintContext_Popup. If no entry matches the menu caption, nc
+            Dim otherVersion As String = ""
+            ' BibleList is filled by PrintContext_Popup. If no entry matches the menu caption, otherVersion
             ' stays "".
             For Each da As DataDetail In BibleList
                 If da.FullName = mi.Text Then
-                    nc = da.ShortName
+                    otherVersion = da.ShortName
                     Exit For
                 End If
             Next
@@ -251,7 +251,7 @@ Partial Public Class CopyPassage
             s.CloseConnection()
             ' Second pass: the same references are looked up in the chosen version. An ID below 0
             ' means that verse does not exist there, and it is left out.
-            s = New SysDB(nc)
+            s = New SysDB(otherVersion)
             For Each v As Scripture In txtl
                 Dim id As Integer = s.GetVerseID(v.BookName, v.Chapter, v.Verse, settings.LastRead)
                 If id >= 0 Then
@@ -261,9 +261,9 @@ Partial Public Class CopyPassage
             s.CloseConnection()
             ' The compare form opens only if at least one verse was found in the other version.
             If idlist.Count > 0 Then
-                CompareForm.Text = "Comparing " & bd.ShortName & " to " & nc
-                LoadBibleText(idlist, CompareForm.CompareText, nc, CompareForm.CompText)
-                CompareForm.CompVer = nc
+                CompareForm.Text = "Comparing " & bd.ShortName & " to " & otherVersion
+                LoadBibleText(idlist, CompareForm.CompareText, otherVersion, CompareForm.CompText)
+                CompareForm.CompVer = otherVersion
                 CompareForm.Show()
             Else
                 MessageBox.Show("The Scripture verse(s) do not exist in that version", "LordeLor™", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -285,10 +285,10 @@ Partial Public Class CopyPassage
             Dim bd As DataDetail = CType(BibleVersion.SelectedItem, DataDetail)
             Dim s As New SysDB(bd)
 
-            Dim nc As String = ""
+            Dim otherVersion As String = ""
             For Each da As DataDetail In BibleList
                 If da.FullName = mi.Text Then
-                    nc = da.ShortName
+                    otherVersion = da.ShortName
                     Exit For
                 End If
             Next
@@ -300,7 +300,7 @@ Partial Public Class CopyPassage
             s.CloseConnection()
             ' Same two-pass lookup as CompareFunction_Click. The verses found in the other version
             ' are copied instead of displayed.
-            s = New SysDB(nc)
+            s = New SysDB(otherVersion)
             For Each v As Scripture In txtl
                 Dim id As Integer = s.GetVerseID(v.BookName, v.Chapter, v.Verse, settings.LastRead)
                 If id >= 0 Then
@@ -310,11 +310,11 @@ Partial Public Class CopyPassage
             s.CloseConnection()
             If idlist.Count > 0 Then
                 Dim q As Scriptures = Nothing
-                LoadBibleText(idlist, tmpBibleText, nc, q)
+                LoadBibleText(idlist, tmpBibleText, otherVersion, q)
                 For i As Integer = 0 To 9
                     Try
                         Clipboard.SetDataObject(New DataObject)
-                        Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(Chr(10), vbCrLf & vbCrLf) & vbCrLf, True)
+                        Clipboard.SetDataObject(tmpBibleText.Text.Trim.Replace(ControlChars.Lf, vbCrLf & vbCrLf) & vbCrLf, True)
                         Exit For
                     Catch ex As Exception
                         'try again
@@ -386,7 +386,7 @@ Partial Public Class CopyPassage
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         Try
             If Me.SearchResults.SelectedIndex >= 0 Then
-                Dim t As String = CStr(Me.CopyFormat.Text)
+                Dim t As String = Me.CopyFormat.Text
                 If t = "Paragraph Format" Then
                     t = "Reference Format"
                 End If
@@ -424,7 +424,7 @@ Partial Public Class CopyPassage
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Try
             If SearchResults.Items.Count > 0 Then
-                Dim t As String = CStr(Me.CopyFormat.Text)
+                Dim t As String = Me.CopyFormat.Text
                 If t = "Paragraph Format" Then
                     ' Paragraph layout is replaced by reference layout for result lists.
                     t = "Reference Format"
@@ -475,7 +475,7 @@ Partial Public Class CopyPassage
                 Clipboard.SetDataObject(New DataObject)
                 ' A selection is copied with a single CRLF per line feed, so its line spacing is
                 ' kept and not doubled.
-                Clipboard.SetDataObject(BibleText.SelectedText.Trim.Replace(Chr(10), vbCrLf), True)
+                Clipboard.SetDataObject(BibleText.SelectedText.Trim.Replace(ControlChars.Lf, vbCrLf), True)
                 Exit For
             Catch ex As Exception
                 'try again
@@ -490,7 +490,7 @@ Partial Public Class CopyPassage
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         Try
             If SearchResults.Items.Count > 0 Then
-                Dim t As String = CStr(Me.CopyFormat.Text)
+                Dim t As String = Me.CopyFormat.Text
                 If t = "Paragraph Format" Then
                     t = "Reference Format"
                 End If
@@ -525,7 +525,7 @@ Partial Public Class CopyPassage
                         Clipboard.SetDataObject(New DataObject)
                         ' Search results are copied with single CRLFs, unlike the bookmark copies,
                         ' which add a blank line between verses.
-                        Clipboard.SetDataObject(Me.tmpBibleText.Text.Trim.Replace(Chr(10), vbCrLf), True)
+                        Clipboard.SetDataObject(Me.tmpBibleText.Text.Trim.Replace(ControlChars.Lf, vbCrLf), True)
                         Exit For
                     Catch ex As Exception
                         'Try again

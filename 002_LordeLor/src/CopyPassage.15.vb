@@ -47,11 +47,9 @@ Partial Public Class CopyPassage
         ' patterns, so the original spellings are always tried first; only one direction of the
         ' swap is applied.
         If s1.ToLower.IndexOf("solomon") >= 0 Then
-            Dim s5 As String = s1.ToLower.Replace("solomon", "songs")
-            s1 &= "|" & s5
+            s1 &= "|" & s1.ToLower.Replace("solomon", "songs")
         ElseIf s1.ToLower.IndexOf("songs") >= 0 Then
-            Dim s4 As String = s1.ToLower.Replace("songs", "solomon")
-            s1 &= "|" & s4
+            s1 &= "|" & s1.ToLower.Replace("songs", "solomon")
         End If
         RunAudio(s1)
     End Sub
@@ -120,7 +118,6 @@ Partial Public Class CopyPassage
     End Sub
 
     Private Sub ApplySettings(ByVal complete As Boolean)
-        Dim firstversion = False
         settings.LoadSettings()
         ' loading stays True while the controls are filled from settings and is cleared just
         ' before DoSearch and LoadBibleText run.
@@ -564,10 +561,10 @@ Partial Public Class CopyPassage
         If e.Index < 0 Then Return
 
         'center the text vertically within the item height
-        Dim VertOffest As Single = (24 - e.Graphics.MeasureString(lbxTasks.Items(e.Index).ToString, lbxTasks.Font).Height) / 2
+        Dim VertOffset As Single = (24 - e.Graphics.MeasureString(lbxTasks.Items(e.Index).ToString, lbxTasks.Font).Height) / 2
         ' The 24 must match the height set in MeasureItem; for text 18 px high the offset is (24 -
         ' 18) / 2 = 3.
-        Dim UseTop As Single = VertOffest + e.Bounds.Top
+        Dim UseTop As Single = VertOffset + e.Bounds.Top
 
 
         e.Graphics.FillRectangle(Brushes.White, e.Bounds)
@@ -595,8 +592,7 @@ Partial Public Class CopyPassage
             ' m_lastttidx stops the tooltip being reset on every move over the same item;
             ' IndexFromPoint gives -1 away from the items.
             If (m_lastttidx <> Idx) And Idx >= 0 Then
-                Dim l As String = lbxTasks.Items(Idx).ToString
-                ToolTip1.SetToolTip(lbxTasks, l)
+                ToolTip1.SetToolTip(lbxTasks, lbxTasks.Items(Idx).ToString)
                 m_lastttidx = Idx
             End If
         End If

@@ -37,17 +37,17 @@ Partial Public Class CopyPassage
   ''' </summary>
   Private Function GetTasksForPrint() As String
 
-    Dim pintRTF As String = "{" & Chr(92) & "rtf1" & Chr(92) & "ansi"
+    Dim tasksRtf As String = "{" & Chr(92) & "rtf1" & Chr(92) & "ansi"
 
     For Each strTask As String In settings.TaskList
       ' The pn groups draw the bullet. \li720 indents the paragraph by 720 twips (half an inch)
       ' and \fi-720 pulls the first line back by the same amount, so the bullet hangs to the left
       ' of the task text.
-      pintRTF &= "{{\pntext\f1\'B7\tab}{\*\pn\pnlvlblt\pnf1\pnindent0{\pntxtb\'B7}}\fi-720\li720 " & strTask.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") & " \par }"
+      tasksRtf &= "{{\pntext\f1\'B7\tab}{\*\pn\pnlvlblt\pnf1\pnindent0{\pntxtb\'B7}}\fi-720\li720 " & strTask.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}") & " \par }"
     Next
-    pintRTF &= "\par }"
+    tasksRtf &= "\par }"
 
-    Return pintRTF
+    Return tasksRtf
   End Function
 #End Region
 
@@ -224,8 +224,7 @@ Partial Public Class CopyPassage
   Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
     Dim atf As New AddTopic()
     atf.StartPosition = FormStartPosition.CenterParent
-    Dim dlgres As DialogResult = atf.ShowDialog(Me)
-    If dlgres = DialogResult.OK Then
+    If atf.ShowDialog(Me) = DialogResult.OK Then
       ' Single quotes are doubled so a topic such as Paul's stays inside the quoted SQL literal.
       Dim strTopicSQL As String = atf.NewTopic.Trim.Replace("'", "''")
       Dim dr = dbh.GetReader("select * from Topics where topic = '" & strTopicSQL & "'")

@@ -31,13 +31,13 @@ Partial Public Class CopyPassage
                 ' PrintScriptures has already been cleared when an empty search returns here.
                 If SearchBox.Text.Trim = "" Then SearchBox.Focus() : Exit Sub
                 Dim sdr As OleDb.OleDbDataReader = Nothing
-                Dim cv, Where2 As String, i As Integer, AddScripture As Boolean
+                Dim strippedText, Where2 As String, i As Integer, AddScripture As Boolean
                 Dim DisplayVerseB As LordeLor.DataAccess.Scripture
-                Dim fo As Boolean, aorb As Boolean
+                Dim showRef As Boolean, refAtEnd As Boolean
                 sver = "" : sSql = ""
 
-                fo = True
-                aorb = ReferenceAtEnd.Checked
+                showRef = True
+                refAtEnd = ReferenceAtEnd.Checked
                 Where2 = ""
 
                 Dim DisplayVerse As LordeLor.DataAccess.Scripture
@@ -70,8 +70,8 @@ Partial Public Class CopyPassage
 
                 StrS = "DoSearch(): 2"
 
-                ' Results from Books are built with fo False; Bibles and Commentaries keep True.
-                If settings.LastRead = "Books" Then fo = False
+                ' Results from Books are built with showRef False; Bibles and Commentaries keep True.
+                If settings.LastRead = "Books" Then showRef = False
 
                 '---------------------------------
                 SearchResults.Items.Clear()
@@ -124,18 +124,18 @@ Partial Public Class CopyPassage
                             sdr = sdx.GetReader(sSql)
 
                             While SearchResults.Items.Count < 1000 AndAlso sdr.Read
-                                cv = StripText(sdr("scripture"))
+                                strippedText = StripText(sdr("scripture"))
                                 ' The SQL LIKE only narrows the rows. This in-memory test keeps a
                                 ' row only when the phrase appears as whole words. StripText pads
                                 ' the text with spaces, so a phrase at the very start or end still
                                 ' has a space on each side.
-                                If cv.IndexOf(StripText(SearchBox.Text.Trim)) >= 0 Then
+                                If strippedText.IndexOf(StripText(SearchBox.Text.Trim)) >= 0 Then
 
                                     ' Wrapping the stored text in an RTF header and reading Text
                                     ' back renders any RTF codes it holds and keeps only the plain
                                     ' text for the result item.
                                     tmpBibleText.Rtf = "{\rtf1\ansi " & sdr("scripture") & "}"
-                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, fo, aorb, Convert.ToInt32(sdr("totalchapters")))
+                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, showRef, refAtEnd, Convert.ToInt32(sdr("totalchapters")))
                                     If m_SelectedBibles.Count > 1 Then
                                         sver = "(" & sd.ShortName & ") "
                                         DisplayVerseB.Version = sd.ShortName
@@ -161,12 +161,12 @@ Partial Public Class CopyPassage
 
                     Case 1
                         StrS = "DoSearch(): 5"
-                        Dim onet As String = ""
+                        Dim textColumn As String = ""
                         Select Case settings.LastRead
                             Case "Bibles"
-                                onet = "scripture"
+                                textColumn = "scripture"
                             Case "Books", "Commentaries"
-                                onet = "comments"
+                                textColumn = "comments"
                         End Select
 
                         Dim s As Array
@@ -180,7 +180,7 @@ Partial Public Class CopyPassage
                             ' Asterisks are dropped for SQL, so the query returns every row
                             ' containing the fragment anywhere. The wildcard position is only
                             ' enforced later, in memory.
-                            Where3 = Where3 & "and " & onet & " like '%" & w.Replace("*", "").Replace("'", "''") & "%' "
+                            Where3 = Where3 & "and " & textColumn & " like '%" & w.Replace("*", "").Replace("'", "''") & "%' "
                         Next
                         ' Every clause starts with "and ", so dropping the first three characters
                         ' leaves "a like ... and b like ...". Where2 is appended after it, and its
@@ -216,7 +216,7 @@ Partial Public Class CopyPassage
                             sdr = sdx.GetReader(sSql)
 
                             While SearchResults.Items.Count < 1000 AndAlso sdr.Read
-                                cv = StripText(sdr("scripture"))
+                                strippedText = StripText(sdr("scripture"))
                                 AddScripture = True
                                 For i = 0 To UBound(s)
                                     w = StripText(s(i)).Trim
@@ -224,17 +224,17 @@ Partial Public Class CopyPassage
                                     ' A leading "*" matches a word ending: "*NESS" becomes "NESS "
                                     ' and is found in " GOODNESS ".
                                     If w.StartsWith("*") Then
-                                        If cv.IndexOf(w.Replace("*", "") & " ") >= 0 Then
+                                        If strippedText.IndexOf(w.Replace("*", "") & " ") >= 0 Then
                                         Else
                                             AddScripture = False : Exit For
                                         End If
                                     ElseIf w.EndsWith("*") Then
-                                        If cv.IndexOf(" " & w.Replace("*", "")) >= 0 Then
+                                        If strippedText.IndexOf(" " & w.Replace("*", "")) >= 0 Then
                                         Else
                                             AddScripture = False : Exit For
                                         End If
                                     Else
-                                        If cv.IndexOf(" " & w & " ") >= 0 Then
+                                        If strippedText.IndexOf(" " & w & " ") >= 0 Then
                                         Else
                                             AddScripture = False : Exit For
                                         End If
@@ -244,7 +244,7 @@ Partial Public Class CopyPassage
                                 If AddScripture = True Then
 
                                     tmpBibleText.Rtf = "{\rtf1\ansi " & sdr("scripture") & "}"
-                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, fo, aorb, Convert.ToInt32(sdr("totalchapters")))
+                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, showRef, refAtEnd, Convert.ToInt32(sdr("totalchapters")))
                                     sver = "(" & sd.ShortName & ") "
                                     DisplayVerseB.Version = sd.ShortName
                                     If m_SelectedBibles.Count > 1 Then DisplayVerseB.ShowVersion = True
@@ -264,12 +264,12 @@ Partial Public Class CopyPassage
 
                     Case 2
                         StrS = "DoSearch(): 7"
-                        Dim onet As String = ""
+                        Dim textColumn As String = ""
                         Select Case settings.LastRead
                             Case "Bibles"
-                                onet = "scripture"
+                                textColumn = "scripture"
                             Case "Books", "Commentaries"
-                                onet = "comments"
+                                textColumn = "comments"
                         End Select
                         Dim s As Array, cText As String
 
@@ -277,7 +277,7 @@ Partial Public Class CopyPassage
                         Dim Where3 As String = ""
                         For i = 0 To UBound(s)
                             w = s(i)
-                            Where3 = Where3 & "or " & onet & " like '%" & w.Replace("*", "").Replace("'", "''") & "%' "
+                            Where3 = Where3 & "or " & textColumn & " like '%" & w.Replace("*", "").Replace("'", "''") & "%' "
                         Next
                         ' Dropping "or" leaves the first clause. The whole OR list is wrapped in
                         ' brackets below so the book or testament filter in Where2 applies to
@@ -329,7 +329,7 @@ Partial Public Class CopyPassage
 
                                 If AddScripture = True Then
                                     tmpBibleText.Rtf = "{\rtf1\ansi " & sdr("scripture") & "}"
-                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, fo, aorb, Convert.ToInt32(sdr("totalchapters")))
+                                    DisplayVerseB = New LordeLor.DataAccess.Scripture(sdr("id"), sdr("bookid"), sdr("book"), sdr("chapter"), sdr("verse"), sdr("everse"), tmpBibleText.Text, showRef, refAtEnd, Convert.ToInt32(sdr("totalchapters")))
 
                                     If m_SelectedBibles.Count > 1 Then
                                         sver = "(" & sd.ShortName & ") "
@@ -440,10 +440,10 @@ Partial Public Class CopyPassage
 
             If Control.SelectionLength > 0 Then
                 Dim sdbb As New SysDB(ddx)
-                Dim set2 As Color, c As Highlight, i As Integer
-                Dim x As Integer, y As Integer, cc As ArrayList
-                Dim tt As New ArrayList
-                Dim zz As Integer, lb As Integer, vc As Integer, cId As Integer
+                Dim paintColor As Color, c As Highlight, i As Integer
+                Dim x As Integer, y As Integer, oldHighlights As ArrayList
+                Dim keptHighlights As New ArrayList
+                Dim firstLine As Integer, selStart As Integer, selLength As Integer, cId As Integer
                 ' The version is set before any highlight is read or written, so highlights are
                 ' kept per Bible version.
                 dbh.SetVersion = ddx.ShortName
@@ -451,22 +451,22 @@ Partial Public Class CopyPassage
                 ' The original selection is saved because Control.Select is called inside the
                 ' loop. It is restored at the top of each pass so x and y always come from the
                 ' user's selection.
-                lb = Control.SelectionStart
-                vc = Control.SelectionLength
+                selStart = Control.SelectionStart
+                selLength = Control.SelectionLength
 
                 ' Repainting is held off while the selection is moved repeatedly, and resumed
                 ' after the loop.
                 Control.BeginUpdate()
 
-                zz = TextBlock.GetLineFromCharP(Control.SelectionStart)
+                firstLine = TextBlock.GetLineFromCharP(Control.SelectionStart)
                 ' y is reused inside the loop. A VB For evaluates its end bound once, so changing
                 ' y does not change the last line visited.
                 y = TextBlock.GetLineFromCharP(Control.SelectionStart + Control.SelectionLength)
 
-                For i = zz To y
+                For i = firstLine To y
 
                     cId = TextBlock.GetVerseIDFromLine(i)
-                    Control.Select(lb, vc)
+                    Control.Select(selStart, selLength)
                     ' x and y are the selection's start and end as offsets within line i. A line
                     ' outside the selected span gives y - x of zero or less and is skipped.
                     x = TextBlock.GetOffsetBeginFromLineP(i, Control.SelectionStart)
@@ -475,12 +475,12 @@ Partial Public Class CopyPassage
 
                     If y - x > 0 Then
                         ' Existing highlights must be read before they are cleared. The surviving
-                        ' parts are written back from tt.
-                        cc = dbh.GetHighlights(cId)
+                        ' parts are written back from keptHighlights.
+                        oldHighlights = dbh.GetHighlights(cId)
                         dbh.ClearHighlights(cId)
-                        tt.Clear()
+                        keptHighlights.Clear()
 
-                        For Each c In cc
+                        For Each c In oldHighlights
                             ' The new span starts inside an existing one. If it also ends inside,
                             ' the existing span is split. For example, existing 5–20 and new 8–12
                             ' leave 5–8 and 12–20.
@@ -488,30 +488,30 @@ Partial Public Class CopyPassage
                                 'starts within
                                 If y >= c.HighlightStart And y <= c.HighlightEnd Then
                                     'ends within
-                                    tt.Add(New Highlight(y, c.HighlightEnd, c.HighlightColor))
+                                    keptHighlights.Add(New Highlight(y, c.HighlightEnd, c.HighlightColor))
                                 End If
                                 ' The existing span is cut to end where the new one begins.
                                 c.HighlightEnd = x
-                                tt.Add(c)
+                                keptHighlights.Add(c)
                             ElseIf x < c.HighlightStart Then
                                 If y > c.HighlightStart And y < c.HighlightEnd Then
                                     'ends within
                                     c.HighlightStart = y
-                                    tt.Add(c)
+                                    keptHighlights.Add(c)
                                 ElseIf y >= c.HighlightEnd Then
                                     'equals
                                 Else
                                     'starts and ends after
-                                    tt.Add(c)
+                                    keptHighlights.Add(c)
                                 End If
                             Else
                                 ' The existing span lies entirely before the new one and is kept
                                 ' unchanged.
-                                tt.Add(c)
+                                keptHighlights.Add(c)
                             End If
                         Next
 
-                        For Each c In tt
+                        For Each c In keptHighlights
                             dbh.AddHighlight(cId, c.HighlightStart, c.HighlightEnd, c.HighlightColor)
                         Next
 
@@ -523,17 +523,17 @@ Partial Public Class CopyPassage
                         ' included, paints the control's back colour.
                         Select Case hColor
                             Case "Yellow"
-                                set2 = Color.FromArgb(255, 255, 0)
+                                paintColor = Color.FromArgb(255, 255, 0)
                             Case "Green"
-                                set2 = Color.FromArgb(204, 255, 153)
+                                paintColor = Color.FromArgb(204, 255, 153)
                             Case "Pink"
-                                set2 = Color.FromArgb(255, 189, 227)
+                                paintColor = Color.FromArgb(255, 189, 227)
                             Case "Blue"
-                                set2 = Color.FromArgb(203, 255, 255)
+                                paintColor = Color.FromArgb(203, 255, 255)
                             Case "Tan"
-                                set2 = Color.FromArgb(238, 232, 170)
+                                paintColor = Color.FromArgb(238, 232, 170)
                             Case Else
-                                set2 = Control.BackColor
+                                paintColor = Control.BackColor
                         End Select
 
                         If True Then
@@ -541,7 +541,7 @@ Partial Public Class CopyPassage
                             ' The line's first character plus x turns the in-line offset back into
                             ' a position in the control.
                             Control.Select(TextBlock.GetCharFromLineNumberP(i) + x, (y - x))
-                            Control.SelectionBackColor = set2
+                            Control.SelectionBackColor = paintColor
                             Control.SelectionColor = Color.Black
 
                         End If
@@ -554,7 +554,7 @@ Partial Public Class CopyPassage
                 Control.EndUpdate()
                 ' Leaves a caret at the end of the original selection instead of a highlighted
                 ' selection.
-                Control.Select(lb + vc, 0)
+                Control.Select(selStart + selLength, 0)
                 Control.Refresh()
 
 

@@ -145,7 +145,7 @@ Partial Public Class CopyPassage
                     Clipboard.SetDataObject(New DataObject())
                     ' Bare line feeds become CR LF, and True keeps the data on the clipboard after
                     ' the program exits.
-                    Clipboard.SetDataObject(CopyText.Replace(m_vbCrLf, Chr(10)).Replace(Chr(10), vbCrLf) & vbCrLf, True)
+                    Clipboard.SetDataObject(CopyText.Replace(m_vbCrLf, ControlChars.Lf).Replace(ControlChars.Lf, vbCrLf) & vbCrLf, True)
                     Exit Do
                 Catch exCopyText As Exception
                     done += 1
@@ -241,13 +241,9 @@ Partial Public Class CopyPassage
                 If tmp.GetLength(0) = 1 Then
                     Chapter = tmp(0)
                     Verse = "1"
-                    Dim s_c As String = tmp(0)
-                    Dim s_v As String = "1"
                 Else
                     Chapter = tmp(0)
                     Verse = tmp(1)
-                    Dim s_c As String = tmp(0)
-                    Dim s_v As String = tmp(1)
                 End If
             End If
 

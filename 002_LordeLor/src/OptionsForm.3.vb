@@ -64,13 +64,12 @@ Partial Public Class OptionsForm
       PaddingUpDown.Value = settings.TextPadding
 
 
-      Dim aa As [Assembly] = [Assembly].GetExecutingAssembly()
+      Dim thisAssembly As [Assembly] = [Assembly].GetExecutingAssembly()
       ' Location up to the last backslash gives the executable's folder without a trailing
       ' backslash, hence the leading "\" when the file name is appended.
-      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
+      Dim FullPath As String = thisAssembly.Location.Substring(0, thisAssembly.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
       ' Only whether appsettings.cfg exists is read here; its contents are not.
-      Dim cool As [Boolean] = File.Exists(FullPath & "\appsettings.cfg")
-      CheckBox1.Checked = cool
+      CheckBox1.Checked = File.Exists(FullPath & "\appsettings.cfg")
 
       'load the font names
       LoadFonts(FontFaceBox, settings.ScriptureFont)
@@ -367,10 +366,10 @@ Partial Public Class OptionsForm
 
 
    Private Sub btnOkay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOkay.Click
-      Dim aa As [Assembly] = [Assembly].GetExecutingAssembly()
+      Dim thisAssembly As [Assembly] = [Assembly].GetExecutingAssembly()
 
 
-      Dim FullPath As String = aa.Location.Substring(0, aa.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
+      Dim FullPath As String = thisAssembly.Location.Substring(0, thisAssembly.Location.LastIndexOf(IO.Path.DirectorySeparatorChar))
       ' The box maps to the presence of appsettings.cfg. Creating it overwrites any existing file.
       ' File.Delete does not throw when the file is already absent.
       If CheckBox1.Checked = True Then

@@ -215,7 +215,7 @@ Partial Public Class OptionsForm
         ColorHighlight.BackColor = settings.HighlightColor
     End Sub
 
-    Private Sub LinkLabel2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorVersionBG.Click
+    Private Sub ColorVersionBG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorVersionBG.Click
         ColorPicker.Color = settings.VersionBGColor
         ' Only OK changes the setting and the swatch.
         If ColorPicker.ShowDialog(Me) = DialogResult.OK Then
@@ -224,7 +224,7 @@ Partial Public Class OptionsForm
         End If
     End Sub
 
-    Private Sub LinkLabel1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorVersionFont.Click
+    Private Sub ColorVersionFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorVersionFont.Click
         ColorPicker.Color = settings.VersionFontColor
         If ColorPicker.ShowDialog(Me) = DialogResult.OK Then
             settings.VersionFontColor = ColorPicker.Color

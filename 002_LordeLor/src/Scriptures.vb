@@ -125,10 +125,10 @@ Public Class Scriptures
         Dim iFirstChar As Integer = 0
         For i As Integer = 0 To LineNumber - 1
 
-            iFirstChar = iFirstChar + CType(Me.Item(i), Scripture).GetPlainVerseLength(Me.m_FormatStyle)
+            iFirstChar = iFirstChar + Me.Item(i).GetPlainVerseLength(Me.m_FormatStyle)
 
         Next
-        iFirstChar = iFirstChar - (CType(Me.Item(LineNumber - 1), Scripture).PlainScriptureText.Length + 1)
+        iFirstChar = iFirstChar - (Me.Item(LineNumber - 1).PlainScriptureText.Length + 1)
       
         If Me.m_FormatStyle = Format.Formatted Then
             iFirstChar = iFirstChar - 1
@@ -161,13 +161,13 @@ Public Class Scriptures
         Dim RetScripture As Scripture = Nothing
         Dim iFirstChar As Integer = 0
         For i = 0 To Me.InnerList.Count - 1
-            RetScripture = CType(Me.Item(i), Scripture)
+            RetScripture = Me.Item(i)
 
             ' A verse's start is tested before its length is added, so an Index equal to a start
             ' belongs to that verse. With lengths 10, 15, 12 the starts are 0, 10, 25: Index 12
             ' gives the second verse, and Index 25 or beyond gives the last.
             If iFirstChar > Index Then
-                Return CType(Me.Item(i - 1), Scripture)
+                Return Me.Item(i - 1)
             End If
 
             If Formatted Then
@@ -198,10 +198,10 @@ Public Class Scriptures
         Dim RetScripture As Scripture = Nothing
         Dim iFirstChar As Integer = 0
         For i = 0 To Me.InnerList.Count - 1
-            RetScripture = CType(Me.Item(i), Scripture)
+            RetScripture = Me.Item(i)
 
             If iFirstChar > Index Then
-                Return CType(Me.Item(i - 1), Scripture).GetReference
+                Return Me.Item(i - 1).GetReference
             End If
 
             If Formatted Then
@@ -215,19 +215,19 @@ Public Class Scriptures
 
     Public Function GetScriptureFromLine(ByVal LineNum As Integer) As Scripture
 
-        Return CType(Me.Item(LineNum - 1), Scripture)
+        Return Me.Item(LineNum - 1)
 
     End Function
 
     Public Function GetScriptureFromCharP(ByVal Index As Integer) As Scripture
 
-        Return CType(Me.Item(Me.GetLineFromCharP(Index) - 1), Scripture)
+        Return Me.Item(Me.GetLineFromCharP(Index) - 1)
 
     End Function
 
     Public Function GetScriptureFromChar(ByVal Index As Integer) As Scripture
 
-        Return CType(Me.Item(Me.GetLineFromChar(Index) - 1), Scripture)
+        Return Me.Item(Me.GetLineFromChar(Index) - 1)
 
     End Function
 
@@ -249,7 +249,7 @@ Public Class Scriptures
         Dim RetScripture As Scripture
         Dim iFirstChar As Integer = 0
         For i = 0 To Me.InnerList.Count - 1
-            RetScripture = CType(Me.Item(i), Scripture)
+            RetScripture = Me.Item(i)
 
             If iFirstChar > Index Then
                 Return i
@@ -369,10 +369,7 @@ Public Class Scriptures
         Dim Done As Boolean = False
         Dim i As Integer
         Dim AddedLen As Integer = 0
-        Dim LastFind As Integer
-        Dim FirstFind As Integer
         i = 0
-        LastFind = 0
         While Not Done
             i = data.IndexOf("\"c, i)
             If i >= 0 Then
@@ -387,7 +384,6 @@ Public Class Scriptures
                         If i > 0 AndAlso data.Substring(i - 1, 1) = "{" Then
                             AddedLen = AddedLen - 1
                         End If
-                        FirstFind = AddedLen
                         Dim nextSpace As Integer
 
                         nextSpace = data.IndexOf(" "c, i)
@@ -481,10 +477,10 @@ Public Class Scriptures
 
         For i = 0 To Me.InnerList.Count - 1
 
-            RetScripture = CType(Me.Item(i), Scripture)
+            RetScripture = Me.Item(i)
 
             If iFirstChar > Index Then
-                Return CType(Me.Item(i - 1), Scripture).ID
+                Return Me.Item(i - 1).ID
             End If
             If Formatted Then
                 iFirstChar = iFirstChar + RetScripture.GetVerseLength(Me.m_FormatStyle)
@@ -515,12 +511,12 @@ Public Class Scriptures
         For i = 0 To Me.InnerList.Count - 1
             ' return base item for which the Index falls into
 
-            RetScripture = CType(Me.Item(i), Scripture)
+            RetScripture = Me.Item(i)
 
             If iFirstChar > Index Then
                 ' The note file name is the book name without spaces, then chapter, underscore,
                 ' verse and ".rtf"; for example "1 John" 2:3 gives "1John2_3.rtf".
-                Return CType(Me.Item(i - 1), Scripture).BookName.Replace(" ", "") & Me.Item(i - 1).Chapter & "_" & CType(Me.Item(i - 1), Scripture).Verse & ".rtf"
+                Return Me.Item(i - 1).BookName.Replace(" ", "") & Me.Item(i - 1).Chapter & "_" & Me.Item(i - 1).Verse & ".rtf"
             End If
             If Formatted Then
                 iFirstChar = iFirstChar + RetScripture.GetVerseLength(Me.m_FormatStyle)
@@ -544,7 +540,7 @@ Public Class Scriptures
 
         For i = 0 To Me.InnerList.Count - 1
 
-            oScripture = CType(Me.Item(i), Scripture)
+            oScripture = Me.Item(i)
             arList.Add(oScripture.ID)
 
         Next

@@ -141,12 +141,9 @@ Public Class SysDB
 
     Function GetReader(ByVal sql As String, ByVal conn As OleDbConnection) As OleDbDataReader
         Dim cmdRead As OleDbCommand
-        Dim rs As OleDbDataReader
 
         cmdRead = New OleDbCommand(sql, conn)
-        rs = cmdRead.ExecuteReader()
-
-        Return rs
+        Return cmdRead.ExecuteReader()
     End Function
 
     Private Function GetParamReader(ByVal sql As String, ByVal ParamArray values() As Object) As OleDbDataReader
@@ -210,21 +207,21 @@ Public Class SysDB
     Function GetXReferenceText(ByVal BookID As Integer, ByVal Chapter As Integer, ByVal StartVerse As Integer, ByVal EndVerse As Integer) As String
         Dim rs As OleDbDataReader
         Dim Reference As String = ""
-        Dim category As String = ""
+        Dim bookName As String = ""
 
         rs = GetReader("select x.book, b.scripture from bible b inner join books x on x.id = b.[book id] where b.[book id] = " & BookID & " and b.chapter = " & Chapter & " and b.verse >= " & StartVerse & " and b.verse <= " & EndVerse & " order by [book id], chapter, verse")
 
         While rs.Read
-            category = rs("book").ToString
+            bookName = rs("book").ToString
             Reference = Reference & rs("scripture").ToString & " "
         End While
 
         rs.Close()
 
         If StartVerse = EndVerse Then
-            Reference = category & " " & Chapter & ":" & StartVerse & Chr(10) & Reference
+            Reference = bookName & " " & Chapter & ":" & StartVerse & Chr(10) & Reference
         Else
-            Reference = category & " " & Chapter & ":" & StartVerse & "-" & EndVerse & Chr(10) & Reference
+            Reference = bookName & " " & Chapter & ":" & StartVerse & "-" & EndVerse & Chr(10) & Reference
         End If
 
         Return Reference
@@ -342,11 +339,11 @@ Public Class SysDB
     Function GetScriptures(ByVal Reference As String, ByVal TextType As String) As Scriptures
 
 
-        Dim Version As String = ""
+        Dim BookName As String = ""
         Dim Chapter, Verse As String
         Dim sqlString As String = ""
         Dim rs As OleDbDataReader = Nothing
-        Dim dimension As Integer
+        Dim first_verse As Integer
         Dim colon, space As Integer
         Dim dash As Integer
         Dim ss As Scriptures = Nothing
@@ -357,13 +354,13 @@ Public Class SysDB
         Dim args As New System.Collections.Generic.List(Of Object)
 
         ' Reference has the form "Book Chapter:Verse". Splitting at the last space lets book names
-        ' contain spaces: "1 John 3:16-18" gives Version "1 John", Chapter "3" and Verse "16-18".
+        ' contain spaces: "1 John 3:16-18" gives BookName "1 John", Chapter "3" and Verse "16-18".
         ' If there is no space before a colon, Substring throws.
         colon = Reference.LastIndexOf(":"c)
         space = Reference.LastIndexOf(" "c)
         Verse = Reference.Substring(colon + 1).Trim
         Chapter = Reference.Substring(space + 1, colon - space - 1).Trim
-        Version = Reference.Substring(0, space).Trim
+        BookName = Reference.Substring(0, space).Trim
 
         'deal with possible dash, comma
         dash = Verse.IndexOf("-"c)
@@ -371,10 +368,10 @@ Public Class SysDB
             ' 1-3 would be: ,?,?,? with values 1,2,3
             ' if start > = last (equal) then: ,? with value 1
             dash_verse = ""
-            dimension = Convert.ToInt32(Verse.Substring(0, dash))
+            first_verse = Convert.ToInt32(Verse.Substring(0, dash))
             last_verse = Convert.ToInt32(Verse.Substring(dash + 1))
 
-            For current = dimension To last_verse
+            For current = first_verse To last_verse
                 dash_verse = dash_verse & ",?"
                 verses.Add(current)
             Next
@@ -397,7 +394,7 @@ Public Class SysDB
                              " where x.book = ? and b.chapter = ?" &
                              " and verse in (" & dash_verse & ")" &
                              " order by b.[book id], b.chapter, b.verse"
-                args.Add(Version)
+                args.Add(BookName)
                 args.Add(Convert.ToInt32(Chapter))
                 args.AddRange(verses)
             ' Commentaries take a single verse here, so a range such as "16-18" makes
@@ -410,7 +407,7 @@ Public Class SysDB
                              " where x.book = ? and b.chapter = ?" &
                              " and (? >= b.[start verse] and ? <= b.[end verse])" &
                              " order by b.[book id], b.chapter, b.[start verse]"
-                args.Add(Version)
+                args.Add(BookName)
                 args.Add(Convert.ToInt32(Chapter))
                 args.Add(Convert.ToInt32(Verse))
                 args.Add(Convert.ToInt32(Verse))
@@ -423,7 +420,7 @@ Public Class SysDB
                              " where x.book = ? and b.chapter = ?" &
                              " and paragraph = ?" &
                              " order by b.[book id], b.chapter, b.paragraph"
-                args.Add(Version)
+                args.Add(BookName)
                 args.Add(Convert.ToInt32(Chapter))
                 args.Add(Convert.ToInt32(Verse))
         End Select
@@ -471,7 +468,7 @@ Public Class SysDB
     ''' last colon.
     ''' </summary>
     Function GetScripture(ByVal Reference As String, ByVal TextType As String) As DataAccess.Scripture
-        Dim Version As String = ""
+        Dim BookName As String = ""
         Dim Chapter As String = ""
         Dim rs As OleDbDataReader
         Dim colon, space As Integer
@@ -487,7 +484,7 @@ Public Class SysDB
                 space = Reference.LastIndexOf(" "c)
                 Verse = Reference.Substring(colon + 1).Trim
                 Chapter = Reference.Substring(space + 1, colon - space - 1).Trim
-                Version = Reference.Substring(0, space).Trim
+                BookName = Reference.Substring(0, space).Trim
 
                 sqlString = "select b.id, x.id as bookid, x.chapters as totalchapters, x.book, b.chapter, b.verse, b.scripture" &
                              " from bible b inner join books x" &
@@ -495,7 +492,7 @@ Public Class SysDB
                              " where x.book = ? and b.chapter = ?" &
                              " and verse = ?" &
                              " order by b.[book id], b.chapter, b.verse"
-                args.Add(Version)
+                args.Add(BookName)
                 args.Add(Convert.ToInt32(Chapter))
                 args.Add(Convert.ToInt32(Verse))
             Case "Commentaries"
@@ -506,7 +503,7 @@ Public Class SysDB
                 space = Reference.LastIndexOf(":"c, colon - 1)
                 Verse = Reference.Substring(colon + 1).Trim
                 Chapter = Reference.Substring(space + 1, colon - space - 1).Trim
-                Version = "Psalm"
+                BookName = "Psalm"
 
                 ' Verse is a string compared with 0, so VB converts it to a number. "0" selects
                 ' the chapter-level note from [Chapter Notes] and reports verse 0. Non-numeric
@@ -517,7 +514,7 @@ Public Class SysDB
                                  " on x.id = b.[book id]" &
                                  " where x.book = ? and b.chapter = ?" &
                                  " order by b.[book id], b.chapter"
-                    args.Add(Version)
+                    args.Add(BookName)
                     args.Add(Convert.ToInt32(Chapter))
                 Else
 
@@ -527,7 +524,7 @@ Public Class SysDB
                                  " where x.book = ? and b.chapter = ?" &
                                  " and (? >= b.[start verse] and ? <= b.[end verse])" &
                                  " order by b.[book id], b.chapter, b.[start verse]"
-                    args.Add(Version)
+                    args.Add(BookName)
                     args.Add(Convert.ToInt32(Chapter))
                     args.Add(Convert.ToInt32(Verse))
                     args.Add(Convert.ToInt32(Verse))
@@ -538,7 +535,7 @@ Public Class SysDB
                 space = Reference.LastIndexOf(" "c)
                 Verse = Reference.Substring(colon + 1).Trim
                 Chapter = Reference.Substring(space + 1, colon - space - 1).Trim
-                Version = Reference.Substring(0, space).Trim
+                BookName = Reference.Substring(0, space).Trim
 
                 sqlString = "select b.id, x.id as bookid, x.chapters as totalchapters, x.book, b.chapter, b.paragraph as verse, b.comments as scripture" &
                              " from commentary b inner join books x" &
@@ -546,7 +543,7 @@ Public Class SysDB
                              " where x.book = ? and b.chapter = ?" &
                              " and paragraph = ?" &
                              " order by b.[book id], b.chapter, b.paragraph"
-                args.Add(Version)
+                args.Add(BookName)
                 args.Add(Convert.ToInt32(Chapter))
                 args.Add(Convert.ToInt32(Verse))
         End Select

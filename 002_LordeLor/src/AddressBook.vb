@@ -12,7 +12,7 @@ Public Class AddressBook
     ''' connection.
     ''' </summary>
     Private m_cn As New OleDbConnection
-    Private m_j As New JRO.JetEngine
+    Private m_jetEngine As New JRO.JetEngine
     Private m_path As String
     Private m_changed As Boolean = False
     ''' <summary>
@@ -279,9 +279,7 @@ Public Class AddressBook
     ''' </summary>
     Public Function GetReader(ByVal sql As String, ByVal conn As System.Data.OleDb.OleDbConnection) As OleDb.OleDbDataReader
         Dim myCommand As New System.Data.OleDb.OleDbCommand(sql, conn)
-        Dim myReader As System.Data.OleDb.OleDbDataReader
-        myReader = myCommand.ExecuteReader()
-        Return myReader
+        Return myCommand.ExecuteReader()
     End Function
     ''' <summary>
     ''' Runs a statement on a separate connection to the same file, opened and closed within each
@@ -365,9 +363,7 @@ Public Class AddressBook
             Else
                 ci.Photo = Nothing
             End If
-            ' The list is sorted, so Add returns the entry's sorted position, not its insertion
-            ' count.
-            Dim listpos As Integer = ContactItems.Items.Add(ci)
+            ContactItems.Items.Add(ci)
         End While
 
         myReader.Close()
@@ -442,7 +438,7 @@ Public Class AddressBook
                 PictureBox1.Image.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
                 ' VB takes the upper bound here, so the array length equals the stream length. For
                 ' example, 5000 bytes gives buffer(4999), which has 5000 elements.
-                Dim buffer(CType(ms.Length - 1, Long)) As Byte
+                Dim buffer(ms.Length - 1) As Byte
                 ms.Position = 0
                 ms.Read(buffer, 0, ms.Length)
                 ms.Close()
@@ -496,7 +492,7 @@ Public Class AddressBook
             If PictureBox1.Image IsNot Nothing Then
                 Dim ms2 As New System.IO.MemoryStream
                 PictureBox1.Image.Save(ms2, System.Drawing.Imaging.ImageFormat.Jpeg)
-                Dim buffer2(CType(ms2.Length - 1, Long)) As Byte
+                Dim buffer2(ms2.Length - 1) As Byte
                 ms2.Position = 0
                 ms2.Read(buffer2, 0, ms2.Length)
                 ms2.Close()
@@ -555,9 +551,8 @@ Public Class AddressBook
                     ' declares an empty array, so an empty value is written to the photo column.
                     ci.Photo.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
                 Catch ex As Runtime.InteropServices.COMException
-                    Dim x As Integer = 0
                 End Try
-                Dim buffer(CType(ms.Length - 1, Long)) As Byte
+                Dim buffer(ms.Length - 1) As Byte
                 ms.Position = 0
                 ms.Read(buffer, 0, ms.Length)
                 ms.Close()
@@ -660,7 +655,7 @@ Public Class AddressBook
     ''' </summary>
     Private Sub LoadForm()
         Dim addr As String = ""
-        Dim bizcsz As String = ""
+        Dim cityStateZip As String = ""
         Dim myReader As System.Data.OleDb.OleDbDataReader
         Dim ci As ContactInfo
 
@@ -716,19 +711,19 @@ Public Class AddressBook
             ' city nor state, the leftover ", " trims to "," and is dropped, so the zip stands
             ' alone.
             If Me.txtHomeCity.Text <> "" And Me.txtHomeState.Text = "" Then
-                bizcsz = Me.txtHomeCity.Text & Environment.NewLine & Me.txtHomeZip.Text
+                cityStateZip = Me.txtHomeCity.Text & Environment.NewLine & Me.txtHomeZip.Text
             Else
-                bizcsz = Me.txtHomeCity.Text & ", " & Me.txtHomeState.Text
-                If bizcsz.Trim = "," Then
-                    bizcsz = ""
+                cityStateZip = Me.txtHomeCity.Text & ", " & Me.txtHomeState.Text
+                If cityStateZip.Trim = "," Then
+                    cityStateZip = ""
                 End If
-                If bizcsz.Trim <> "" And Me.txtHomeZip.Text <> "" Then
-                    bizcsz = bizcsz.Trim & "  " & Me.txtHomeZip.Text
-                ElseIf bizcsz.Trim = "" Then
-                    bizcsz = Me.txtHomeZip.Text
+                If cityStateZip.Trim <> "" And Me.txtHomeZip.Text <> "" Then
+                    cityStateZip = cityStateZip.Trim & "  " & Me.txtHomeZip.Text
+                ElseIf cityStateZip.Trim = "" Then
+                    cityStateZip = Me.txtHomeZip.Text
                 End If
             End If
-            If bizcsz.Trim <> "" Then addr = addr & bizcsz.Trim & Environment.NewLine
+            If cityStateZip.Trim <> "" Then addr = addr & cityStateZip.Trim & Environment.NewLine
 
             If Me.txtHomeCountry.Text <> "" Then addr = addr & Me.txtHomeCountry.Text & Environment.NewLine
 
@@ -740,19 +735,19 @@ Public Class AddressBook
             ' Same layout as the home block, built from the business fields.
             addr = Me.txtFirstName.Text & " " & Me.txtLastName.Text & Environment.NewLine & Me.txtBizAddress.Text & Environment.NewLine
             If Me.txtBizCity.Text <> "" And Me.txtBizState.Text = "" Then
-                bizcsz = Me.txtBizCity.Text & Environment.NewLine & Me.txtBizZip.Text
+                cityStateZip = Me.txtBizCity.Text & Environment.NewLine & Me.txtBizZip.Text
             Else
-                bizcsz = Me.txtBizCity.Text & ", " & Me.txtBizState.Text
-                If bizcsz.Trim = "," Then
-                    bizcsz = ""
+                cityStateZip = Me.txtBizCity.Text & ", " & Me.txtBizState.Text
+                If cityStateZip.Trim = "," Then
+                    cityStateZip = ""
                 End If
-                If bizcsz.Trim <> "" And Me.txtBizZip.Text <> "" Then
-                    bizcsz = bizcsz.Trim & "  " & Me.txtBizZip.Text
-                ElseIf bizcsz.Trim = "" Then
-                    bizcsz = Me.txtBizZip.Text
+                If cityStateZip.Trim <> "" And Me.txtBizZip.Text <> "" Then
+                    cityStateZip = cityStateZip.Trim & "  " & Me.txtBizZip.Text
+                ElseIf cityStateZip.Trim = "" Then
+                    cityStateZip = Me.txtBizZip.Text
                 End If
             End If
-            If bizcsz.Trim <> "" Then addr = addr & bizcsz.Trim & Environment.NewLine
+            If cityStateZip.Trim <> "" Then addr = addr & cityStateZip.Trim & Environment.NewLine
             If Me.txtBizCountry.Text <> "" Then addr = addr & Me.txtBizCountry.Text & Environment.NewLine
 
             Me.txtBizAddrCopy.Text = addr.Trim & Environment.NewLine
@@ -1023,10 +1018,8 @@ Public Class AddressBook
         Try
             'Create a new Outlook Instance
             Dim myApp As New Microsoft.Office.Interop.Outlook.Application
-            'Create a new NameSpace instance
-            Dim myNameSpace As Microsoft.Office.Interop.Outlook.NameSpace
             'Create a namespace instance of MAPI
-            myNameSpace = myApp.GetNamespace("MAPI")
+            myApp.GetNamespace("MAPI")
         Catch ex As Exception
             'Outlook is not available, so hide the import items
             Me.MenuItem7.Enabled = False
@@ -1092,7 +1085,6 @@ Public Class AddressBook
             Dim ci As ContactInfo = ContactItems.Items(ContactItems.SelectedIndex)
             Dim vCard As String = ci.vCardExport
             Dim fbd As New FolderBrowserDialog
-            Dim contactexists As Boolean = False
             If fbd.ShowDialog = Windows.Forms.DialogResult.OK Then
                 If File.Exists(fbd.SelectedPath & "\" & ci.FullName.Trim & ".vcf") Then
                     If MessageBox.Show("The file already exists. Do you want to overwrite it?", "Save Contact", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
@@ -1133,7 +1125,7 @@ Public Class AddressBook
         End If
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbSendMail.SelectedIndexChanged
+    Private Sub cbSendMail_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbSendMail.SelectedIndexChanged
         Dim s As Object
         If cbSendMail.SelectedIndex > 0 Then
             s = cbSendMail.Items(cbSendMail.SelectedIndex)
@@ -1310,7 +1302,7 @@ Public Class AddressBook
                 dlg.StartPosition = FormStartPosition.CenterParent
                 If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                     Cursor = Cursors.WaitCursor
-                    GetOutlookContacts(dlg.FolderName.EntryID)
+                    GetOutlookContacts(dlg.SelectedFolder.EntryID)
                     Cursor = Cursors.Default
                 End If
                 dlg.Dispose()
@@ -1368,16 +1360,16 @@ Public Class AddressBook
                 ' The contact photo is the attachment named "ContactPicture.jpg"; all other
                 ' attachments are ignored.
                 If attach.FileName = "ContactPicture.jpg" Then
-                    Dim IcoPath As String = System.IO.Path.Combine(TempFolder, contact.EntryID & ".jpg")
+                    Dim photoPath As String = System.IO.Path.Combine(TempFolder, contact.EntryID & ".jpg")
                     ' A file left from an earlier import of the same contact is removed before the
                     ' new one is saved.
-                    If File.Exists(IcoPath) Then
-                        File.Delete(IcoPath)
+                    If File.Exists(photoPath) Then
+                        File.Delete(photoPath)
                     End If
-                    attach.SaveAsFile(IcoPath)
+                    attach.SaveAsFile(photoPath)
                     ' The image is made from the file's bytes, so the file is not kept open and a
                     ' later import of the same contact can delete it.
-                    ci.Photo = System.Drawing.Image.FromStream(New System.IO.MemoryStream(File.ReadAllBytes(IcoPath)))
+                    ci.Photo = System.Drawing.Image.FromStream(New System.IO.MemoryStream(File.ReadAllBytes(photoPath)))
                 End If
             Next
             Dim i As Integer = ContactItems.FindStringExact(ci.FullName)

@@ -102,7 +102,7 @@ Public Class Notes
                 If cscriptu Is cScripture Then
                     'handle scripture text reference
                     Dim myselstart = pform.BibleText.SelectionStart
-                    Dim myseslen = pform.BibleText.SelectionLength
+                    Dim mysellen = pform.BibleText.SelectionLength
 
                     pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount - 1).GetReference.Length)
                     If NoteExists() Then
@@ -111,7 +111,7 @@ Public Class Notes
                         pform.BibleText.SetSelectionUnderlined(False)
                     End If
 
-                    pform.BibleText.Select(myselstart, myseslen)
+                    pform.BibleText.Select(myselstart, mysellen)
 
                 End If
             Next
@@ -196,7 +196,7 @@ Public Class Notes
                 If cscriptu Is cScripture Then
                     'handle scripture text reference
                     Dim myselstart = pform.BibleText.SelectionStart
-                    Dim myseslen = pform.BibleText.SelectionLength
+                    Dim mysellen = pform.BibleText.SelectionLength
                     Try
                         pform.BibleText.Select(pform.DispText.GetBeginOfLineP(linecount), pform.DispText.Item(linecount - 1).GetReference.Length)
                         If NoteExists() Then
@@ -208,7 +208,7 @@ Public Class Notes
 
                     End Try
 
-                    pform.BibleText.Select(myselstart, myseslen)
+                    pform.BibleText.Select(myselstart, mysellen)
 
                 End If
             Next
@@ -273,7 +273,6 @@ Public Class Notes
                 Exit Sub
             Case "image"
                 Dim ci As ChooseInsert
-                Dim myimage As Image = Nothing
                 ci = New ChooseInsert
                 ci.TopMost = Me.TopMost
                 If ci.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -423,8 +422,7 @@ Public Class Notes
     End Function
 
     Private Sub NotePrinter_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles NotePrinter.PrintPage
-        Dim g As Graphics = e.Graphics
-        g.DrawLine(Pens.Black, e.MarginBounds.Left, e.MarginBounds.Top - 10, e.MarginBounds.Right, e.MarginBounds.Top - 10)
+        e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, e.MarginBounds.Top - 10, e.MarginBounds.Right, e.MarginBounds.Top - 10)
         e.Graphics.DrawString(Me.Text, New Font("Tahoma", 20, FontStyle.Bold), Brushes.Black, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top - 45, e.MarginBounds.Width, 40))
         ' Static keeps the print position between PrintPage calls of one job. FormatRange returns
         ' the index of the first character that did not fit, so each page resumes there. It is
@@ -695,8 +693,7 @@ Public Class Notes
                 ' The default font and colour apply only to a new note. Loaded RTF keeps its own
                 ' formatting.
                 If m_New Then
-                    Dim newfont As New Font(mysettings.NScriptureFontFace, CType(mysettings.NScriptureFontSize, System.Single))
-                    NotesText.Font = newfont
+                    NotesText.Font = New Font(mysettings.NScriptureFontFace, CType(mysettings.NScriptureFontSize, System.Single))
                     NotesText.ForeColor = mysettings.NScriptureFontColor
                     NotesText.SelectionColor = mysettings.NScriptureFontColor
                 End If
@@ -705,8 +702,7 @@ Public Class Notes
             Case "Journal"
                 NotesText.BackColor = mysettings.NJournalBGColor
                 If m_New Then
-                    Dim newfont As New Font(mysettings.NJournalFontFace, CType(mysettings.NJournalFontSize, System.Single))
-                    NotesText.Font = newfont
+                    NotesText.Font = New Font(mysettings.NJournalFontFace, CType(mysettings.NJournalFontSize, System.Single))
                     NotesText.ForeColor = mysettings.NJournalFontColor
                     NotesText.SelectionColor = mysettings.NJournalFontColor
                 End If
@@ -714,8 +710,7 @@ Public Class Notes
             Case "General"
                 NotesText.BackColor = mysettings.NGeneralBGColor
                 If m_New Then
-                    Dim newfont As New Font(mysettings.NGeneralFontFace, CType(mysettings.NGeneralFontSize, System.Single))
-                    NotesText.Font = newfont
+                    NotesText.Font = New Font(mysettings.NGeneralFontFace, CType(mysettings.NGeneralFontSize, System.Single))
                     NotesText.ForeColor = mysettings.NGeneralFontColor
                     NotesText.SelectionColor = mysettings.NGeneralFontColor
                 End If

@@ -1,7 +1,7 @@
 Imports Microsoft.Office.Interop
 
 ''' <summary>
-''' Lists the contact folders of Outlook, at any depth, by their folder path. After OK, FolderName
+''' Lists the contact folders of Outlook, at any depth, by their folder path. After OK, SelectedFolder
 ''' is the chosen folder.
 ''' </summary>
 Public Class OutlookFolders
@@ -12,7 +12,7 @@ Public Class OutlookFolders
         InitializeComponent()
     End Sub
 
-    Public ReadOnly Property FolderName() As Outlook.MAPIFolder
+    Public ReadOnly Property SelectedFolder() As Outlook.MAPIFolder
         Get
             Return m_folder
         End Get

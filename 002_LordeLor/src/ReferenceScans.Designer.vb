@@ -165,15 +165,15 @@ Partial Class ReferenceScans
         '
         'aqScan
         '
-        Me.aqScan.ApplicationIdentity.Country = CType(1, Atalasoft.Twain.CountryCode)
+        Me.aqScan.ApplicationIdentity.Country = Atalasoft.Twain.CountryCode.Usa
         Me.aqScan.ApplicationIdentity.Info = ""
-        Me.aqScan.ApplicationIdentity.Language = CType(13, Atalasoft.Twain.LanguageType)
+        Me.aqScan.ApplicationIdentity.Language = Atalasoft.Twain.LanguageType.EnglishUsa
         Me.aqScan.ApplicationIdentity.Manufacturer = "Atalasoft"
         Me.aqScan.ApplicationIdentity.ProductFamily = "Imaging"
         Me.aqScan.ApplicationIdentity.ProductName = "DotTwain"
         Me.aqScan.ApplicationIdentity.ProtocolMajor = 1
         Me.aqScan.ApplicationIdentity.ProtocolMinor = 9
-        Me.aqScan.ApplicationIdentity.SupportedGroups = CType(7, Atalasoft.Twain.TwainDataGroupFlags)
+        Me.aqScan.ApplicationIdentity.SupportedGroups = CType((Atalasoft.Twain.TwainDataGroupFlags.Image Or Atalasoft.Twain.TwainDataGroupFlags.Control Or Atalasoft.Twain.TwainDataGroupFlags.Audio), Atalasoft.Twain.TwainDataGroupFlags)
         Me.aqScan.ApplicationIdentity.VersionMajor = 2
         Me.aqScan.ApplicationIdentity.VersionMinor = 0
         Me.aqScan.Parent = Me

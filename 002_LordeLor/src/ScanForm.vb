@@ -290,12 +290,12 @@ Public Class ScanForm
     End Sub
 
     Private Function TableExists(ByVal tablename As String) As Boolean
-        Dim ret As Boolean = True, s As String = ""
+        Dim ret As Boolean = True
         Try
             ' Any error, not only a missing table, makes this return False.
             db.Execute("select * from " & tablename)
         Catch ex As Exception
-            ret = False : s = ex.Message
+            ret = False
         End Try
         Return ret
     End Function

@@ -62,9 +62,7 @@ Public Class BRProgress
     Private _filelist As New System.Collections.ArrayList
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Dim r As DialogResult
-        r = MessageBox.Show("Are you sure you want to cancel?", "LordeLor™", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-        If r = DialogResult.Yes Then
+        If MessageBox.Show("Are you sure you want to cancel?", "LordeLor™", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             cancelled = True
             Exit Sub
         End If
@@ -78,8 +76,8 @@ Public Class BRProgress
     Private Sub Backup()
         Dim rewrite As Boolean
         Dim destinationp, filename As String
-        Dim tmpdirinfo, converginfo1 As System.IO.DirectoryInfo
-        Dim convergeinfo2 As System.IO.FileInfo
+        Dim tmpdirinfo, sourcedir As System.IO.DirectoryInfo
+        Dim destinfo As System.IO.FileInfo
 
         Dim tmpfileinfo() As System.IO.FileInfo
         Dim tmp1fileinfo As System.IO.FileInfo
@@ -119,10 +117,10 @@ Public Class BRProgress
             Next
             For Each filemask In _dirlist
                 If System.IO.Directory.Exists(newpath & "\" & filemask) Then
-                    converginfo1 = New DirectoryInfo(newpath & "\" & filemask)
+                    sourcedir = New DirectoryInfo(newpath & "\" & filemask)
                     ' GetFiles lists only the top level of each folder, so nested subfolders are
                     ' neither counted nor copied.
-                    Dim files() As FileInfo = converginfo1.GetFiles
+                    Dim files() As FileInfo = sourcedir.GetFiles
                     filecount = filecount + files.GetLength(0)
                 End If
             Next
@@ -147,13 +145,13 @@ Public Class BRProgress
                     ' In a backup the deletions above normally leave no file here, so this branch
                     ' and the date check matter mostly for restore.
                     If System.IO.File.Exists(destinationp) Then
-                        convergeinfo2 = New System.IO.FileInfo(destinationp)
+                        destinfo = New System.IO.FileInfo(destinationp)
                         If overwrite = True Then
                             rewrite = True
                         Else
                             ' A file is copied only when the source is strictly newer. Equal
                             ' timestamps are skipped, and so is an older source.
-                            Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, convergeinfo2.LastWriteTime)
+                            Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, destinfo.LastWriteTime)
                                 Case Is > 0
                                     rewrite = True
                                 Case Else
@@ -172,8 +170,8 @@ Public Class BRProgress
             Next
             For Each filemask In _dirlist
                 If cancelled = False And System.IO.Directory.Exists(newpath & "\" & filemask) Then
-                    converginfo1 = New DirectoryInfo(newpath & "\" & filemask)
-                    tmpfileinfo = converginfo1.GetFiles
+                    sourcedir = New DirectoryInfo(newpath & "\" & filemask)
+                    tmpfileinfo = sourcedir.GetFiles
                     'Create directory 
                     If Not System.IO.Directory.Exists(pathtext & "\" & filemask) Then
                         System.IO.Directory.CreateDirectory(pathtext & "\" & filemask)
@@ -184,11 +182,11 @@ Public Class BRProgress
                         filename = tmp1fileinfo.Name
                         destinationp = pathtext & "\" & filemask & "\" & filename
                         If System.IO.File.Exists(destinationp) Then
-                            convergeinfo2 = New System.IO.FileInfo(destinationp)
+                            destinfo = New System.IO.FileInfo(destinationp)
                             If overwrite = True Then
                                 rewrite = True
                             Else
-                                Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, convergeinfo2.LastWriteTime)
+                                Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, destinfo.LastWriteTime)
                                     Case Is > 0
                                         rewrite = True
                                     Case Else
@@ -263,8 +261,8 @@ Public Class BRProgress
         Dim rewrite As Boolean
 
         Dim destinationp, filename As String
-        Dim tmpdirinfo, converginfo1 As System.IO.DirectoryInfo
-        Dim convergeinfo2 As System.IO.FileInfo
+        Dim tmpdirinfo, sourcedir As System.IO.DirectoryInfo
+        Dim destinfo As System.IO.FileInfo
 
         Dim tmpfileinfo() As System.IO.FileInfo
         Dim tmp1fileinfo As System.IO.FileInfo
@@ -284,8 +282,8 @@ Public Class BRProgress
             Next
             For Each tmpstring In _dirlist
                 If System.IO.Directory.Exists(pathtext & "\" & tmpstring) Then
-                    converginfo1 = New DirectoryInfo(pathtext & "\" & tmpstring)
-                    filelist = converginfo1.GetFiles()
+                    sourcedir = New DirectoryInfo(pathtext & "\" & tmpstring)
+                    filelist = sourcedir.GetFiles()
                     filecount = filecount + filelist.GetLength(0)
                 End If
             Next
@@ -302,11 +300,11 @@ Public Class BRProgress
                     filename = tmp1fileinfo.Name
                     destinationp = newpath & "\" & filename
                     If System.IO.File.Exists(destinationp) Then
-                        convergeinfo2 = New System.IO.FileInfo(destinationp)
+                        destinfo = New System.IO.FileInfo(destinationp)
                         If overwrite = True Then
                             rewrite = True
                         Else
-                            Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, convergeinfo2.LastWriteTime)
+                            Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, destinfo.LastWriteTime)
                                 Case Is > 0
                                     rewrite = True
                                 Case Else
@@ -325,8 +323,8 @@ Public Class BRProgress
                 ' A cancel stops the remaining folders, and folders absent from the backup are
                 ' skipped without creating them.
                 If cancelled = False And System.IO.Directory.Exists(pathtext & "\" & filemask) Then
-                    converginfo1 = New DirectoryInfo(pathtext & "\" & filemask)
-                    tmpfileinfo = converginfo1.GetFiles
+                    sourcedir = New DirectoryInfo(pathtext & "\" & filemask)
+                    tmpfileinfo = sourcedir.GetFiles
                     destinationp = newpath & "\" & filemask
                     If Not System.IO.Directory.Exists(destinationp) Then
                         System.IO.Directory.CreateDirectory(destinationp)
@@ -338,11 +336,11 @@ Public Class BRProgress
 
                         destinationp = newpath & "\" & filemask & "\" & filename
                         If System.IO.File.Exists(destinationp) Then
-                            convergeinfo2 = New System.IO.FileInfo(destinationp)
+                            destinfo = New System.IO.FileInfo(destinationp)
                             If overwrite = True Then
                                 rewrite = True
                             Else
-                                Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, convergeinfo2.LastWriteTime)
+                                Select Case DateTime.Compare(tmp1fileinfo.LastWriteTime, destinfo.LastWriteTime)
                                     Case Is > 0
                                         rewrite = True
                                     Case Else
@@ -364,8 +362,7 @@ Public Class BRProgress
                 If System.IO.File.Exists(pathtext & "\settings.cfg") = True Then
                     settings.RestoreSettings(pathtext & "\settings.cfg")
                 Else
-                    Dim str As String = "Settings file does not exist! Backed up application settings cannot be restored."
-                    MessageBox.Show(str, "LordeLor™", _
+                    MessageBox.Show("Settings file does not exist! Backed up application settings cannot be restored.", "LordeLor™", _
                     MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 End If
 

@@ -95,8 +95,7 @@ Public Class ListTopics
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim ns As New AddTopic
         ns.StartPosition = FormStartPosition.CenterParent
-        Dim dr1 As DialogResult = ns.ShowDialog(Me)
-        If dr1 = DialogResult.OK Then
+        If ns.ShowDialog(Me) = DialogResult.OK Then
             Dim topic As String = ns.NewTopic
             topic = topic.Trim
             ' The trimmed name is used for the check, the insert and the read-back, with quotes

@@ -33,11 +33,8 @@ Public Class OtherXRef
 
     Private Sub OtherXRef_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'refresh topics
-        Dim rectag As Integer = 0
-        rectag = RefreshTopics()
-
         ' Setting index 0 on an empty list would throw ArgumentOutOfRangeException.
-        If rectag > 0 Then
+        If RefreshTopics() > 0 Then
             'set combobox index to the first topic
             CBTopics.SelectedIndex = 0
         End If
@@ -71,8 +68,7 @@ Public Class OtherXRef
         Dim vform As New AddTopic()
         vform.StartPosition = FormStartPosition.CenterParent
 
-        Dim ret As DialogResult = vform.ShowDialog(Me)
-        If ret = Windows.Forms.DialogResult.OK Then
+        If vform.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
             Dim newn As String = vform.NewTopic.Trim
             Dim chkdr

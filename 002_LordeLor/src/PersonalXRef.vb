@@ -29,15 +29,12 @@ Public Class PersonalXRef
     End Sub
 
     Private Sub PersonalXRef_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim tmpcount As Integer = 0
-
         rtfconverter = New RichTextBoxEx
         LBVerses.SelectionMode = SelectionMode.MultiExtended
         fnt = New Font("Tahoma", 12, FontStyle.Regular, GraphicsUnit.Pixel)
         fnt2 = New Font("Tahoma", 12, FontStyle.Bold, GraphicsUnit.Pixel)
 
-        tmpcount = RefreshTopics()
-        If tmpcount > 0 Then
+        If RefreshTopics() > 0 Then
 
             If starttopic <> "" Then
                 Dim tmprdr
@@ -200,7 +197,7 @@ Public Class PersonalXRef
             Dim verseline As String
             verseline = lb.Items(e.Index).ToString()
 
-            Dim versetextbox As RectangleF
+            Dim namebox As RectangleF
             Dim textbox As RectangleF
             Dim SepIndex As Integer
             Dim vername As String
@@ -208,7 +205,7 @@ Public Class PersonalXRef
 
             ' The first fnt.Height pixels take the bold reference; the rest of the item's bounds
             ' take the verse text.
-            versetextbox = New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, fnt.Height)
+            namebox = New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, fnt.Height)
             textbox = New RectangleF(e.Bounds.X, e.Bounds.Y + fnt.Height, e.Bounds.Width, e.Bounds.Height - fnt.Height)
 
             ' Every item must hold a LF between the reference and the verse text. Without one,
@@ -221,13 +218,13 @@ Public Class PersonalXRef
             ' A focused item is drawn highlighted just like a selected one.
             If (e.State And DrawItemState.Focus) Or (e.State And DrawItemState.Selected) Then
                 e.Graphics.FillRectangle(SystemBrushes.Highlight, e.Bounds)
-                e.Graphics.DrawString(vername, fnt2, SystemBrushes.HighlightText, versetextbox)
+                e.Graphics.DrawString(vername, fnt2, SystemBrushes.HighlightText, namebox)
                 e.Graphics.DrawString(vertext, fnt, SystemBrushes.HighlightText, textbox)
 
             Else
 
                 e.Graphics.FillRectangle(New SolidBrush(lb.BackColor), e.Bounds)
-                e.Graphics.DrawString(vername, fnt2, Brushes.Black, versetextbox)
+                e.Graphics.DrawString(vername, fnt2, Brushes.Black, namebox)
                 e.Graphics.DrawString(vertext, fnt, Brushes.Black, textbox)
 
             End If
@@ -248,13 +245,10 @@ Public Class PersonalXRef
         Dim tmprdr
         Dim topicname As String
         Dim tmptopicid As Integer = -1
-        Dim rc As DialogResult
 
         topicname = CBTopics.Items(CBTopics.SelectedIndex).ToString.Replace("*", "").Trim
 
-        rc = MessageBox.Show("Are you sure you want to delete this topic?" + vbCrLf + vbCrLf + topicname, "Delete Topic", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-
-        If rc = DialogResult.Yes Then
+        If MessageBox.Show("Are you sure you want to delete this topic?" + vbCrLf + vbCrLf + topicname, "Delete Topic", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             tmprdr = appdata.GetReader("select topicid from topics where topic = '" & topicname.Replace("'", "''") & "'")
             If tmprdr.Read() Then
                 tmptopicid = Convert.ToInt32(tmprdr("topicid"))
@@ -284,14 +278,11 @@ Public Class PersonalXRef
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim tmpaddtopic As AddTopic
-        Dim rc As DialogResult
 
         tmpaddtopic = New AddTopic
         tmpaddtopic.StartPosition = FormStartPosition.CenterParent
 
-        rc = tmpaddtopic.ShowDialog(Me)
-
-        If rc = DialogResult.OK Then
+        If tmpaddtopic.ShowDialog(Me) = DialogResult.OK Then
             Dim tmpTopic
             Dim safename As String = tmpaddtopic.NewTopic.Trim.Replace("'", "''")
 
@@ -557,7 +548,6 @@ Public Class PersonalXRef
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         Dim msg As String
-        Dim rc As DialogResult
         Dim reader
 
         Select Case LBVerses.SelectedIndices.Count
@@ -570,10 +560,8 @@ Public Class PersonalXRef
 
         End Select
 
-        rc = MessageBox.Show(msg, "Remove Scripture", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-        If rc = DialogResult.Yes Then
-            ' deleteverse holds the topicid of the selected topic.
-            Dim deleteverse, lastverse, ix As Integer
+        If MessageBox.Show(msg, "Remove Scripture", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
+            Dim topicid, lastverse, ix As Integer
             Dim bookver As String
             Dim tmpscripture As LordeLor.DataAccess.Scripture
             Dim sysdata As SysDB
@@ -584,7 +572,7 @@ Public Class PersonalXRef
             ' The topicid is looked up by name once, before the loop, and is used for every
             ' selected row.
             reader.Read()
-            deleteverse = Convert.ToInt32(reader("topicid"))
+            topicid = Convert.ToInt32(reader("topicid"))
 
             reader.Close()
 
@@ -610,13 +598,13 @@ Public Class PersonalXRef
                     bookver = vername.Substring(0, vername.IndexOf(":"c) + 1)
                     tmpscripture = sysdata.GetScripture(bookver & startversenum, "Bibles")
                     If Not tmpscripture Is Nothing Then
-                        appdata.Execute("delete from topicverses where topicid = " + deleteverse.ToString + " and bookid = " + tmpscripture.BookID.ToString + " and chapter = " + tmpscripture.Chapter + _
+                        appdata.Execute("delete from topicverses where topicid = " + topicid.ToString + " and bookid = " + tmpscripture.BookID.ToString + " and chapter = " + tmpscripture.Chapter + _
                                         " and s_verse = " + tmpscripture.Verse + " and e_verse = " + endversenum.ToString)
                     End If
                 Else
                     tmpscripture = sysdata.GetScripture(vername, "Bibles")
                     If Not tmpscripture Is Nothing Then
-                        appdata.Execute("delete from topicverses where topicid = " + deleteverse.ToString + " and bookid = " + tmpscripture.BookID.ToString + " and chapter = " + tmpscripture.Chapter + _
+                        appdata.Execute("delete from topicverses where topicid = " + topicid.ToString + " and bookid = " + tmpscripture.BookID.ToString + " and chapter = " + tmpscripture.Chapter + _
                                         " and s_verse = " + tmpscripture.Verse + " and e_verse = " + tmpscripture.Verse)
                     End If
                 End If

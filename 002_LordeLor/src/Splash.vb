@@ -47,9 +47,7 @@ Public Class Splash
     End Sub
 
     Private Function GetEmbeddedResourceStream(ByVal ResourceName As String) As IO.Stream
-        Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-
-        Return asm.GetManifestResourceStream(ResourceName)
+        Return System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(ResourceName)
     End Function
 
     Private Function GetSplashImage() As Image

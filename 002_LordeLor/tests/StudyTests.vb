@@ -547,7 +547,7 @@ Public Class StudyTests
                                               Assert.Contains("Genesis 1:5 And God called the light Day", f.rtbNotes.Text)
                                               f.btnClose.PerformClick()
                                           End Sub)
-                cp.MenuItem64.MenuItems(4).PerformClick()
+                cp.MenuItem64.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Sermon").PerformClick()
             End Sub)
         Assert.Equal({file}, ToolsTests.Opened(record, 1))
     End Sub
@@ -646,13 +646,13 @@ Public Class StudyTests
                 cp.MenuItem53.PerformClick()
                 Assert.True(cp.pnlTasks.Visible)
                 Answer(Of NewTask)(Sub(f)
-                                       f.p = "Read Psalm 23"
+                                       f.TaskText = "Read Psalm 23"
                                        f.btnOK.PerformClick()
                                    End Sub)
                 cp.btnTasks.PerformClick()
                 cp.lbxTasks.SelectedIndex = cp.lbxTasks.Items.Count - 1
                 Answer(Of NewTask)(Sub(f)
-                                       f.p = "Read Psalm 24"
+                                       f.TaskText = "Read Psalm 24"
                                        f.btnOK.PerformClick()
                                    End Sub)
                 cp.ctxTasks.MenuItems(0).PerformClick()

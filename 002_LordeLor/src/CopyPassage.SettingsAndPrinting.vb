@@ -411,15 +411,15 @@ Partial Public Class CopyPassage
             ' above it.
             e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, e.MarginBounds.Top - 10, e.MarginBounds.Right, e.MarginBounds.Top - 10)
             e.Graphics.DrawString(bi.BookName & " " & print_lastchapter & " - " & print_db.GetDDX.FullName, New Font(settings.PrintFontName, 12, FontStyle.Regular), Brushes.Black, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top - 35, e.MarginBounds.Width, 30))
-            ' d carries the position returned by FormatRange into the next page; while it is short
+            ' print_nextchar carries the position returned by FormatRange into the next page; while it is short
             ' of TextLength the same chapter continues.
-            d = print_bbl.FormatRange(False, e, d, print_bbl.TextLength)
-            If d < print_bbl.TextLength Then
+            print_nextchar = print_bbl.FormatRange(False, e, print_nextchar, print_bbl.TextLength)
+            If print_nextchar < print_bbl.TextLength Then
                 e.HasMorePages = True
             Else
-                ' A finished chapter resets d to 0, so every chapter starts on a fresh page from
+                ' A finished chapter resets print_nextchar to 0, so every chapter starts on a fresh page from
                 ' its beginning.
-                d = 0
+                print_nextchar = 0
                 If print_lastbook < print_books.Count Then
                     e.HasMorePages = True
                     print_al.Clear()
@@ -616,8 +616,8 @@ Partial Public Class CopyPassage
             ' lbxTasks.Items and settings.TaskList are kept in the same order, which EditTask
             ' relies on when it writes back by index; ApplySettings rebuilds the list from
             ' TaskList.
-            lbxTasks.Items.Add(nt.p)
-            settings.TaskList.Add(nt.p)
+            lbxTasks.Items.Add(nt.TaskText)
+            settings.TaskList.Add(nt.TaskText)
             settings.SaveSettings()
         End If
     End Sub
@@ -626,12 +626,12 @@ Partial Public Class CopyPassage
         If lbxTasks.SelectedIndex >= 0 Then
             Dim et As New NewTask
             et.StartPosition = FormStartPosition.CenterParent
-            et.p = lbxTasks.Items(lbxTasks.SelectedIndex).ToString
+            et.TaskText = lbxTasks.Items(lbxTasks.SelectedIndex).ToString
             If et.ShowDialog() = DialogResult.OK Then
                 ' The same index updates both the visible list and the saved task list; Cancel
                 ' leaves both unchanged.
-                lbxTasks.Items(lbxTasks.SelectedIndex) = et.p
-                settings.TaskList(lbxTasks.SelectedIndex) = et.p
+                lbxTasks.Items(lbxTasks.SelectedIndex) = et.TaskText
+                settings.TaskList(lbxTasks.SelectedIndex) = et.TaskText
                 settings.SaveSettings()
             End If
         End If

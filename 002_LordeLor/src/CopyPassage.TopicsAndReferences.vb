@@ -12,7 +12,7 @@ Partial Public Class CopyPassage
 
 #Region "Variables"
 
-    Private d As Integer
+    Private print_nextchar As Integer
 
 #End Region
     Private Sub SpecifyTopicFunction_Click(ByVal sender As Object, ByVal e As System.EventArgs)

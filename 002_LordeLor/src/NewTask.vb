@@ -1,6 +1,6 @@
 ''' <summary>
-''' Asks for the text of a task in the main window's task list, for a new task or, with p set
-''' first, for editing one. After OK, p holds the text.
+''' Asks for the text of a task in the main window's task list, for a new task or, with TaskText set
+''' first, for editing one. After OK, TaskText holds the text.
 ''' </summary>
 Public Class NewTask
 
@@ -11,7 +11,7 @@ Public Class NewTask
     ''' <summary>
     ''' The task text, trimmed.
     ''' </summary>
-    Public Property p() As String
+    Public Property TaskText() As String
         Get
             Return txtTask.Text.Trim
         End Get

@@ -93,7 +93,7 @@ Partial Public Class CopyPassage
     End Sub
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CopyPassage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If CheckPrevious() Then
             ' Mono fails when the form is disposed inside its own Load, so it is disposed as soon
             ' as Load has returned.

@@ -1149,14 +1149,17 @@ Public Class RichTextBoxEx
 
         ''' <summary>
         ''' Drops the empty text runs of each line, as Mono does after a deletion, and joins the runs
-        ''' that look the same; MendPictureTags gives a picture its empty neighbours back.
+        ''' that look the same; MendPictureTags gives a picture its empty neighbours back. Mono's
+        ''' runs look the same to it whatever their highlight, so each run is given its own again.
         ''' </summary>
         Public Shared Sub DropEmptyRuns(ByVal box As RichTextBox)
             Dim lineList As List(Of KeyValuePair(Of Object, Integer)) = Lines(box)
             If lineList Is Nothing OrElse LineStreamline Is Nothing Then Return
+            Dim runs As List(Of TextRun) = ReadRuns(box)
             For Each entry As KeyValuePair(Of Object, Integer) In lineList
                 LineStreamline.Invoke(entry.Key, New Object() {lineList.Count})
             Next
+            SetHighlights(box, runs.FindAll(Function(r) r.Picture Is Nothing))
         End Sub
 
         ''' <summary>

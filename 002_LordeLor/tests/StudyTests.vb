@@ -233,6 +233,9 @@ Public Class StudyTests
                 note.NotesText.AppendText(vbLf & "Seas.")
                 Press(note, note.TBRight)
                 Press(note, note.TBRule)
+                ' A highlight that ends inside a line, before plain text in the same font.
+                note.NotesText.Select(note.NotesText.Text.IndexOf("Seas."), 2)
+                note.HLYellow.PerformClick()
                 ' A new line typed after the rule, with the caret at the end as End puts it.
                 note.NotesText.Select(note.NotesText.TextLength, 0)
                 note.NotesText.AppendText(vbLf & "Land.")
@@ -257,6 +260,10 @@ Public Class StudyTests
                 Assert.Equal("DejaVu Serif", note.NotesText.SelectionFont.Name)
                 Assert.Equal(note.NotesText.BackColor.ToArgb, note.NotesText.SelectionBackColor.ToArgb)
                 Assert.Contains("Seas." & vbTab & vbLf & "Land.", note.NotesText.Text)
+                note.NotesText.Select(note.NotesText.Text.IndexOf("Seas.") + 1, 1)
+                Assert.Equal(Color.Yellow.ToArgb, note.NotesText.SelectionBackColor.ToArgb)
+                note.NotesText.Select(note.NotesText.Text.IndexOf("Seas.") + 2, 1)
+                Assert.Equal(note.NotesText.BackColor.ToArgb, note.NotesText.SelectionBackColor.ToArgb)
                 note.NotesText.Select(note.NotesText.Text.IndexOf("Seas."), 0)
                 Assert.Equal(HorizontalAlignment.Right, note.NotesText.SelectionAlignment)
                 note.NotesText.Select(note.NotesText.Text.IndexOf("Land."), 0)

@@ -114,8 +114,8 @@ Partial Public Class CopyPassage
             Dim scr As DataAccess.Scripture = Nothing
             Dim isChapterNote As Boolean = False
             scr = s.GetScripture(vs, settings.LastRead)
-            ' With Bibles, or any other LastRead value, isChapterNote stays False. With Commentaries it is
-            ' True only for a verse-0 entry.
+            ' With Bibles, or any other LastRead value, isChapterNote stays False. With Commentaries
+            ' it is True only for a verse-0 entry.
             Select Case settings.LastRead
                 Case "Bibles"
                     isChapterNote = False
@@ -233,8 +233,8 @@ Partial Public Class CopyPassage
             Dim s As New SysDB(bd)
 
             Dim otherVersion As String = ""
-            ' BibleList is filled by PrintContext_Popup. If no entry matches the menu caption, otherVersion
-            ' stays "".
+            ' BibleList is filled by PrintContext_Popup. If no entry matches the menu caption,
+            ' otherVersion stays "".
             For Each da As DataDetail In BibleList
                 If da.FullName = mi.Text Then
                     otherVersion = da.ShortName

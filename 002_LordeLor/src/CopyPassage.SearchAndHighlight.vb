@@ -70,7 +70,8 @@ Partial Public Class CopyPassage
 
                 StrS = "DoSearch(): 2"
 
-                ' Results from Books are built with showRef False; Bibles and Commentaries keep True.
+                ' Results from Books are built with showRef False; Bibles and Commentaries keep
+                ' True.
                 If settings.LastRead = "Books" Then showRef = False
 
                 '---------------------------------

@@ -411,14 +411,14 @@ Partial Public Class CopyPassage
             ' above it.
             e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, e.MarginBounds.Top - 10, e.MarginBounds.Right, e.MarginBounds.Top - 10)
             e.Graphics.DrawString(bi.BookName & " " & print_lastchapter & " - " & print_db.GetDDX.FullName, New Font(settings.PrintFontName, 12, FontStyle.Regular), Brushes.Black, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top - 35, e.MarginBounds.Width, 30))
-            ' print_nextchar carries the position returned by FormatRange into the next page; while it is short
-            ' of TextLength the same chapter continues.
+            ' print_nextchar carries the position returned by FormatRange into the next page; while
+            ' it is short of TextLength the same chapter continues.
             print_nextchar = print_bbl.FormatRange(False, e, print_nextchar, print_bbl.TextLength)
             If print_nextchar < print_bbl.TextLength Then
                 e.HasMorePages = True
             Else
-                ' A finished chapter resets print_nextchar to 0, so every chapter starts on a fresh page from
-                ' its beginning.
+                ' A finished chapter resets print_nextchar to 0, so every chapter starts on a fresh
+                ' page from its beginning.
                 print_nextchar = 0
                 If print_lastbook < print_books.Count Then
                     e.HasMorePages = True

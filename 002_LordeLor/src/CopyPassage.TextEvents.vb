@@ -364,7 +364,7 @@ Partial Public Class CopyPassage
 
     Private Sub BibleText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BibleText.KeyDown
         Dim str As String
-        ' KeyValue 70 is the F key, so this handles Ctrl+F.
+        ' This handles Ctrl+F.
         If e.Control And e.KeyValue = Keys.F Then
             str = GetCopyPassage(CopyBox.Text)
             ' An empty passage copies nothing.

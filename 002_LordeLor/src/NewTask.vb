@@ -1,6 +1,6 @@
 ''' <summary>
-''' Asks for the text of a task in the main window's task list, for a new task or, with TaskText set
-''' first, for editing one. After OK, TaskText holds the text.
+''' Asks for the text of a task in the main window's task list, for a new task or, with TaskText
+''' set first, for editing one. After OK, TaskText holds the text.
 ''' </summary>
 Public Class NewTask
 

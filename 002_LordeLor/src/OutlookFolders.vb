@@ -1,8 +1,8 @@
 Imports Microsoft.Office.Interop
 
 ''' <summary>
-''' Lists the contact folders of Outlook, at any depth, by their folder path. After OK, SelectedFolder
-''' is the chosen folder.
+''' Lists the contact folders of Outlook, at any depth, by their folder path. After OK,
+''' SelectedFolder is the chosen folder.
 ''' </summary>
 Public Class OutlookFolders
 

@@ -1,6 +1,7 @@
 ' Stands in for ActionOverlay, another program that LordeLor starts as .\ActionOverlay.exe after
 ' writing a passage to the registry value HKCU\SOFTWARE\QuataNo\ActionOverlay\Text
-' (CopyPassage.ContextMenus.vb). It reads that value and shows it in a plain window, and nothing more.
+' (CopyPassage.ContextMenus.vb). It reads that value and shows it in a plain window, and nothing
+' more.
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports Microsoft.Win32

@@ -1,6 +1,7 @@
 ' Stands in for the web servers at the .example hosts that LordeLor calls: the RSS feed
-' (CopyPassage.FeedAndViewSwitch.vb) and the update check (CopyPassage.TopicsAndReferences.vb). The program reaches this server
-' through the http_proxy environment variable, so requests come with absolute URLs.
+' (CopyPassage.FeedAndViewSwitch.vb) and the update check (CopyPassage.TopicsAndReferences.vb).
+' The program reaches this server through the http_proxy environment variable, so requests come
+' with absolute URLs.
 ' Usage: mono web.exe [port] [folder]   (port 8642 and the folder "site" beside web.exe by default)
 ' The feed URL is answered with folder/feed.xml, the version URL with folder/version.txt, and any
 ' other URL with 404.
